@@ -1,0 +1,5 @@
+Partial Public Class Form2
+	Inherits System.Windows.Forms.Form
+	
+	
+End Class
