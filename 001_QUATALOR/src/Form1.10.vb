@@ -15,7 +15,7 @@ Partial Public Class Form1
 
     Public Shared ManualInput As Boolean
 
-    Private Sub Plan_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+    Private Sub Plan_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Plan.DragDrop
         Dim i As Integer
         Dim Code As String
         Dim obj As Object

@@ -246,7 +246,7 @@ Partial Public Class Form1
         End Try
     End Sub
 
-    Private Sub ContextMenu1_Popup(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ContextMenu1_Popup(ByVal sender As Object, ByVal e As System.EventArgs) Handles ContextMenu1.Popup
 
         ContextMenu1.MenuItems.Clear()
         Dim zi As Integer

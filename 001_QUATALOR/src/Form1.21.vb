@@ -169,7 +169,7 @@ Partial Public Class Form1
         Plan.Invalidate()
     End Sub
 
-    Private Sub Form1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub Form1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseDown
         Dim a As Integer
         ' Hit tests run top menu first, then main menu, then submenu. The first hit ends the
         ' handler.

@@ -76,7 +76,7 @@ Partial Public Class Form1
     ''' <summary>
     ''' One-shot: restores the button colour, repaints and stops itself.
     ''' </summary>
-    Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
         '2.14.3500.20515
         SaveButton.BackColor = BlauHell.Color
         Invalidate() '2.14.3500.20605

@@ -99,11 +99,11 @@ Partial Public Class Form1
     Private FPA1200Visible As Boolean
     Public FPA1200 As Boolean
 
-    Private Sub Form1_Activated(sender As System.Object, e As System.EventArgs)
+    Private Sub Form1_Activated(sender As System.Object, e As System.EventArgs) Handles MyBase.Activated
         Form2.SelectNextControl(Form2.DataGrid1, True, True, True, True)
     End Sub
 
-    Private Sub Form1_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub Form1_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Try
             Me.PL.Hide()
             Me.Form_calc.Hide()

@@ -3,7 +3,7 @@ Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 #Region "GUI"
 
-    Private Sub Form1_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs)
+    Private Sub Form1_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
         Dim g As Graphics
         Dim nextempty2 As Integer
         Dim i As Integer

@@ -8,7 +8,7 @@ Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
 
-    Private Sub Form1_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Form1_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Resize
 
         Dim Width As Integer = Me.Width
         Dim Height As Integer = Me.Height

@@ -14,7 +14,7 @@ Partial Public Class Form1
     ''' Paints the panel of the selected tab and its loops. It also rebuilds the hit rectangles
     ''' Zentrale, Modules, LLoop, LFeuer, LErweit, LGLT and FMRect for that panel.
     ''' </summary>
-    Private Sub Plan_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs)
+    Private Sub Plan_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Plan.Paint
         Try
 
 
@@ -555,7 +555,7 @@ Partial Public Class Form1
                 ModulePen.DashStyle = Drawing2D.DashStyle.DashDot
                 ' Int(0.25) is 0, so this outline sits in the display row at the place of module
                 ' position 2, one pixel higher.
-                gr.DrawRectangle(ModulePen, Zentrale(Z).X + 20 + 20, Zentrale(Z).Y + 19 + Int(0.25) * 52, 15, 15)
+                gr.DrawRectangle(ModulePen, Zentrale(Z).X + 20 + 20, Zentrale(Z).Y + 19 + CInt(Int(0.25)) * 52, 15, 15)
                 '*****
                 If AllCount > LoopView.Count Then AllCount = LoopView.Count
                 ' AllCount was capped at the row count, so LoopView(n - 1) stays in range.
@@ -580,7 +580,7 @@ Partial Public Class Form1
                         ModulePen.Width = 2
                         ModulePen.Color = ModuleColor.Color
                         ModulePen.DashStyle = Drawing2D.DashStyle.Dash
-                        gr.DrawRectangle(ModulePen, Zentrale(Z).X + 20 + ((ModulePosition - 1) Mod 4) * 20, Zentrale(Z).Y + 20 + Int((ModulePosition - 1) / 4) * 52, 15, 15)
+                        gr.DrawRectangle(ModulePen, Zentrale(Z).X + 20 + ((ModulePosition - 1) Mod 4) * 20, Zentrale(Z).Y + 20 + CInt(Int((ModulePosition - 1) / 4)) * 52, 15, 15)
                         gr.DrawString(LoopView(n - 1).Item(13), drawFontmini, Brushes.Black, Zentrale(Z).X + 22 + ((ModulePosition - 1) Mod 4) * 20, Zentrale(Z).Y + 20 + Int((ModulePosition - 1) / 4) * 52)
                     Else ' m > 3
                         ' Type names may contain non-breaking spaces (Chr(160)), so they are
