@@ -1,0 +1,61 @@
+Imports System.Reflection
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Starts the main window as splash does, and reaches Form1's private members, which the
+''' program's own code calls.
+''' </summary>
+Public Module TestHelpers
+    Private Const Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic
+
+    ''' <summary>A new main window, loaded (Form1_Load run) and shown, English unless told.</summary>
+    Public Function StartForm1(Optional ByVal Language As String = "EN") As QUATALOR.Form1
+        Microsoft.Win32.Registry.LocalMachine.CreateSubKey("SOFTWARE\Ixdalin\QUATALOR").SetValue("Language", Language)
+        QUATALOR.Form1.DPI = 96
+        QUATALOR.Form1.DefInstance = Nothing
+        Dim f As QUATALOR.Form1 = QUATALOR.Form1.DefInstance
+        f.Show()
+        Application.DoEvents()
+        Return f
+    End Function
+
+    Public Function CallPrivate(ByVal obj As Object, ByVal name As String, ByVal ParamArray args() As Object) As Object
+        Dim t As Type = obj.GetType
+        Do
+            For Each m As MethodInfo In t.GetMethods(Flags Or BindingFlags.DeclaredOnly)
+                If m.Name = name AndAlso m.GetParameters.Length = args.Length Then
+                    Try
+                        Return m.Invoke(obj, args)
+                    Catch ex As TargetInvocationException
+                        Throw ex.InnerException
+                    End Try
+                End If
+            Next
+            t = t.BaseType
+        Loop While t IsNot Nothing
+        Throw New MissingMethodException(obj.GetType.Name, name)
+    End Function
+
+    Public Function GetPrivate(ByVal obj As Object, ByVal name As String) As Object
+        Dim t As Type = obj.GetType
+        Do
+            Dim f As FieldInfo = t.GetField(name, Flags Or BindingFlags.DeclaredOnly)
+            If f IsNot Nothing Then Return f.GetValue(obj)
+            Dim p As PropertyInfo = t.GetProperty(name, Flags Or BindingFlags.DeclaredOnly)
+            If p IsNot Nothing Then Return p.GetValue(obj, Nothing)
+            t = t.BaseType
+        Loop While t IsNot Nothing
+        Throw New MissingFieldException(obj.GetType.Name, name)
+    End Function
+
+    Public Sub SetPrivate(ByVal obj As Object, ByVal name As String, ByVal value As Object)
+        Dim t As Type = obj.GetType
+        Do
+            Dim f As FieldInfo = t.GetField(name, Flags Or BindingFlags.DeclaredOnly)
+            If f IsNot Nothing Then f.SetValue(obj, value) : Exit Sub
+            t = t.BaseType
+        Loop While t IsNot Nothing
+        Throw New MissingFieldException(obj.GetType.Name, name)
+    End Sub
+End Module
