@@ -217,7 +217,6 @@ Partial Public Class Form1
         End If
         InitializeComponent()
 
-        QUATALORVersion = Application.ProductVersion
         setfname = Application.StartupPath & "\settings.xml"
         BlauHell = New SolidBrush(Color.FromArgb(0, 142, 207))
         BlauMarine = New SolidBrush(Color.FromArgb(0, 51, 102))

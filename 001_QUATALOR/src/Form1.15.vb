@@ -8,7 +8,7 @@ Partial Public Class Form1
     Dim CrossCheckViewMelder As System.Data.DataView
     Dim CrossCheckViewLoops As System.Data.DataView
     Dim SpeichernAbbruch As Boolean
-    Public Shared QUATALORVersion As String
+    Public Shared QUATALORVersion As String = Application.ProductVersion
 #End Region
 
     ''' <summary>
