@@ -1,0 +1,173 @@
+''' <summary>
+''' Catalogue list, search, parts list, output list and PL window (shared/JOBS.md 17, 32, 33, 35,
+''' 41-43, 77, 78).
+''' </summary>
+Public Class ListTests
+
+    ' IDs of n catalogue products in Kategorie cat whose PDF matches pdf (a filter clause).
+    Private Function Pick(ByVal f As Object, ByVal n As Integer, ByVal cat As String, ByVal pdf As String) As String()
+        Dim v As New DataView(GetPrivate(f, "Products"), "Kategorie = '" & cat & "' AND " & pdf, "ID", DataViewRowState.CurrentRows)
+        Dim ids(n - 1) As String
+        For i As Integer = 0 To n - 1
+            ids(i) = v(i)("ID")
+        Next
+        Return ids
+    End Function
+
+    Private Sub AddUnits(ByVal f As Object, ByVal zID As Integer, ByVal LoopNr As Integer, ByVal ID As String, ByVal Anzahl As Integer, ByVal HideAnzahl As Integer)
+        Dim t As DataTable = GetPrivate(f, "tMelder")
+        Dim r As DataRow = t.NewRow
+        r("MelderID") = ID : r("MelderName") = ID : r("MelderText") = ID : r("Art") = "Melder"
+        r("Zentrale") = zID : r("Loop") = LoopNr : r("MelderAnzahl") = Anzahl
+        r("Hide") = HideAnzahl > 0 : r("HideAnzahl") = HideAnzahl
+        t.Rows.Add(r)
+    End Sub
+
+    Private Sub GoToStep(ByVal f As Object, ByVal Choice As Integer)
+        SetPrivate(f, "Submenu", 3)
+        SetPrivate(f, "SubMenuChoice", Choice)
+        CallPrivate(f, "SubMenuClicked")
+    End Sub
+
+    Private Function SelectedID(ByVal f As Object) As String
+        Return CType(GetPrivate(f, "DVProducts"), DataView)(CType(GetPrivate(f, "ListBox1"), ListBox).SelectedIndex)("ID")
+    End Function
+
+    <Fact>
+    Public Sub PartsListSumsUnitsOverLoopsAndPanelsLeavingHiddenOnesOut()
+        Dim f = StartForm1()
+        Dim ids = Pick(f, 2, "Melder", "PDF IS NULL")
+        CType(GetPrivate(f, "tMelder"), DataTable).Clear()
+        AddUnits(f, 1, 1, ids(0), 3, 0)
+        AddUnits(f, 1, 2, ids(0), 2, 0)
+        AddUnits(f, 2, 1, ids(0), 4, 1)
+        AddUnits(f, 2, 1, ids(1), 2, 2)
+        AddUnits(f, 2, 2, ids(1), 0, 0)
+        Dim list As DataView = GetPrivate(f, "dtStView")
+
+        CallPrivate(f, "GenerateSList", -1)
+        Assert.Equal(2, list.Count)
+        Assert.Equal(ids(0), list(0)("MelderID"))
+        Assert.Equal(8, CInt(list(0)("Total")))
+        Assert.Equal(0, CInt(list(1)("Total")))
+
+        ' Again, and for one panel: the list is built afresh and stays out of the project's DataSet.
+        CallPrivate(f, "GenerateSList", 1)
+        Assert.Equal(1, list.Count)
+        Assert.Equal(5, CInt(list(0)("Total")))
+        Assert.False(CType(GetPrivate(f, "DSet"), DataSet).Tables.Contains("SListe"))
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub OutputListKeepsPanelsAndHiddenUnitsApart()
+        Dim f = StartForm1()
+        Dim zt As DataTable = GetPrivate(f, "tZentrale")
+        zt.Clear()
+        Dim z(1) As Integer
+        For i As Integer = 0 To 1
+            Dim r As DataRow = zt.NewRow
+            z(i) = r("ZentraleID")
+            zt.Rows.Add(r)
+        Next
+        Dim plain = Pick(f, 1, "Melder", "PDF IS NULL")(0)
+        Dim outs As New DataView(GetPrivate(f, "Products"), "PDF = 'OUT'", "ID", DataViewRowState.CurrentRows)
+        Dim outp As String = outs(0)("ID")
+        CType(GetPrivate(f, "tMelder"), DataTable).Clear()
+        AddUnits(f, z(0), 1, plain, 5, 2)
+        AddUnits(f, z(0), 2, plain, 3, 0)
+        AddUnits(f, z(0), 1, outp, 2, 0)
+        AddUnits(f, z(0), 2, outp, 4, 1)
+        AddUnits(f, z(1), 1, outp, 1, 0)
+
+        CallPrivate(f, "GenerateOutList")
+        Dim list As DataView = GetPrivate(f, "dtStView")
+        list.Sort = "Zentrale, MelderID, Hide"
+        Dim got As New List(Of String)
+        For Each r As DataRowView In list
+            got.Add(r("Zentrale") & " " & r("MelderID") & " " & r("Hide") & " " & r("Total"))
+        Next
+        Dim want As New List(Of String) From {"1 " & outp & " False 2", "1 " & outp & " True 1", "1 " & plain & " True 2", "2 " & outp & " False 1"}
+        Assert.Equal(4, got.Count)
+        For Each w In want
+            Assert.Contains(w, got)
+        Next
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub PLWindowShowsTheChecksMessagesAndAClickJumpsToTheProduct()
+        Dim f = StartForm1()
+        Dim id = Pick(f, 1, "Melder", "PDF IS NULL")(0)
+        AddUnits(f, 1, 1, id, 1, 0)
+        CallPrivate(f, "CheckPlausibilities", -1L)
+        Dim pl As Object = GetPrivate(f, "PL")
+        Assert.Equal(pl.ListBox1.Items.Count, QUATALOR.Form1.PLColor.Count)
+
+        Dim keys As ArrayList = GetPrivate(f, "PLList")
+        keys.Clear()
+        keys.Add(id)
+        f.JumpPL(0)
+        Assert.Equal(id, SelectedID(f))
+        f.JumpPL(1)
+        Assert.Equal(id, SelectedID(f))
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub SearchSelectsTheProductAndEnterAgainStepsToTheNextHit()
+        Dim f = StartForm1()
+        Dim id = Pick(f, 3, "Melder", "PDF IS NULL")(2)
+        CallPrivate(f, "SearchProduct", id)
+        Assert.Equal("Melder", GetPrivate(f, "XStep"))
+        Assert.Equal(id, SelectedID(f))
+        Assert.Equal(-1, CallPrivate(f, "FindID", "no such part"))
+
+        ' A name shared by several products: each Enter shows the next one.
+        Dim name As String = Left(CType(GetPrivate(f, "DVProducts"), DataView)(0)("Kurzname"), 3)
+        CallPrivate(f, "SearchProduct", name)
+        Dim first = SelectedID(f)
+        CallPrivate(f, "SearchProduct", name)
+        Assert.NotEqual(first, SelectedID(f))
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub DoubleClickShowsTheProductsDetails()
+        Dim f = StartForm1()
+        GoToStep(f, 5)
+        CType(GetPrivate(f, "ListBox1"), ListBox).SelectedIndex = 1
+        CallPrivate(f, "ListBox1_DoubleClick", Nothing, EventArgs.Empty)
+        Dim p As Object = GetPrivate(f, "Prop")
+        Assert.True(p.Visible)
+        Assert.Equal(SelectedID(f), p.Pnummer.Text)
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ADraggedProductKeepsItsPlaceAfterSavingDefaultsAndRestarting()
+        Dim setf As String = IO.Path.Combine(Application.StartupPath, "settings.xml")
+        Dim old As Byte() = If(IO.File.Exists(setf), IO.File.ReadAllBytes(setf), Nothing)
+        Try
+            Dim f = StartForm1()
+            GoToStep(f, 5)
+            Dim lb As ListBox = GetPrivate(f, "ListBox1")
+            Dim moved As String = CType(GetPrivate(f, "DVProducts"), DataView)(3)("ID")
+            Dim r As Rectangle = lb.GetItemRectangle(1)
+            Dim pt As Point = lb.PointToScreen(New Point(r.X + 5, r.Y + r.Height \ 2))
+            CallPrivate(f, "ListBox1_DragDrop", lb, New DragEventArgs(New DataObject(3), 0, pt.X, pt.Y, DragDropEffects.All, DragDropEffects.Move))
+            lb.SelectedIndex = 1
+            Assert.Equal(moved, SelectedID(f))
+            CallPrivate(f, "SaveSettings")
+            f.Close()
+
+            f = StartForm1()
+            GoToStep(f, 5)
+            CType(GetPrivate(f, "ListBox1"), ListBox).SelectedIndex = 1
+            Assert.Equal(moved, SelectedID(f))
+            f.Close()
+        Finally
+            If old Is Nothing Then IO.File.Delete(setf) Else IO.File.WriteAllBytes(setf, old)
+        End Try
+    End Sub
+End Class
