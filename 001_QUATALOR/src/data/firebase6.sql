@@ -1068,4 +1068,10 @@ INSERT INTO Trans (ID,Class,maxLen,Zeilen,DE,EN) VALUES
 ('PLHEAD','PL',255,1,'Hinweise','Hints'),
 ('PLHEADMODULE1','PL',255,1,'Modulreihenfolge prüfen.','Check the module order.'),
 ('PLHEADMODULE2','PL',255,1,'Freie Steckplätze prüfen.','Check the free slots.'),
-('PLFMC420RW','PL',255,1,'Handfeuermelder benötigen eine Schutzklappe.','Manual call points need a protective cover.');
+('PLFMC420RW','PL',255,1,'Handfeuermelder benötigen eine Schutzklappe.','Manual call points need a protective cover.'),
+('StromRuhe','Strom',40,1,'Ruhestrom','Standby current'),
+('StromAlarm','Strom',40,1,'Alarmstrom','Alarm current'),
+('StromRuheAux','Strom',40,1,'Ruhestrom Aux','Aux standby current'),
+('StromAlarmAux','Strom',40,1,'Alarmstrom Aux','Aux alarm current'),
+('StromBatt','Strom',40,1,'Batterien','Batteries'),
+('StromOverload','Strom',60,1,'Netzteil überlastet','Power supply overloaded');
