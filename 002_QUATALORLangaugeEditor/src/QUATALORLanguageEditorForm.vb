@@ -274,6 +274,9 @@ Partial Public Class QUATALORLanguageEditorForm
     End Sub
 
     Private Sub cbLanguage_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cbLanguage.SelectedIndexChanged
+        ' Under Mono a cleared binding stays attached and would still write the box into its old column.
+        For Each b As Binding In Me.TranslationBox.DataBindings : b.DataSourceUpdateMode = DataSourceUpdateMode.Never : Next
+        For Each b As Binding In Me.ReferenceBox.DataBindings : b.DataSourceUpdateMode = DataSourceUpdateMode.Never : Next
         Me.TranslationBox.DataBindings.Clear()
         Me.TranslationBox.DataBindings.Add(New Binding("Text", dvTrans, cbLanguage.Text.ToString))
 
