@@ -250,6 +250,8 @@ Partial Public Class Form1
         DVProducts = New DataView : DVProducts1 = New DataView : ACCProducts = New DataView : ADDProducts = New DataView
         TView = New DataView : DVImport = New DataView : SearchView = New DataView : dtStView = New DataView
         DstyleList = New DataGridTableStyle : DstyleList1 = New DataGridTableStyle
+        ' Mono refuses two table styles with the same (even empty) mapping name in one grid; GenerateSList swaps these two.
+        DstyleList1.MappingName = "SListe"
 
         Form2 = New Form2 : Prop = New Prop : PL = New PL : YNB = New YesNoBox : Form_calc = New Form_calc
         Copyabfrage = New CopyAbfrage : Redundanzabfrage = New RedundanzAbfrage
