@@ -44,7 +44,7 @@ Partial Public Class Form1
     Private PanelDisplay, PanelSlots, PanelAkku, PanelAkkuBig, PanelADC, PanelADCLeer, PanelFMR As Bitmap
     Private Banner_stream, Boschlogo_stream, Drucklogo_stream, EXPIcon_stream, LSNIIcon_stream, LoeschIcon_stream As IO.Stream
     Private OUTIcon_stream, WarnIcon_stream, logo20_stream, lupe_stream As IO.Stream
-    Private executing_assembly As System.Reflection.Assembly = System.Reflection.Assembly.GetEntryAssembly()
+    Private executing_assembly As System.Reflection.Assembly = GetType(Form1).Assembly
     Private my_namespace As String = executing_assembly.GetName.Name
 
     ' Layout
