@@ -44,7 +44,7 @@ Partial Public Class Form1
     Private PanelDisplay, PanelSlots, PanelAkku, PanelAkkuBig, PanelADC, PanelADCLeer, PanelFMR As Bitmap
     Private Banner_stream, Boschlogo_stream, Drucklogo_stream, EXPIcon_stream, LSNIIcon_stream, LoeschIcon_stream As IO.Stream
     Private OUTIcon_stream, WarnIcon_stream, logo20_stream, lupe_stream As IO.Stream
-    Private executing_assembly As System.Reflection.Assembly = System.Reflection.Assembly.GetEntryAssembly()
+    Private executing_assembly As System.Reflection.Assembly = GetType(Form1).Assembly
     Private my_namespace As String = executing_assembly.GetName.Name
 
     ' Layout
@@ -250,6 +250,8 @@ Partial Public Class Form1
         DVProducts = New DataView : DVProducts1 = New DataView : ACCProducts = New DataView : ADDProducts = New DataView
         TView = New DataView : DVImport = New DataView : SearchView = New DataView : dtStView = New DataView
         DstyleList = New DataGridTableStyle : DstyleList1 = New DataGridTableStyle
+        ' Mono refuses two table styles with the same (even empty) mapping name in one grid; GenerateSList swaps these two.
+        DstyleList1.MappingName = "SListe"
 
         Form2 = New Form2 : Prop = New Prop : PL = New PL : YNB = New YesNoBox : Form_calc = New Form_calc
         Copyabfrage = New CopyAbfrage : Redundanzabfrage = New RedundanzAbfrage
