@@ -103,6 +103,53 @@ Partial Public Class Form1
     End Sub
 
     Private Sub PCClicked(ByVal sender As Object, ByVal e As System.EventArgs)
+        ' Zentralensteuerung je Eintrag der Sprachliste von LanguageSetup. MPC-A: die Nummern,
+        ' die SelectMPC als MPC-A erkennt; MPC-B: eine Nummer je Eintrag, für DE die MPC 0000 B-DE.
+        Dim MPCA() As String = {"4.998.137.257", "4.998.137.257", "4.998.137.257", "4.998.153.215", "4.998.153.215", _
+            "4.998.153.216", "4.998.153.216", "4.998.153.217", "4.998.153.218", "4.998.153.222", "4.998.153.222", _
+            "4.998.153.223", "F.01U.500.375", "F.01U.500.376", "F.01U.500.376"}
+        Dim MPCB() As String = {"F.01U.290.601", "F.01U.290.602", "F.01U.290.603", "F.01U.290.604", "F.01U.290.605", _
+            "F.01U.290.606", "F.01U.290.607", "F.01U.290.608", "F.01U.290.609", "F.01U.290.610", "F.01U.290.611", _
+            "F.01U.290.612", "F.01U.290.613", "F.01U.290.614", "F.01U.290.615", "F.01U.290.616"}
+        Dim OldController As String = PanelController
+        Dim zRow, mRow As DataRow
+        Dim i As Integer
+
+        ' MPC-A / MPC-B wie MPC_Clicked. LanguageSetup leert die Liste (SelectedIndex -1) und
+        ' füllt sie neu; die Sprachwahl danach ruft diesen Handler wieder auf und rechnet.
+        If Not sender Is Nothing Then
+            If sender.name = "MPCA" Or sender.name = "MPCB" Then
+                MPC_Clicked(sender, e)
+                If LanguageSelect.SelectedIndex = -1 Then LanguageSelect.SelectedIndex = 0
+                Exit Sub
+            End If
+        End If
+        If LanguageSelect.SelectedIndex = -1 Then Exit Sub
+
+        If CheckMPCB.Checked Then
+            PanelController = MPCB(LanguageSelect.SelectedIndex)
+            If Sprache = "DE" Then PanelController = "F.01U.290.600"
+        Else
+            PanelController = MPCA(LanguageSelect.SelectedIndex)
+        End If
+        RemoteKeyPad = "F.01U.290.620"
+        FPA1200Kit = "F.01U.290.621"
+        FPA1200Manual = "F.01U.029.112"
+
+        ' Die Steuerung schon gesetzter Zentralen tauschen (bei Redundanz sind es zwei).
+        If PanelController <> OldController Then
+            For Each zRow In tZentrale.Rows
+                For Each mRow In tMelder.Select("Loop = 0 AND Zentrale = " & zRow("ZentraleID") & " AND MelderID = '" & OldController & "'")
+                    For i = 1 To mRow("MelderAnzahl")
+                        RemoveProduct(zRow("ZentraleID"), 0, OldController)
+                        AddProduct(zRow("ZentraleID"), 0, PanelController, "")
+                    Next
+                Next
+            Next
+            Plan.Invalidate()
+        End If
+
+        If tProject.Rows.Count > 0 Then tProject.Rows(0).Item("ProjectMPC") = LanguageSelect.SelectedIndex
     End Sub
 
 End Class
