@@ -21,7 +21,7 @@ Public Class StartTests
         Dim top() As Rectangle = GetPrivate(f, "TopMenuRect")
         Dim main() As Rectangle = GetPrivate(f, "MainMenuRect")
         Assert.True(top(11).Width > 0)
-        Assert.True(main(0).Width > 0)
+        Assert.True(main(2).Width > 0)
         Assert.True(GetPrivate(f, "NormPanel").Visible)
         Assert.Equal("Open", CallPrivate(f, "TString", "TM1"))
     End Sub

@@ -4,4 +4,4 @@ set -e -o pipefail
 cd "$(dirname "$0")"
 dotnet build Tests.vbproj -nologo -v q
 cd bin/Debug/net48
-MONO_IOMAP=all xvfb-run -a -s "-screen 0 1280x1024x24" mono xunit.console.exe QUATALOR.Tests.dll -noshadow -parallel none -noappdomain "$@" | tee ../../test-results.log
+QUATALOR_TEST_ARGS="$*" MONO_IOMAP=all xvfb-run -a -s "-screen 0 1280x1024x24" mono QUATALOR.Tests.exe | tee ../../test-results.log
