@@ -11,7 +11,14 @@ Public Module TestMain
         Dim extra As String = Environment.GetEnvironmentVariable("QUATALOR_TEST_ARGS")
         If extra <> "" Then args.AddRange(extra.Split(" "c))
         Dim rc As Integer = CInt(runner.EntryPoint.Invoke(Nothing, New Object() {args.ToArray}))
-        Environment.Exit(rc)
+        ' Leave at once: forms that the tests made and never closed must not be finalized at exit,
+        ' where Mono's Form.Dispose fails off the UI thread and would turn the exit code into a crash.
+        Console.Out.Flush()
+        _exit(rc)
         Return rc
     End Function
+
+    <Runtime.InteropServices.DllImport("libc")>
+    Private Sub _exit(ByVal status As Integer)
+    End Sub
 End Module
