@@ -3,7 +3,107 @@ Partial Public Class Form1
 
     ' Druck und Export
 
+    ' Nächste Zeile der Stückliste, die gedruckt wird.
+    Dim DruckZeile As Integer
+
+    Private Sub PrintDocument1_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDocument1.PrintPage
+        e.HasMorePages = SeiteZeichnen(e.Graphics, e.MarginBounds, True)
+    End Sub
+
+    ''' <summary>
+    ''' Zeichnet die nächste Seite (Druckseite + 1) in rect: Logo, Projektname und Seitenzahl als
+    ''' Kopf, bei alles zuerst je Zentrale eine Seite mit ihrem Plan, dann die Stückliste. Gibt True
+    ''' zurück, solange weitere Seiten folgen. Druckseite = 0 beginnt von vorn.
+    ''' </summary>
+    Private Function SeiteZeichnen(ByVal gr As Graphics, ByVal rect As Rectangle, ByVal alles As Boolean) As Boolean
+        If Druckseite = 0 Then
+            DruckZeile = 0
+            If alles Then GenerateSList(-1)
+        End If
+        Druckseite = Druckseite + 1
+
+        Dim LogoBreite As Integer = DruckLogo.Width * 40 / DruckLogo.Height
+        gr.DrawImage(DruckLogo, rect.X, rect.Y, LogoBreite, 40)
+        gr.DrawString(ProjektBez.Text, drawFontHeadline, Brushes.Black, rect.X + LogoBreite + 20, rect.Y + 10)
+        gr.DrawString(CStr(Druckseite), drawFontBold, Brushes.Black, rect.Right - 30, rect.Y + 10)
+        gr.DrawLine(Pens.Gray, rect.X, rect.Y + 50, rect.Right, rect.Y + 50)
+        Dim y As Single = rect.Y + 60
+
+        ' Plan der Zentrale Druckseite - 1, so wie Plan_Paint ihn für den gewählten Tab zeichnet,
+        ' bei Zoom 1 in ein Bild, das auf die Seite verkleinert wird.
+        If alles And Druckseite <= ZView.Count Then
+            Dim Bild As New Bitmap(870, 5000)
+            Dim Tab As Integer = TabControl1.SelectedIndex
+            Dim Zoom As Single = ZoomFaktor
+            ZoomFaktor = 1
+            TabControl1.SelectedIndex = Druckseite - 1
+            Plan_Paint(Plan, New PaintEventArgs(Graphics.FromImage(Bild), New Rectangle(0, 0, 870, 5000)))
+            TabControl1.SelectedIndex = Tab
+            ZoomFaktor = Zoom
+            Plan.Invalidate()
+            Dim s As Single = Math.Min(rect.Width / 870, (rect.Bottom - y) / Offset)
+            gr.DrawImage(Bild, New RectangleF(rect.X, y, 870 * s, Offset * s), New RectangleF(0, 0, 870, Offset), GraphicsUnit.Pixel)
+            Return True
+        End If
+
+        ' Stückliste mit den Spalten des Grids, auf die Seitenbreite gestreckt
+        Dim Spalten As GridColumnStylesCollection = Stückliste.TableStyles("SListe").GridColumnStyles
+        Dim Breite As Integer = 0
+        For Each Spalte As DataGridColumnStyle In Spalten
+            Breite = Breite + Spalte.Width
+        Next
+        Dim zh As Single = drawFont.GetHeight(gr) + 4
+        Dim x As Single = rect.X
+        For Each Spalte As DataGridColumnStyle In Spalten
+            gr.DrawString(Spalte.HeaderText, drawFontBold, Brushes.Black, New RectangleF(x, y, Spalte.Width * rect.Width / Breite, zh))
+            x = x + Spalte.Width * rect.Width / Breite
+        Next
+        y = y + zh
+        gr.DrawLine(Pens.Gray, rect.X, y, rect.Right, y)
+        Do While DruckZeile < dtStView.Count And y + zh <= rect.Bottom
+            x = rect.X
+            For Each Spalte As DataGridColumnStyle In Spalten
+                gr.DrawString(dtStView(DruckZeile).Item(Spalte.MappingName).ToString, drawFont, Brushes.Black, New RectangleF(x, y, Spalte.Width * rect.Width / Breite, zh))
+                x = x + Spalte.Width * rect.Width / Breite
+            Next
+            DruckZeile = DruckZeile + 1
+            y = y + zh
+        Loop
+        Return DruckZeile < dtStView.Count
+    End Function
+
+    ''' <summary>
+    ''' flag True: das ganze Projekt (Pläne und Stückliste), False: die gezeigte Stückliste.
+    ''' </summary>
     Private Sub Export(ByVal flag As Boolean)
+        Dim SaveDialog1 As New System.Windows.Forms.SaveFileDialog
+        SaveDialog1.Filter = "PDF files (*.PDF)|*.PDF"
+        SaveDialog1.FilterIndex = 1
+        SaveDialog1.RestoreDirectory = True
+        If SaveDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            ExportPDF(SaveDialog1.FileName, flag)
+        End If
+    End Sub
+
+    ' Jede Seite wird wie beim Druck in ein Bild (A4, 200 dpi) gezeichnet und als Seite ins PDF gestellt.
+    Private Sub ExportPDF(ByVal Dateiname As String, ByVal flag As Boolean)
+        Dim pdf As New PdfSharp.Pdf.PdfDocument
+        Dim weiter As Boolean = True
+        Druckseite = 0
+        Do While weiter
+            Dim Seite As New Bitmap(1654, 2339)
+            Dim gr As Graphics = Graphics.FromImage(Seite)
+            gr.Clear(Color.White)
+            gr.ScaleTransform(2, 2)
+            weiter = SeiteZeichnen(gr, New Rectangle(50, 50, 727, 1069), flag)
+            gr.Dispose()
+            Dim ms As New IO.MemoryStream
+            Seite.Save(ms, Imaging.ImageFormat.Png)
+            Dim xgr As PdfSharp.Drawing.XGraphics = PdfSharp.Drawing.XGraphics.FromPdfPage(pdf.AddPage())
+            xgr.DrawImage(PdfSharp.Drawing.XImage.FromStream(ms), 0, 0, xgr.PageSize.Width, xgr.PageSize.Height)
+            xgr.Dispose()
+        Loop
+        pdf.Save(Dateiname)
     End Sub
 
 End Class
