@@ -40,14 +40,13 @@ Public Class ParameterTests
         Ctl(f, "StandbyText").Text = "72"
         Assert.Equal("72", Project(f)("ProjectStandby"))
         Assert.True(GetPrivate(f, "Batteries")(0) > shortTime)
-        f.Close()
     End Sub
 
     <Fact>
     Public Sub ALetterInStandbyShowsTheErrorMarkAndBlocksTheStepMenuUntilCorrected()
         Dim f = StartForm1()
         Dim box As TextBox = Ctl(f, "StandbyText")
-        Dim errors As ErrorProvider = Ctl(f, "ErrorProvider1")
+        Dim errors As Object = Ctl(f, "ErrorProvider1")
         box.Text = "3x"
         Assert.NotEqual("", errors.GetError(box))
         Assert.True(GetPrivate(f, "ParameterError"))
@@ -57,7 +56,6 @@ Public Class ParameterTests
         Assert.Equal("", errors.GetError(box))
         Assert.False(GetPrivate(f, "ParameterError"))
         Assert.Equal(36, GetPrivate(f, "tStandby"))
-        f.Close()
     End Sub
 
     <Fact>
@@ -72,12 +70,11 @@ Public Class ParameterTests
         Ctl(f, "BatVarAh").Text = "17"
         Assert.False(Ctl(f, "Bat12Ah").Checked)
         Ctl(f, "BatVarAh").Text = ""
-        Assert.NotEqual("", CType(Ctl(f, "ErrorProvider1"), ErrorProvider).GetError(Ctl(f, "BatVarAh")))
+        Assert.NotEqual("", Ctl(f, "ErrorProvider1").GetError(Ctl(f, "BatVarAh")))
         Assert.True(GetPrivate(f, "ParameterError"))
         Ctl(f, "BatVarAh").Text = "24"
         Assert.False(GetPrivate(f, "ParameterError"))
         Assert.True(Ctl(f, "Bat24Ah").Checked)
-        f.Close()
     End Sub
 
     <Fact>
@@ -94,7 +91,6 @@ Public Class ParameterTests
         lq.Text = "0.5"
         Assert.Equal("0.80", ld.Text)
         Assert.Equal(0.8, CDbl(Project(f)("ProjectCable")), 3)
-        f.Close()
     End Sub
 
     <Fact>
@@ -110,7 +106,6 @@ Public Class ParameterTests
         CallPrivate(f, "VOClicked", Ctl(f, "VorschriftenBE"), Nothing)
         Assert.Equal(3, GetPrivate(f, "CountrySpec"))
         Assert.False(Ctl(f, "VorschriftenGB").Checked)
-        f.Close()
     End Sub
 
     <Fact>
@@ -134,7 +129,6 @@ Public Class ParameterTests
         ' Without a sender (LoadSettings) nothing changes.
         CallPrivate(f, "PCClicked", Nothing, Nothing)
         Assert.Equal(second, GetPrivate(f, "PanelController"))
-        f.Close()
     End Sub
 
     <Fact>
@@ -160,7 +154,6 @@ Public Class ParameterTests
         CallPrivate(calc, "btnCalcFMR_Click", Nothing, EventArgs.Empty)
         Assert.Equal("651.0 m", Ctl(calc, "pLength").Text)
         calc.Hide()
-        f.Close()
     End Sub
 
 End Class

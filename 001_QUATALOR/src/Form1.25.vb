@@ -103,14 +103,15 @@ Partial Public Class Form1
     End Sub
 
     Private Sub PCClicked(ByVal sender As Object, ByVal e As System.EventArgs)
-        ' Zentralensteuerung je Eintrag der Sprachliste von LanguageSetup. MPC-A: die Nummern,
-        ' die SelectMPC als MPC-A erkennt; MPC-B: eine Nummer je Eintrag, für DE die MPC 0000 B-DE.
-        Dim MPCA() As String = {"4.998.137.257", "4.998.137.257", "4.998.137.257", "4.998.153.215", "4.998.153.215", _
-            "4.998.153.216", "4.998.153.216", "4.998.153.217", "4.998.153.218", "4.998.153.222", "4.998.153.222", _
-            "4.998.153.223", "F.01U.500.375", "F.01U.500.376", "F.01U.500.376"}
-        Dim MPCB() As String = {"F.01U.290.601", "F.01U.290.602", "F.01U.290.603", "F.01U.290.604", "F.01U.290.605", _
-            "F.01U.290.606", "F.01U.290.607", "F.01U.290.608", "F.01U.290.609", "F.01U.290.610", "F.01U.290.611", _
-            "F.01U.290.612", "F.01U.290.613", "F.01U.290.614", "F.01U.290.615", "F.01U.290.616"}
+        ' Zentralensteuerung je Eintrag der Sprachliste von LanguageSetup, nach der Sprache der
+        ' Steuerung; Sprachen ohne eigene Steuerung bekommen die allgemeine (MPC 0000 A / B).
+        ' MPC-A sind die Nummern, die SelectMPC als MPC-A erkennt.
+        Dim MPCA() As String = {"4.998.153.215", "4.998.153.216", "4.998.153.217", "4.998.153.218", "4.998.137.257", _
+            "4.998.153.222", "4.998.137.257", "4.998.137.257", "4.998.137.257", "4.998.137.257", "4.998.137.257", _
+            "4.998.137.257", "4.998.153.223", "4.998.137.257", "4.998.137.257"}
+        Dim MPCB() As String = {"9.000.000.021", "9.000.000.021", "9.000.000.021", "9.000.000.022", "9.000.000.023", _
+            "9.000.000.026", "9.000.000.024", "9.000.000.026", "9.000.000.026", "9.000.000.026", "9.000.000.026", _
+            "9.000.000.026", "9.000.000.025", "9.000.000.026", "9.000.000.026", "9.000.000.026"}
         Dim OldController As String = PanelController
         Dim zRow, mRow As DataRow
         Dim i As Integer
@@ -128,12 +129,12 @@ Partial Public Class Form1
 
         If CheckMPCB.Checked Then
             PanelController = MPCB(LanguageSelect.SelectedIndex)
-            If Sprache = "DE" Then PanelController = "F.01U.290.600"
+            If Sprache = "DE" Then PanelController = "9.000.000.020"
         Else
             PanelController = MPCA(LanguageSelect.SelectedIndex)
         End If
-        RemoteKeyPad = "F.01U.290.620"
-        FPA1200Kit = "F.01U.290.621"
+        RemoteKeyPad = "9.000.000.001"
+        FPA1200Kit = "F.01U.090.045FPA1200"
         FPA1200Manual = "F.01U.029.112"
 
         ' Die Steuerung schon gesetzter Zentralen tauschen (bei Redundanz sind es zwei).
