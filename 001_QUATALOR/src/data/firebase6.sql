@@ -1075,3 +1075,29 @@ INSERT INTO Trans (ID,Class,maxLen,Zeilen,DE,EN) VALUES
 ('StromAlarmAux','Strom',40,1,'Alarmstrom Aux','Aux alarm current'),
 ('StromBatt','Strom',40,1,'Batterien','Batteries'),
 ('StromOverload','Strom',60,1,'Netzteil überlastet','Power supply overloaded');
+-- MPC-B panel controllers that PCClicked (Form1.25.vb) chooses by panel language; F.01U.500.375/.376
+-- count as MPC-A in the code (SelectMPC, ImportFile, CheckPlausibilities).
+INSERT INTO Products (ID,Kurzname,Langtext,Kategorie_org,Kategorie,Loopart,PDF,Ruhestrom,Alarmstrom,Auxruhe,Auxalarm,LSNi,Vepos,SortProducts) VALUES
+('9.000.000.020','MPC 0000 B-DE',NULL,'Zentrale','Zentrale',NULL,NULL,170,220,0,0,0,'01',245),
+('9.000.000.021','MPC 0000 B-EN',NULL,'Zentrale','Zentrale',NULL,NULL,170,220,0,0,0,'01',246),
+('9.000.000.022','MPC 0000 B-IT',NULL,'Zentrale','Zentrale',NULL,NULL,170,220,0,0,0,'01',247),
+('9.000.000.023','MPC 0000 B-ES',NULL,'Zentrale','Zentrale',NULL,NULL,170,220,0,0,0,'01',248),
+('9.000.000.024','MPC 0000 B-PL',NULL,'Zentrale','Zentrale',NULL,NULL,170,220,0,0,0,'01',249),
+('9.000.000.025','MPC 0000 B-RU',NULL,'Zentrale','Zentrale',NULL,NULL,170,220,0,0,0,'01',250),
+('9.000.000.026','MPC 0000 B',NULL,'Zentrale','Zentrale',NULL,NULL,170,220,0,0,0,'01',251);
+INSERT INTO DEWL (ID,Name,Kurztext) VALUES
+('9.000.000.020','Zentralenrechner B, deutsch','Zentrale'),
+('9.000.000.021','Zentralenrechner B, englisch','Zentrale'),
+('9.000.000.022','Zentralenrechner B, italienisch','Zentrale'),
+('9.000.000.023','Zentralenrechner B, spanisch','Zentrale'),
+('9.000.000.024','Zentralenrechner B, polnisch','Zentrale'),
+('9.000.000.025','Zentralenrechner B, russisch','Zentrale'),
+('9.000.000.026','Zentralenrechner B mit Anzeige','Zentrale');
+INSERT INTO ENWL (ID,Name,Kurztext) VALUES
+('9.000.000.020','Panel controller B, German','Panel'),
+('9.000.000.021','Panel controller B, English','Panel'),
+('9.000.000.022','Panel controller B, Italian','Panel'),
+('9.000.000.023','Panel controller B, Spanish','Panel'),
+('9.000.000.024','Panel controller B, Polish','Panel'),
+('9.000.000.025','Panel controller B, Russian','Panel'),
+('9.000.000.026','Panel controller B with display','Panel');
