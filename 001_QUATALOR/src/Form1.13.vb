@@ -95,6 +95,7 @@ Partial Public Class Form1
                     CalcVoltage(e.Row(2), e.Row(4))
                     mOldValue = 1
                 End If
+                LoopZaehlen(e.Row.Item(2), e.Row.Item(4))
                 CheckPlausibilities(e.Row.Item(2))
             Else
                 ' A row with no loop still triggers the plausibility check when its part number is
