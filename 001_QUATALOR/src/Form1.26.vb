@@ -19,7 +19,14 @@ Partial Public Class Form1
         Else
             Dim newRow As DataRow = tMelder.NewRow()
             If xType = "" Then
-                newRow("Art") = Produkt("Kategorie")
+                ' Catalogue categories under the names the planning steps give Art.
+                Select Case Produkt("Kategorie")
+                    Case "Modul" : newRow("Art") = "Interface"
+                    Case "FE" : newRow("Art") = "Feuerwehr"
+                    Case "FE-LSN" : newRow("Art") = "FeuerwehrLSN"
+                    Case "Manueller Melder" : newRow("Art") = "Manuelle Melder"
+                    Case Else : newRow("Art") = Produkt("Kategorie")
+                End Select
             Else
                 newRow("Art") = xType
             End If
@@ -74,7 +81,7 @@ Partial Public Class Form1
         If Produkt Is Nothing Then Exit Sub
         For Each Zubehoer As DataRow In Produkt.GetChildRows("Zubehoer")
             For i = 1 To Zubehoer("Anzahl")
-                AddProduct(zID, LoopNr, Zubehoer("ACCID"), "")
+                AddProduct(zID, LoopNr, Zubehoer("ChildID"), "")
             Next
         Next
     End Sub
@@ -85,7 +92,7 @@ Partial Public Class Form1
         If Produkt Is Nothing Then Exit Sub
         For Each Zubehoer As DataRow In Produkt.GetChildRows("Zubehoer")
             For i = 1 To Zubehoer("Anzahl")
-                RemoveProduct(zID, LoopNr, Zubehoer("ACCID"))
+                RemoveProduct(zID, LoopNr, Zubehoer("ChildID"))
             Next
         Next
     End Sub
