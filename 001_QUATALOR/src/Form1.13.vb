@@ -65,6 +65,7 @@ Partial Public Class Form1
                 ' each lookup.
                 LoopView3.Sort = "LoopNR"
                 CurrentLoop = LoopView3.Find(LoopBUS)
+                LoopZaehlen(e.Row.Item(2), e.Row.Item(4))
 
                 ' The totals are added only while mOldValue is 0. Setting it to 1 below stops
                 ' further row changes from adding again until mOldValue is reset to 0.

@@ -298,6 +298,7 @@ Partial Public Class Form1
     Private Sub ModulAnzeigen(ByVal LoopRow As DataRowView)
         Dim Typ As String = ""
         If Not LoopRow Is Nothing Then Typ = Mid(Replace(LoopRow("LoopType"), Chr(160), " "), 1, 3)
+        If Not LoopRow Is Nothing AndAlso InStr(LoopRow("LoopType"), "UGM") > 0 Then Typ = "UGM"
         Form2.LSNPanel.Visible = (Typ = "LSN")
         Form2.BCPanel.Visible = (Typ = "BCM")
         Form2.Panel2.Visible = (Typ = "CZM")
