@@ -65,6 +65,7 @@ Partial Public Class Form1
                 ' each lookup.
                 LoopView3.Sort = "LoopNR"
                 CurrentLoop = LoopView3.Find(LoopBUS)
+                LoopZaehlen(e.Row.Item(2), e.Row.Item(4))
 
                 ' The totals are added only while mOldValue is 0. Setting it to 1 below stops
                 ' further row changes from adding again until mOldValue is reset to 0.
@@ -95,6 +96,7 @@ Partial Public Class Form1
                     CalcVoltage(e.Row(2), e.Row(4))
                     mOldValue = 1
                 End If
+                LoopZaehlen(e.Row.Item(2), e.Row.Item(4))
                 CheckPlausibilities(e.Row.Item(2))
             Else
                 ' A row with no loop still triggers the plausibility check when its part number is
