@@ -8,7 +8,7 @@ Public Class ProductTests
     Const Det As String = "9.000.000.201"
 
     ''' <summary>A drop from the catalogue list of step Schritt onto the plan, as Plan_DragDrop gets it.</summary>
-    Private Shared Sub Drop(f As Object, Schritt As Integer, ID As String, Optional Slot As Integer = 0, Optional LoopNR As Integer = 0)
+    Friend Shared Sub Drop(f As Object, Schritt As Integer, ID As String, Optional Slot As Integer = 0, Optional LoopNR As Integer = 0)
         SetPrivate(f, "Submenu", 3)
         SetPrivate(f, "SubMenuChoice", Schritt)
         CallPrivate(f, "SubMenuClicked")

@@ -39,6 +39,29 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub BatteryStepDrawsCurrentViewOfShownPanel()
+        Dim f As QUATALOR.Form1 = StartForm1()
+        ProductTests.Drop(f, 2, "")
+        SetPrivate(f, "Submenu", 3)
+        SetPrivate(f, "SubMenuChoice", 15)
+        CallPrivate(f, "SubMenuClicked")
+        Dim sp As PictureBox = GetPrivate(f, "StromPanel")
+        Assert.True(sp.Visible)
+        Dim ruhe() As Single = GetPrivate(f, "SRuhestrom")
+        Assert.True(ruhe(0) > 0)
+        Dim bmp As New Bitmap(600, 300)
+        Using g As Graphics = Graphics.FromImage(bmp)
+            g.Clear(Color.White)
+            CallPrivate(f, "StromPanel_Paint", sp, New PaintEventArgs(g, New Rectangle(0, 0, 600, 300)))
+        End Using
+        Dim drawn As Integer = 0
+        For x As Integer = 250 To 400
+            If bmp.GetPixel(x, 60).ToArgb <> Color.White.ToArgb Then drawn += 1
+        Next
+        Assert.True(drawn > 0)
+    End Sub
+
+    <Fact>
     Public Sub ClosingWithUnsavedChangesAsksAndCancelKeepsWindow()
         Dim f As QUATALOR.Form1 = StartForm1()
         Dim t As DataTable = GetPrivate(f, "tMelder")
