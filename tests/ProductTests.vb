@@ -55,7 +55,7 @@ Public Class ProductTests
     <Fact>
     Public Sub DroppedPanelLoopAndDetectorsAreAddedAndDrawn()
         Dim f = Start()
-        Assert.Equal(1, Anzahl(f, "4.998.137.257"))
+        Assert.Equal(1, Anzahl(f, GetPrivate(f, "PanelController")))
         Assert.Equal(1, Anzahl(f, "4.998.153.242"))
         Assert.Equal("LSN 0300 A", Schleife(f, 2)("LoopType"))
         Assert.Equal(3, Schleife(f, 2)("LoopPosition"))
