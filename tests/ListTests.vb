@@ -14,13 +14,16 @@ Public Class ListTests
         Return ids
     End Function
 
-    Private Sub AddUnits(ByVal f As Object, ByVal zID As Integer, ByVal LoopNr As Integer, ByVal ID As String, ByVal Anzahl As Integer, ByVal HideAnzahl As Integer)
+    Private Sub AddUnits(ByVal f As Object, ByVal zID As Integer, ByVal LoopNr As Integer, ByVal ID As String, ByVal Anzahl As Integer, ByVal HideAnzahl As Integer, Optional ByVal Art As String = "Melder", Optional ByVal PLtype As String = Nothing)
         Dim t As DataTable = GetPrivate(f, "tMelder")
         Dim r As DataRow = t.NewRow
-        r("MelderID") = ID : r("MelderName") = ID : r("MelderText") = ID : r("Art") = "Melder"
+        r("MelderID") = ID : r("MelderName") = ID : r("MelderText") = ID : r("Art") = Art : r("PLtype") = PLtype : r("Out") = False
         r("Zentrale") = zID : r("Loop") = LoopNr : r("MelderAnzahl") = Anzahl
         r("Hide") = HideAnzahl > 0 : r("HideAnzahl") = HideAnzahl
+        ' Rows as a loaded project holds them: the loop totals are not the job here.
+        SetPrivate(f, "LoadFlag", True)
         t.Rows.Add(r)
+        SetPrivate(f, "LoadFlag", False)
     End Sub
 
     Private Sub GoToStep(ByVal f As Object, ByVal Choice As Integer)
@@ -56,7 +59,7 @@ Public Class ListTests
         Assert.Equal(1, list.Count)
         Assert.Equal(5, CInt(list(0)("Total")))
         Assert.False(CType(GetPrivate(f, "DSet"), DataSet).Tables.Contains("SListe"))
-        f.Close()
+        f.Hide()
     End Sub
 
     <Fact>
@@ -92,26 +95,31 @@ Public Class ListTests
         For Each w In want
             Assert.Contains(w, got)
         Next
-        f.Close()
+        f.Hide()
     End Sub
 
     <Fact>
-    Public Sub PLWindowShowsTheChecksMessagesAndAClickJumpsToTheProduct()
+    Public Sub PLWindowListsTheChecksMessagesInColourAndAClickJumpsToTheProduct()
         Dim f = StartForm1()
-        Dim id = Pick(f, 1, "Melder", "PDF IS NULL")(0)
-        AddUnits(f, 1, 1, id, 1, 0)
-        CallPrivate(f, "CheckPlausibilities", -1L)
-        Dim pl As Object = GetPrivate(f, "PL")
-        Assert.Equal(pl.ListBox1.Items.Count, QUATALOR.Form1.PLColor.Count)
-
+        ' A panel, a loop with two detectors that lack bases, and a building management coupler.
+        ProductTests.Drop(f, 2, "")
+        ProductTests.Drop(f, 4, "4.998.137.277", 3)
+        ProductTests.Drop(f, 5, "9.000.000.201", 0, 2)
+        ProductTests.Drop(f, 5, "9.000.000.201", 0, 2)
+        AddUnits(f, 1, 0, "F.01U.012.534", 1, 0, "GLT")
+        CallPrivate(f, "CheckPlausibilities", 1L)
         Dim keys As ArrayList = GetPrivate(f, "PLList")
-        keys.Clear()
-        keys.Add(id)
-        f.JumpPL(0)
-        Assert.Equal(id, SelectedID(f))
-        f.JumpPL(1)
-        Assert.Equal(id, SelectedID(f))
-        f.Close()
+        Dim msgs As ListBox = GetPrivate(GetPrivate(f, "PL"), "ListBox1")
+        Assert.Equal(msgs.Items.Count, QUATALOR.Form1.PLColor.Count)
+        Assert.Equal("RED", QUATALOR.Form1.PLColor(keys.IndexOf("FAP-Sockel")))
+        Assert.Equal("BLUE", QUATALOR.Form1.PLColor(keys.IndexOf("GLT")))
+
+        f.JumpPL(keys.IndexOf("GLT"))
+        Assert.Equal("GLT", GetPrivate(f, "XStep"))
+        Assert.Equal("F.01U.012.534", SelectedID(f))
+        f.JumpPL(keys.Count)
+        Assert.Equal("F.01U.012.534", SelectedID(f))
+        f.Hide()
     End Sub
 
     <Fact>
@@ -129,7 +137,7 @@ Public Class ListTests
         Dim first = SelectedID(f)
         CallPrivate(f, "SearchProduct", name)
         Assert.NotEqual(first, SelectedID(f))
-        f.Close()
+        f.Hide()
     End Sub
 
     <Fact>
@@ -140,8 +148,8 @@ Public Class ListTests
         CallPrivate(f, "ListBox1_DoubleClick", Nothing, EventArgs.Empty)
         Dim p As Object = GetPrivate(f, "Prop")
         Assert.True(p.Visible)
-        Assert.Equal(SelectedID(f), p.Pnummer.Text)
-        f.Close()
+        Assert.Equal(SelectedID(f), CType(GetPrivate(p, "Pnummer"), Control).Text)
+        f.Hide()
     End Sub
 
     <Fact>
@@ -159,13 +167,13 @@ Public Class ListTests
             lb.SelectedIndex = 1
             Assert.Equal(moved, SelectedID(f))
             CallPrivate(f, "SaveSettings")
-            f.Close()
+            f.Hide()
 
             f = StartForm1()
             GoToStep(f, 5)
             CType(GetPrivate(f, "ListBox1"), ListBox).SelectedIndex = 1
             Assert.Equal(moved, SelectedID(f))
-            f.Close()
+            f.Hide()
         Finally
             If old Is Nothing Then IO.File.Delete(setf) Else IO.File.WriteAllBytes(setf, old)
         End Try
