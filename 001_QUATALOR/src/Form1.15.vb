@@ -233,7 +233,7 @@ Partial Public Class Form1
         If sas Or QUATALORFilename = "" Then
             If SaveDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
                 Dateiname = SaveDialog1.FileName
-                If Dateiname.Substring(Dateiname.Length - 4).ToUpper <> ".QUATALOR" Then Dateiname = Dateiname & ".QUATALOR"
+                If Dateiname.Substring(Dateiname.Length - 9).ToUpper <> ".QUATALOR" Then Dateiname = Dateiname & ".QUATALOR"
                 ' The whole DataSet is written as XML. AcceptChanges then marks every row as
                 ' unchanged, so later changes count from this save.
                 DSet.WriteXml(Dateiname)
@@ -249,7 +249,7 @@ Partial Public Class Form1
         If Not sas And Not QUATALORFilename = "" Then
             Dateiname = QUATALORFilename
 
-            If Dateiname.Substring(Dateiname.Length - 4).ToUpper <> ".QUATALOR" Then Dateiname = Dateiname & ".QUATALOR"
+            If Dateiname.Substring(Dateiname.Length - 9).ToUpper <> ".QUATALOR" Then Dateiname = Dateiname & ".QUATALOR"
             DSet.WriteXml(Dateiname)
             DSet.AcceptChanges()
 
