@@ -30,7 +30,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub LChanged(ByVal sender As Object, ByVal e As System.EventArgs)
-        Dim t As Single
+        Dim t As Double
         ' Wie Form_calc.LChanged: nur das Feld, in dem getippt wird, rechnet das andere um.
         ' Beispiel: 0,8 mm Durchmesser = 0,4² × 3,1415 = 0,50 mm².
         Select Case sender.name
