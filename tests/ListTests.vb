@@ -107,6 +107,7 @@ Public Class ListTests
         ProductTests.Drop(f, 5, "9.000.000.201", 0, 2)
         ProductTests.Drop(f, 5, "9.000.000.201", 0, 2)
         AddUnits(f, 1, 0, "F.01U.012.534", 1, 0, "GLT")
+        CallPrivate(f, "CheckPlausibilities", -1L)
         CallPrivate(f, "CheckPlausibilities", 1L)
         Dim keys As ArrayList = GetPrivate(f, "PLList")
         Dim msgs As ListBox = GetPrivate(GetPrivate(f, "PL"), "ListBox1")
