@@ -39,17 +39,21 @@ Public Class FileTests
     End Function
 
     ''' <summary>
-    ''' Runs act and answers every box the code shows meanwhile: a MsgBox is closed (its text is
-    ''' kept), the save-first box (YNB) gets the button named. Returns the texts seen.
+    ''' Runs act and answers every box the code shows meanwhile: a MsgBox is closed, or with accept
+    ''' its default button pressed, as is a file dialog's (its text is kept); the save-first box
+    ''' (YNB) gets the button named. Returns the texts seen.
     ''' </summary>
-    Private Function Answer(ByVal act As Action, Optional ByVal YNBButton As String = "bCancel") As List(Of String)
+    Private Function Answer(ByVal act As Action, Optional ByVal YNBButton As String = "bCancel", Optional ByVal accept As Boolean = False) As List(Of String)
         Dim seen As New List(Of String)
         Dim tm As New Timer With {.Interval = 150}
         AddHandler tm.Tick, Sub()
                                 For Each o As Form In Application.OpenForms.Cast(Of Form).ToList
                                     If o.GetType.Name = "MessageBoxForm" Then
                                         seen.Add(o.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(o))
-                                        o.Close()
+                                        If accept Then CType(o.AcceptButton, Button).PerformClick() Else o.Close()
+                                    ElseIf accept AndAlso o.Modal AndAlso o.AcceptButton IsNot Nothing Then
+                                        seen.Add(o.Text)
+                                        CType(o.AcceptButton, Button).PerformClick()
                                     ElseIf TypeOf o Is QUATALOR.YesNoBox AndAlso o.Visible Then
                                         seen.Add("YNB")
                                         CType(GetPrivate(o, YNBButton), Button).PerformClick()
@@ -158,11 +162,22 @@ Public Class FileTests
     End Sub
 
     <Fact>
-    Public Sub DeviceNoLongerInTheCatalogueIsZeroedAndOffered()
+    Public Sub DeviceNoLongerInTheCatalogueIsZeroedAndExported()
         Dim f = StartForm1()
-        Dim seen = Answer(Sub() CallPrivate(f, "LoadFile", ProjectFile("legacy", Detector:="9.999.999.999")))
-        Assert.Equal({CallPrivate(f, "TString", "F1Discont")}, seen)
+        Dim xls As String = Path.Combine(Dir, "legacy.XLS")
+        File.Delete(xls)
+        Dim seen = Answer(Sub() CallPrivate(f, "LoadFile", ProjectFile("legacy", Detector:="9.999.999.999")), accept:=True)
+        Assert.Equal({CallPrivate(f, "TString", "F1Discont"), "Save discontinued Products as Excel File"}, seen)
         Assert.Equal(0, T(f, "tMelder").Select("MelderID = '9.999.999.999'")(0)("MelderAnzahl"))
-        Assert.Equal(5, T(f, "tLegacy").Rows(0)("MelderAnzahl"))
+        ' The sheet, read back through the program's own OLE DB classes.
+        Dim asm As Reflection.Assembly = GetType(QUATALOR.Form1).Assembly
+        Dim conn As Object = Activator.CreateInstance(asm.GetType("System.Data.OleDb.OleDbConnection"), "Data Source=" & xls & ";Extended Properties=""Excel 8.0;HDR=YES""")
+        Dim da As Object = Activator.CreateInstance(asm.GetType("System.Data.OleDb.OleDbDataAdapter"))
+        da.SelectCommand = Activator.CreateInstance(asm.GetType("System.Data.OleDb.OleDbCommand"), "SELECT * FROM [Discontinued_Products$]", conn)
+        Dim ds As New DataSet
+        da.Fill(ds, "Sheet")
+        Assert.Equal(1, ds.Tables("Sheet").Rows.Count)
+        Assert.Equal(5L, ds.Tables("Sheet").Rows(0)("Pieces"))
+        Assert.Equal("9.999.999.999", ds.Tables("Sheet").Rows(0)("TypeNumber"))
     End Sub
 End Class

@@ -52,9 +52,9 @@ Partial Public Class Form1
                     SaveDialog1.Filter = "Excel files (*.XLS)|*.XLS"
                     SaveDialog1.FilterIndex = 1
                     SaveDialog1.RestoreDirectory = True
-                    ' Replaces the last four characters of the project name, for example
+                    ' Replaces the extension of the project name, for example
                     ' "Plan.QUATALOR" becomes "Plan.XLS".
-                    SaveDialog1.FileName = QUATALORFilename.Remove(QUATALORFilename.Length - 4, 4) & ".XLS"
+                    SaveDialog1.FileName = QUATALORFilename.Remove(QUATALORFilename.Length - 9, 9) & ".XLS"
                     SaveDialog1.Title = "Save discontinued Products as Excel File"
                     If SaveDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
                         ExFilename = SaveDialog1.FileName
