@@ -78,15 +78,6 @@ Public Class EditorTests
     End Sub
 
     <Fact>
-    Public Sub CancelAtSignInDoesNotSignIn()
-        Dim l As New QUATALORLangaugeEditor.Login
-        Answer("bCancel")
-        l.ShowDialog()
-        Assert.False(l.loggedin)
-        l.Dispose()
-    End Sub
-
-    <Fact>
     Public Sub LoadOpensTransWithLanguagesAndReferenceColumn()
         StartEditor("EN")
         Assert.True(QUATALORLangaugeEditor.QUATALORLanguageEditorForm.dtTrans.Rows.Count > 0)

@@ -203,8 +203,8 @@ Partial Public Class Form1
                         CalcBatteries(False)
                     End If
                     SubMenuChoice = a + 1
-                    Me.Invalidate()
                     SubMenuClicked()
+                    Me.Invalidate()
                     Exit For
                 End If
             Next
