@@ -62,6 +62,22 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub PanelTabSwitchesThePanelShown()
+        Dim f As QUATALOR.Form1 = StartForm1()
+        ProductTests.Drop(f, 2, "")
+        ProductTests.Drop(f, 2, "")
+        Dim tabs As TabControl = GetPrivate(f, "TabControl1")
+        Assert.Equal(2, tabs.TabCount)
+        Dim zv As DataView = GetPrivate(f, "ZView")
+        Dim cm As CurrencyManager = GetPrivate(f, "ZentraleCurrencyManager")
+        For i As Integer = 0 To 1
+            tabs.SelectedIndex = i
+            CallPrivate(f, "TabControl1_Click", tabs, EventArgs.Empty)
+            Assert.Equal(i + 1, zv(cm.Position)("ZentraleID"))
+        Next
+    End Sub
+
+    <Fact>
     Public Sub ClosingWithUnsavedChangesAsksAndCancelKeepsWindow()
         Dim f As QUATALOR.Form1 = StartForm1()
         Dim t As DataTable = GetPrivate(f, "tMelder")
