@@ -351,19 +351,12 @@ Partial Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' Files without ProjectVersion: counts the LSNi devices of every loop into LoopDevicesLSNi.
+    ''' Files without ProjectVersion: every loop is recounted from its devices, the LSNi devices
+    ''' (LoopDevicesLSNi) among them.
     ''' </summary>
     Private Sub AddLSNiCount()
-        Dim i, n As Integer
-        Dim dv As New DataView(tMelder)
         For Each Schleife As DataRow In tLoops.Rows
-            dv.RowFilter = "Zentrale = " & Schleife("Zentrale") & " AND Loop = " & Schleife("LoopNR") & " AND LSNi = True"
-            n = 0
-            For i = 0 To dv.Count - 1
-                n += dv(i)(5)
-            Next
-            Schleife("LoopDevicesLSNi") = n
-            If n < Val(Schleife("Devices") & "") Then Schleife("LSNi") = False
+            LoopZaehlen(Schleife("Zentrale"), Schleife("LoopNR"))
         Next
     End Sub
 
