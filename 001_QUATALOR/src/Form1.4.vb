@@ -110,21 +110,22 @@ Partial Public Class Form1
             Me.Prop.Hide()
 
             ' End stops the process at once, without further form events. With no changes there is
-            ' nothing to ask about.
+            ' nothing to ask about. Disposing first frees the owned forms here, while their fonts
+            ' live: Mono's finalizers at End would otherwise fail unhooking them.
             If DSet.HasChanges = False Then
                 'Dann ist auch nix zu speichern
-                End
+                Me.Dispose() : End
             Else
                 ' With no Melder rows, the program ends without asking, even if other data has
                 ' changed.
-                If tMelder.Rows.Count = 0 Then End
+                If tMelder.Rows.Count = 0 Then Me.Dispose() : End
                 YNBRes = Me.YNB.ShowDialog
                 Select Case YNBRes
                     Case System.Windows.Forms.DialogResult.Yes
                         Me.Speichern(False)
-                        Application.Exit()
+                        Me.Dispose() : End
                     Case System.Windows.Forms.DialogResult.No
-                        Application.Exit()
+                        Me.Dispose() : End
                     Case System.Windows.Forms.DialogResult.Cancel
                         ' Cancel keeps the form open. Any exception in this handler exits the
                         ' application.

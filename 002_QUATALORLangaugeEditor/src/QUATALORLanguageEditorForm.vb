@@ -81,6 +81,7 @@ Partial Public Class QUATALORLanguageEditorForm
         Dim LoginWin As New Login
         LoginWin.Owner = Me
         LoginWin.ShowDialog()
+        LoginWin.Dispose()
         ' A failed login ends the process before any database access.
         If LoginWin.loggedin = False Then
             End
