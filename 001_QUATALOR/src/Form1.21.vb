@@ -9,7 +9,7 @@ Partial Public Class Form1
 
 #End Region
 
-    Dim LoopCurrencyManager As CurrencyManager 
+    Dim WithEvents LoopCurrencyManager As CurrencyManager 
     Dim ZentraleCurrencyManager As CurrencyManager 
     Dim MainMenuEntries As Integer 
     Dim MainMenuRect() As Rectangle 
@@ -19,6 +19,14 @@ Partial Public Class Form1
     Dim TopMenuEntries As Integer 
     Dim TopMenuRect() As Rectangle 
     Dim ParameterError As Boolean 
+
+    ''' <summary>
+    ''' A change to the shown loop row goes to Form2's bound labels at once; Mono's CurrencyManager
+    ''' passes it on only while a binding edits the row.
+    ''' </summary>
+    Private Sub LoopCurrencyManager_ListChanged(ByVal sender As Object, ByVal e As System.ComponentModel.ListChangedEventArgs) Handles LoopCurrencyManager.ListChanged
+        If e.ListChangedType = System.ComponentModel.ListChangedType.ItemChanged AndAlso e.NewIndex = LoopCurrencyManager.Position Then LoopCurrencyManager.Refresh()
+    End Sub
 
     Public Sub ZentraleVerkleinern(ByVal zID As Integer)
         ' Find below searches on this sort key. Without it zIndex would not point at the row for

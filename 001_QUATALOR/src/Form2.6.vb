@@ -121,7 +121,9 @@ Partial Public Class Form2
     Private Sub LName_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles LName.KeyPress
         If e.KeyChar = vbCr Then
             ' Pushes the typed name into the bound data right away, so the plan redraw below shows
-            ' it. Handled keeps Enter from reaching the text box.
+            ' it (Mono's EndCurrentEdit alone does not read the box). Handled keeps Enter from
+            ' reaching the text box.
+            LName.DataBindings(0).WriteValue()
             LName.DataBindings(0).BindingManagerBase.EndCurrentEdit()
             Form1.DefInstance.Plan.Invalidate()
             e.Handled = True
@@ -130,6 +132,7 @@ Partial Public Class Form2
 
     Private Sub ZName_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ZName.KeyPress
         If e.KeyChar = vbCr Then
+            ZName.DataBindings(0).WriteValue()
             ZName.DataBindings(0).BindingManagerBase.EndCurrentEdit()
             Form1.DefInstance.Plan.Invalidate()
             e.Handled = True
