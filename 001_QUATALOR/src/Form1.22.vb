@@ -385,9 +385,12 @@ Partial Public Class Form1
 
     Private Sub Grid_Enter(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
         'Getestet und verworfen. Habe keine flüssigen Eingaben hinbekommen.
+        ' Delete sets the count to 0 and commits it at once (SendKeys reaches no cell under Mono).
         If e.KeyCode = Keys.Delete Then
-            SendKeys.Send("0")
-            SendKeys.Send(Chr(13))
+            sender.Text = "0"
+            Form2.DataGrid1.EndEdit(Form2.DataGrid1.TableStyles("Melder").GridColumnStyles(Form2.DataGrid1.CurrentCell.ColumnNumber), Form2.DataGrid1.CurrentCell.RowNumber, False)
+            Form2.BindingContext(Form2.DataGrid1.DataSource).EndCurrentEdit()
+            e.Handled = True
         End If
     End Sub
 

@@ -505,7 +505,9 @@ Partial Public Class Form1
         DCol14.HeaderText = TString("SL4")
         DCol14.Width = 50
         DCol14.AllowNull = False
-        DCol14.ReadOnly = False
+        ' The tick is set by Form2's DataGrid1_MouseUp alone; Mono's editable column would write
+        ' back the value it read when the cell became current.
+        DCol14.ReadOnly = True
         DStyleZ.GridColumnStyles.Add(DCol14)
 
         Dim DCol13 As New DataGridColoredTextBoxColumn

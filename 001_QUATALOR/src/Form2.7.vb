@@ -31,7 +31,8 @@ Partial Public Class Form2
         Try
             If MyHitTest.Type = DataGrid.HitTestType.Cell AndAlso MyHitTest.Column = 1 Then
                 If DataGrid1.TableStyles(1).MappingName = "Melder" Then
-                    If dshift Then
+                    ' Under Mono DataGrid1_KeyDown does not see the Shift key, so it is also read here.
+                    If dshift Or Control.ModifierKeys = Keys.Shift Then
                         ' The anchor row itself is never toggled. Anchor 3 and click on row 7
                         ' toggles rows 4 to 7, while click on row 1 toggles rows 2 down to 1.
                         If activeCell < MyHitTest.Row Then
@@ -61,6 +62,8 @@ Partial Public Class Form2
                             Next
 
                         End If
+                        ' Mono repaints only the clicked row.
+                        DataGrid1.Invalidate()
                     Else
                         DataGrid1.Item(MyHitTest.Row, MyHitTest.Column) = Not CBool(DataGrid1.Item(MyHitTest.Row, MyHitTest.Column))
                         If DataGrid1.Item(MyHitTest.Row, 1) = (True) Then
