@@ -334,6 +334,11 @@ Partial Public Class Form1
                 Form2.Line2.Checked = ((Bits And 2) = 2)
                 Form2.Line3.Checked = ((Bits And 4) = 4)
                 Form2.Line4.Checked = ((Bits And 8) = 8)
+                ' The EN54 marks as FillCZMAux sets them, also when no tick changed.
+                Form2.EN54_1.Visible = CheckEN54.Checked And Form2.Line1.Checked
+                Form2.EN54_2.Visible = CheckEN54.Checked And Form2.Line2.Checked
+                Form2.EN54_3.Visible = CheckEN54.Checked And Form2.Line3.Checked
+                Form2.EN54_4.Visible = CheckEN54.Checked And Form2.Line4.Checked
             Case "NZM"
                 Form2.NAC1.Text = LoopRow("AuxExtraRuhe") & ""
                 Form2.NAC2.Text = LoopRow("AuxExtraAlarm") & ""
