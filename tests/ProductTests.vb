@@ -330,4 +330,65 @@ Public Class ProductTests
         Assert.True(n < 50)
         Assert.Equal(n, New DataView(GetPrivate(f, "tLoops"), "LoopType = 'LSN 0300 A'", "", DataViewRowState.CurrentRows).Count)
     End Sub
+
+    ''' <summary>Form2 under Mono: Enter keeps a typed name, Delete zeroes a count, the bound figures follow at once.</summary>
+    <Fact>
+    Public Sub Form2EditsReachTheDataAndTheFigures()
+        Dim f = Start()
+        Dim F2 As Object = GetPrivate(f, "Form2")
+        CallPrivate(f, "LoopProperties", 1L, 2, "Devices", True)
+        C(f, "LName").Text = "Hall A"
+        CallPrivate(F2, "LName_KeyPress", F2, New KeyPressEventArgs(vbCr))
+        Assert.Equal("Hall A", Schleife(f, 2)("LoopName"))
+        C(f, "LSNAUXR").Text = "100"
+        CallPrivate(F2, "LSNAUXR_KeyPress", F2, New KeyPressEventArgs(vbCr))
+        Assert.Equal("100.00", C(f, "RuhestromAux").Text)
+        Dim grid As DataGrid = C(f, "DataGrid1")
+        grid.CurrentCell = New DataGridCell(0, 0)
+        CallPrivate(f, "Grid_Enter", CType(grid.TableStyles("Melder").GridColumnStyles(0), DataGridTextBoxColumn).TextBox, New KeyEventArgs(Keys.Delete))
+        Assert.Equal(0, Anzahl(f, Det, 2))
+        Assert.Equal(0, Schleife(f, 2)("Devices"))
+        Assert.Equal("0.00", C(f, "Ruhestrom").Text)
+    End Sub
+
+    ''' <summary>Clicks on the Hide column: each ticked row keeps Hide and HideAnzahl together and leaves the parts list.</summary>
+    <Fact>
+    Public Sub HideTicksStayAndLeaveThePartsList()
+        Dim f = Start()
+        CallPrivate(f, "ZentraleProperties", 1L, True, 0)
+        Dim grid As DataGrid = C(f, "DataGrid1")
+        Dim dv As DataView = grid.DataSource
+        For Each Zelle As Point In {New Point(1, 0), New Point(1, 1), New Point(3, 2)}
+            Dim r As Rectangle = grid.GetCellBounds(Zelle.Y, Zelle.X)
+            Dim m As New MouseEventArgs(MouseButtons.Left, 1, r.X + r.Width \ 2, r.Y + r.Height \ 2, 0)
+            CallPrivate(grid, "OnMouseDown", m)
+            CallPrivate(grid, "OnMouseUp", m)
+        Next
+        CallPrivate(f, "GenerateSList", 1)
+        For i As Integer = 0 To 1
+            Assert.True(dv(i)("Hide"))
+            Assert.Equal(dv(i)("MelderAnzahl"), dv(i)("HideAnzahl"))
+            Assert.Empty(CType(GetPrivate(f, "dtStList"), DataTable).Select("MelderID = '" & dv(i)("MelderID") & "'"))
+        Next
+    End Sub
+
+    ''' <summary>Form2's labels sit beside their own boxes; EN 54 marks only for ticked CZM lines; the extinguishing refusal says why.</summary>
+    <Fact>
+    Public Sub Form2LabelsAndEN54Marks()
+        Dim f = Start()
+        Drop(f, 3, "9.000.000.101", 4)
+        GetPrivate(f, "CheckEN54").Checked = True
+        CallPrivate(f, "ZentraleProperties", 1L, True, 4)
+        For i As Integer = 1 To 4
+            Assert.False(C(f, "EN54_" & i).Visible)
+        Next
+        C(f, "Line2").Checked = True
+        Assert.True(C(f, "EN54_2").Visible)
+        For Each p As String In {"Label4 BCAuxstromRuhe standby", "Label5 BCAuxstromAlarm alarm", "Label6 BCAuxunbuffered nbuffered", "Label12 LSNAUXR standby", "Label13 LSNAUXA alarm", "Label16 LSNGLT GLT"}
+            Dim s() As String = p.Split(" "c)
+            Assert.Equal(C(f, s(1)).Top, C(f, s(0)).Top)
+            Assert.Contains(s(2), C(f, s(0)).Text)
+        Next
+        Assert.Contains("without devices", CallPrivate(f, "TString", "F1LOESCH2"))
+    End Sub
 End Class
