@@ -62,4 +62,21 @@ Public Class PrintTests
         CallPrivate(f, "ExportPDF", Datei, False)
         Assert.Equal(1, PdfSharp.Pdf.IO.PdfReader.Open(Datei, PdfSharp.Pdf.IO.PdfDocumentOpenMode.Import).PageCount)
     End Sub
+
+    ' After the output list, the parts list exports with its own columns; an export started on a
+    ' catalogue step leaves the catalogue view that step lists and drags from as it was.
+    <Fact>
+    Public Sub ExportAfterOutputListKeepsListAndCatalogue()
+        Dim f As QUATALOR.Form1 = Projekt()
+        Dim Datei As String = IO.Path.Combine(IO.Path.GetTempPath, "printtest.pdf")
+        CallPrivate(f, "GenerateOutList")
+        CallPrivate(f, "GenerateSList", -1)
+        CallPrivate(f, "ExportPDF", Datei, False)
+        Dim Produkte As DataView = GetPrivate(f, "DVProducts")
+        Produkte.RowFilter = "PDF = 'EXPB'"
+        Produkte.Sort = "Langtext ASC, Kurzname ASC"
+        CallPrivate(f, "ExportPDF", Datei, True)
+        Assert.Equal("PDF = 'EXPB'", Produkte.RowFilter)
+        Assert.Equal("Langtext ASC, Kurzname ASC", Produkte.Sort)
+    End Sub
 End Class

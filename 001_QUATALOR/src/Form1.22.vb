@@ -260,6 +260,8 @@ Partial Public Class Form1
             End If
 
             ' The grid picks its table style by MappingName, so only one style may carry "SListe".
+            ' Unbound first: Mono's grid adds the columns of the table it shows to the renamed style.
+            Stückliste.DataSource = Nothing
             DstyleList.MappingName = ""
             DstyleList1.MappingName = "SListe"
 

@@ -7,7 +7,14 @@ Partial Public Class Form1
     Dim DruckZeile As Integer
 
     Private Sub PrintDocument1_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDocument1.PrintPage
-        e.HasMorePages = SeiteZeichnen(e.Graphics, e.MarginBounds, True)
+        ' Mono's printer Graphics takes text positions as points and drops text laid out in a
+        ' RectangleF, so the page is drawn as for the PDF export into an image that is printed.
+        Dim Seite As New Bitmap(e.PageBounds.Width * 2, e.PageBounds.Height * 2)
+        Dim gr As Graphics = Graphics.FromImage(Seite)
+        gr.ScaleTransform(2, 2)
+        e.HasMorePages = SeiteZeichnen(gr, e.MarginBounds, True)
+        gr.Dispose()
+        e.Graphics.DrawImage(Seite, e.PageBounds)
     End Sub
 
     ''' <summary>
@@ -18,7 +25,12 @@ Partial Public Class Form1
     Private Function SeiteZeichnen(ByVal gr As Graphics, ByVal rect As Rectangle, ByVal alles As Boolean) As Boolean
         If Druckseite = 0 Then
             DruckZeile = 0
-            If alles Then GenerateSList(-1)
+            If alles Then
+                ' GenerateSList filters and sorts the catalogue view the step on screen lists and drags from.
+                Dim Filter As String = DVProducts.RowFilter, Sortierung As String = DVProducts.Sort
+                GenerateSList(-1)
+                DVProducts.RowFilter = Filter : DVProducts.Sort = Sortierung
+            End If
         End If
         Druckseite = Druckseite + 1
 
@@ -37,7 +49,9 @@ Partial Public Class Form1
             Dim Zoom As Single = ZoomFaktor
             ZoomFaktor = 1
             TabControl1.SelectedIndex = Druckseite - 1
-            Plan_Paint(Plan, New PaintEventArgs(Graphics.FromImage(Bild), New Rectangle(0, 0, 870, 5000)))
+            Dim grBild As Graphics = Graphics.FromImage(Bild)
+            Plan_Paint(Plan, New PaintEventArgs(grBild, New Rectangle(0, 0, 870, 5000)))
+            grBild.Dispose()
             TabControl1.SelectedIndex = Tab
             ZoomFaktor = Zoom
             Plan.Invalidate()
@@ -69,7 +83,10 @@ Partial Public Class Form1
             DruckZeile = DruckZeile + 1
             y = y + zh
         Loop
-        Return DruckZeile < dtStView.Count
+        If DruckZeile < dtStView.Count Then Return True
+        ' GenerateSList(-1) above replaced the list of the parts-list tab on screen.
+        If alles And XStep = "Stückliste" Then TabControl1_Click(TabControl1, Nothing)
+        Return False
     End Function
 
     ''' <summary>
