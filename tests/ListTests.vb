@@ -127,7 +127,12 @@ Public Class ListTests
     Public Sub SearchSelectsTheProductAndEnterAgainStepsToTheNextHit()
         Dim f = StartForm1()
         Dim id = Pick(f, 3, "Melder", "PDF IS NULL")(2)
+        ' The header is painted with the title of the step the search opened.
+        Dim painted As String = Nothing
+        AddHandler f.Paint, Sub(s, e) If e.ClipRectangle.IntersectsWith(GetPrivate(f, "Balken6")) Then painted = GetPrivate(f, "sTitle")
         CallPrivate(f, "SearchProduct", id)
+        Application.DoEvents()
+        Assert.Equal(GetPrivate(f, "sTitle"), painted)
         Assert.Equal("Melder", GetPrivate(f, "XStep"))
         Assert.Equal(id, SelectedID(f))
         Assert.Equal(-1, CallPrivate(f, "FindID", "no such part"))

@@ -351,8 +351,8 @@ Partial Public Class Form1
             If Row <> -1 Then
                 Submenu = 3
                 SubMenuChoice = GetSubmenu(SearchView(Row).Item("Kategorie"))
-                Invalidate()
                 SubMenuClicked()
+                Invalidate()
                 i = FindID(sString)
                 ListBox1.SelectedIndex = i
             End If
@@ -363,8 +363,8 @@ Partial Public Class Form1
                 If Row <> -1 Then
                     Submenu = 3
                     SubMenuChoice = GetSubmenu(SearchView(Row).Item("Kategorie"))
-                    Invalidate()
                     SubMenuClicked()
+                    Invalidate()
                     i = FindID(sString)
                     ListBox1.SelectedIndex = i
                 End If
@@ -377,8 +377,8 @@ Partial Public Class Form1
                 If Row <> -1 Then
                     Submenu = 3
                     SubMenuChoice = GetSubmenu(SearchView(Row).Item("Kategorie"))
-                    Invalidate()
                     SubMenuClicked()
+                    Invalidate()
                     i = FindID(sString)
                     ListBox1.SelectedIndex = i
                 End If
@@ -432,8 +432,8 @@ Partial Public Class Form1
                     Debug.WriteLine("Suche: count: " & SearchView.Count & " sPointer = " & sPointer & "ID = " & SearchView(sPointer).Item("ID"))
                     Submenu = 3
                     SubMenuChoice = GetSubmenu(SearchView(sPointer).Item("Kategorie"))
-                    Invalidate()
                     SubMenuClicked()
+                    Invalidate()
                     i = FindID(SearchView(sPointer).Item("ID"))
                     ListBox1.SelectedIndex = i
                 End If
