@@ -147,6 +147,17 @@ Public Class ListTests
     End Sub
 
     <Fact>
+    Public Sub ListStaysUnderItsHeaderAtTheRightEdgeWhenTheWindowGrows()
+        Dim f = StartForm1()
+        f.Size = New Size(1390, 1040)
+        GoToStep(f, 5)
+        Application.DoEvents()
+        Dim lb As ListBox = GetPrivate(f, "ListBox1")
+        Assert.Equal(CType(GetPrivate(f, "Balken16"), Rectangle).X, lb.Left)
+        f.Hide()
+    End Sub
+
+    <Fact>
     Public Sub DoubleClickShowsTheProductsDetails()
         Dim f = StartForm1()
         GoToStep(f, 5)
