@@ -140,6 +140,33 @@ Public Class ProductTests
         Assert.Equal(4, dv.ToTable(True, "LoopPosition").Rows.Count)
     End Sub
 
+    ''' <summary>Drags loop 2's module (slot 3) on the plan to Slot, Ctrl held in Mono's keyboard state (KeyState is 0).</summary>
+    Private Shared Sub DragModule(f As Object, Slot As Integer, Ctrl As Boolean)
+        Dim Keyboard As Object = GetType(Form).Assembly.GetType("System.Windows.Forms.XplatUIX11").GetField("Keyboard", Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic).GetValue(Nothing)
+        CType(GetPrivate(Keyboard, "key_state_table"), Byte())(Keys.ControlKey) = If(Ctrl, &H80, 0)
+        CType(GetPrivate(f, "Plan"), Control).Refresh()
+        Dim r As Rectangle = CType(GetPrivate(f, "Modules"), Rectangle(,))(0, Slot), pp As Control = GetPrivate(f, "PlanPanel")
+        Dim pt As Point = f.PointToScreen(New Point(pp.Left + r.Left + 10, pp.Top + r.Top + 8))
+        Dim e As New DragEventArgs(New DataObject(GetType(Integer).FullName, 3), 0, pt.X, pt.Y, DragDropEffects.All, DragDropEffects.None)
+        SetPrivate(f, "PlanDragSource", "Plan")
+        CallPrivate(f, "Plan_DragOver", f, e)
+        CallPrivate(f, "Plan_DragDrop", f, e)
+        CType(GetPrivate(Keyboard, "key_state_table"), Byte())(Keys.ControlKey) = 0
+    End Sub
+
+    <Fact>
+    Public Sub ModuleDraggedOnThePlanIsCopiedWithCtrlAndMovedWithout()
+        Dim f = Start()
+        DragModule(f, 4, True)
+        Dim dv As New DataView(GetPrivate(f, "tLoops"), "LoopType = 'LSN 0300 A'", "LoopPosition", DataViewRowState.CurrentRows)
+        Assert.Equal(2, dv.Count)
+        Assert.Equal(3, dv(0)("LoopPosition"))
+        Assert.Equal(2, Anzahl(f, Det, dv(1)("LoopNR")))
+        DragModule(f, 5, False)
+        Assert.Equal(2, dv.Count)
+        Assert.Equal(5, Schleife(f, 2)("LoopPosition"))
+    End Sub
+
     <Fact>
     Public Sub ExtensionHousingAddedAndRemoved()
         Dim f = Start()

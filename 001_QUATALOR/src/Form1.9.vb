@@ -156,8 +156,8 @@ Partial Public Class Form1
 
                             If CheckFreeModule(ModId, ArtName) Then
                                 ' KeyState bit 8 is the Ctrl key: Ctrl copies the loop, otherwise
-                                ' it is moved.
-                                If (e.KeyState And 8) = 8 Then
+                                ' it is moved. Mono passes KeyState 0, so ModifierKeys is read too.
+                                If (e.KeyState And 8) = 8 Or (Control.ModifierKeys And Keys.Control) = Keys.Control Then
                                     e.Effect = DragDropEffects.Copy
                                 Else
                                     e.Effect = DragDropEffects.Move
