@@ -81,8 +81,8 @@ Public Class EditorTests
     Public Sub LoadOpensTransWithLanguagesAndReferenceColumn()
         StartEditor("EN")
         Assert.True(QUATALORLangaugeEditor.QUATALORLanguageEditorForm.dtTrans.Rows.Count > 0)
-        Assert.Equal(1, C("cbLanguage").Items.Count)
-        Assert.Equal("EN", C("cbLanguage").Items(0))
+        ' Every language code the planner takes from the registry (Form1_Load).
+        Assert.Equal({"EN", "DK", "FR", "NL", "HU", "IT", "ES", "CZ", "PL", "PT", "RO", "RU", "TR"}, CType(C("cbLanguage"), ComboBox).Items.Cast(Of String))
         Assert.Equal("EN", C("lEditLanguage").Text)
         Assert.Equal(Row()("EN"), C("TranslationBox").Text)
         Assert.Equal(Row()("DE"), C("ReferenceBox").Text)

@@ -99,20 +99,28 @@ Public Class ListTests
     End Sub
 
     <Fact>
-    Public Sub PLWindowListsTheChecksMessagesInColourAndAClickJumpsToTheProduct()
+    Public Sub PLWindowListsTheChecksMessagesInColourAndAClickLeadsToWhatClearsThem()
         Dim f = StartForm1()
-        ' A panel, a loop with two detectors that lack bases, and a building management coupler.
+        ' A panel, a loop with two detectors that lack bases, then a building management coupler.
         ProductTests.Drop(f, 2, "")
         ProductTests.Drop(f, 4, "4.998.137.277", 3)
         ProductTests.Drop(f, 5, "9.000.000.201", 0, 2)
         ProductTests.Drop(f, 5, "9.000.000.201", 0, 2)
-        AddUnits(f, 1, 0, "F.01U.012.534", 1, 0, "GLT")
         CallPrivate(f, "CheckPlausibilities", -1L)
         CallPrivate(f, "CheckPlausibilities", 1L)
         Dim keys As ArrayList = GetPrivate(f, "PLList")
+        Assert.Equal("RED", QUATALOR.Form1.PLColor(keys.IndexOf("FAP-Sockel")))
+        ' The bases it asks for, dropped on the panel in the step its click leads to, clear it.
+        f.JumpPL(keys.IndexOf("FAP-Sockel"))
+        Dim Sockel As String = SelectedID(f)
+        ProductTests.Drop(f, GetPrivate(f, "SubMenuChoice"), Sockel, 1)
+        ProductTests.Drop(f, GetPrivate(f, "SubMenuChoice"), Sockel, 1)
+        Assert.Equal("GREEN", QUATALOR.Form1.PLColor(keys.IndexOf("FAP-Sockel")))
+
+        AddUnits(f, 1, 0, "F.01U.012.534", 1, 0, "GLT")
+        CallPrivate(f, "CheckPlausibilities", 1L)
         Dim msgs As ListBox = GetPrivate(GetPrivate(f, "PL"), "ListBox1")
         Assert.Equal(msgs.Items.Count, QUATALOR.Form1.PLColor.Count)
-        Assert.Equal("RED", QUATALOR.Form1.PLColor(keys.IndexOf("FAP-Sockel")))
         Assert.Equal("BLUE", QUATALOR.Form1.PLColor(keys.IndexOf("GLT")))
 
         f.JumpPL(keys.IndexOf("GLT"))

@@ -15,8 +15,10 @@ Public Class StartTests
     End Sub
 
     <Fact>
-    Public Sub MainWindowDrawsMenusAndParameterPage()
-        Dim f As QUATALOR.Form1 = StartForm1()
+    Public Sub MainWindowDrawsMenusAndParameterPageInEnglishForALanguageWithoutTexts()
+        ' Without its Trans column TString would stop the program with a message box.
+        Assert.True(CType(GetPrivate(StartForm1(), "Trans"), DataTable).Columns.Contains("FR"))
+        Dim f As QUATALOR.Form1 = StartForm1("FR")
         f.Refresh()
         Dim top() As Rectangle = GetPrivate(f, "TopMenuRect")
         Dim main() As Rectangle = GetPrivate(f, "MainMenuRect")

@@ -3,11 +3,15 @@
 -- Products: the columns Product_Select reads; Name and Kurztext come from DEWL / ENWL.
 -- ACC (accessories / child products of a product): ID = parent product, ChildID = child product,
 --   Anzahl = quantity of the child per parent.
--- Trans: one row per TString key (the key in ID), texts in DE and EN.
+-- Trans: one row per TString key (the key in ID), texts in DE and EN; one column for each other
+--   language code of the registry, empty (TString falls back to EN).
 -- PDF codes as the code reads them: NULL = current product, OUT = outphased, EXPO = only the
 -- EXP variant (ID+"EXP"), EXPB = both variants, EA = adds an ID+"EA" variant, FPA1200 = adds the
 -- FPA 1200 kit ID+"FPA1200". IDs 9.000.000.xxx are catalogue entries the code does not name.
 -- Currents in mA.
+-- The accessories the plausibility check counts (bases, boxes, covers, sounder rings and bases,
+-- terminal blocks, cable sets, DBB) have Kategorie 'MelderErw': the check counts that Art, not
+-- 'Zubehör'. Kategorie_org (the parts list's type) stays 'Zubehör'.
 CREATE TABLE Products (ID TEXT PRIMARY KEY, Kurzname TEXT, Bild BLOB, Langtext TEXT, Kategorie_org TEXT,
  Kategorie TEXT, Ausschreibung TEXT, Zulassungen TEXT, Zubehör TEXT, Loopart TEXT, PDF TEXT,
  Ruhestrom REAL, Alarmstrom REAL, Auxruhe REAL, Auxalarm REAL, Standard TEXT, LSNi BOOLEAN, Vepos TEXT,
@@ -15,7 +19,8 @@ CREATE TABLE Products (ID TEXT PRIMARY KEY, Kurzname TEXT, Bild BLOB, Langtext T
 CREATE TABLE DEWL (ID TEXT PRIMARY KEY, Name TEXT, Kurztext TEXT);
 CREATE TABLE ENWL (ID TEXT PRIMARY KEY, Name TEXT, Kurztext TEXT);
 CREATE TABLE ACC (ID TEXT, ChildID TEXT, Anzahl INTEGER);
-CREATE TABLE Trans (ID TEXT PRIMARY KEY, Class TEXT, maxLen INTEGER, Zeilen INTEGER, DE TEXT, EN TEXT);
+CREATE TABLE Trans (ID TEXT PRIMARY KEY, Class TEXT, maxLen INTEGER, Zeilen INTEGER, DE TEXT, EN TEXT,
+ DK TEXT, FR TEXT, NL TEXT, HU TEXT, IT TEXT, ES TEXT, CZ TEXT, PL TEXT, PT TEXT, RO TEXT, RU TEXT, TR TEXT);
 
 INSERT INTO Products (ID,Kurzname,Langtext,Kategorie_org,Kategorie,Loopart,PDF,Ruhestrom,Alarmstrom,Auxruhe,Auxalarm,LSNi,Vepos,SortProducts) VALUES
 ('4.998.137.285','HCP 0006 A','01','Zentrale','Zentrale',NULL,NULL,0,0,0,0,0,'01',1),
@@ -87,12 +92,12 @@ INSERT INTO Products (ID,Kurzname,Langtext,Kategorie_org,Kategorie,Loopart,PDF,R
 ('F.01U.033.703','ODV-CAN B',NULL,'Zubehör','Zubehör',NULL,NULL,30,30,0,0,0,'12',67),
 ('F.01U.028.227','TRM 0000 A',NULL,'Zubehör','Zubehör',NULL,NULL,0,0,0,0,0,'12',68),
 ('F.01U.028.289','ROF 0000 A',NULL,'Zubehör','Zubehör',NULL,NULL,0,0,0,0,0,'12',69),
-('F.01U.029.411','DBB 0000 A',NULL,'Zubehör','Zubehör',NULL,NULL,0,0,0,0,0,'12',70),
-('F.01U.032.389','RNG 0000 A',NULL,'Zubehör','Zubehör',NULL,NULL,0,0,0,0,0,'12',71),
-('F.01U.064.699','SBS 0000 A',NULL,'Zubehör','Zubehör',NULL,NULL,0,0,0,0,0,'12',72),
-('2.799.330.859','NMS-KV',NULL,'Zubehör','Zubehör',NULL,NULL,0,0,0,0,0,'12',73),
+('F.01U.029.411','DBB 0000 A',NULL,'Zubehör','MelderErw',NULL,NULL,0,0,0,0,0,'12',70),
+('F.01U.032.389','RNG 0000 A',NULL,'Zubehör','MelderErw',NULL,NULL,0,0,0,0,0,'12',71),
+('F.01U.064.699','SBS 0000 A',NULL,'Zubehör','MelderErw',NULL,NULL,0,0,0,0,0,'12',72),
+('2.799.330.859','NMS-KV',NULL,'Zubehör','MelderErw',NULL,NULL,0,0,0,0,0,'12',73),
 ('2.702.170.855','UAR 0000 A',NULL,'Zubehör','Zubehör',NULL,NULL,0,0,0,0,0,'12',74),
-('4.998.111.422','TRM 0010 A',NULL,'Zubehör','Zubehör',NULL,'EXPB',0,0,0,0,0,'12',75),
+('4.998.111.422','TRM 0010 A',NULL,'Zubehör','MelderErw',NULL,'EXPB',0,0,0,0,0,'12',75),
 ('4.998.143.394','CPD-RS 1',NULL,'RAS','RAS',NULL,NULL,0,0,0,0,0,'05',76),
 ('4.998.143.395','CPD-RS 2',NULL,'RAS','RAS',NULL,NULL,0,0,0,0,0,'05',77),
 ('4.998.143.396','CPD-RS 3',NULL,'RAS','RAS',NULL,NULL,0,0,0,0,0,'05',78),
@@ -120,12 +125,12 @@ INSERT INTO Products (ID,Kurzname,Langtext,Kategorie_org,Kategorie,Loopart,PDF,R
 ('9.000.000.204','DET-T',NULL,'Melder','Melder',NULL,NULL,0.5,0.5,0,0,1,'04',100),
 ('9.000.000.205','DET-O OLD',NULL,'Melder','Melder',NULL,'OUT',0.6,0.6,0,0,0,'04',101),
 ('0.000.000.002','DET-NET',NULL,'Melder','Melder',NULL,NULL,0.6,0.6,0,0,1,'04',102),
-('9.000.000.211','FAP-Sockel',NULL,'Zubehör','Zubehör','SockelFAP',NULL,0,0,0,0,0,'12',103),
-('9.000.000.212','FAP-Dosen',NULL,'Zubehör','Zubehör','DoseFAP',NULL,0,0,0,0,0,'12',104),
-('9.000.000.213','BOX-FAP C',NULL,'Zubehör','Zubehör','BetonFAP',NULL,0,0,0,0,0,'12',105),
-('9.000.000.214','FAP-Blenden Weiss',NULL,'Zubehör','Zubehör','BlendeFAPW',NULL,0,0,0,0,0,'12',106),
-('9.000.000.215','FAP-Blenden Transparent',NULL,'Zubehör','Zubehör','BlendeFAPT',NULL,0,0,0,0,0,'12',107),
-('9.000.000.216','Magic.Sens-Sockel',NULL,'Zubehör','Zubehör','SockelMS',NULL,0,0,0,0,0,'12',108),
+('9.000.000.211','FAP-Sockel',NULL,'Zubehör','MelderErw','SockelFAP',NULL,0,0,0,0,0,'12',103),
+('9.000.000.212','FAP-Dosen',NULL,'Zubehör','MelderErw','DoseFAP',NULL,0,0,0,0,0,'12',104),
+('9.000.000.213','BOX-FAP C',NULL,'Zubehör','MelderErw','BetonFAP',NULL,0,0,0,0,0,'12',105),
+('9.000.000.214','FAP-Blenden Weiss',NULL,'Zubehör','MelderErw','BlendeFAPW',NULL,0,0,0,0,0,'12',106),
+('9.000.000.215','FAP-Blenden Transparent',NULL,'Zubehör','MelderErw','BlendeFAPT',NULL,0,0,0,0,0,'12',107),
+('9.000.000.216','Magic.Sens-Sockel',NULL,'Zubehör','MelderErw','SockelMS',NULL,0,0,0,0,0,'12',108),
 ('9.000.000.217','PLT-W','Wall','Zubehör','Zubehör',NULL,NULL,0,0,0,0,0,'12',109),
 ('9.000.000.218','PLT-F','Frame','Zubehör','Zubehör',NULL,NULL,0,0,0,0,0,'12',110),
 ('F.01U.083.874','FLM-1566',NULL,'MelderErw','MelderErw',NULL,'EXPB',1,2,0,0,1,'06',111),
@@ -863,7 +868,7 @@ INSERT INTO Trans (ID,Class,maxLen,Zeilen,DE,EN) VALUES
 ('CM4','Menu',40,1,'Ring löschen','Delete loop'),
 ('CM5','Menu',40,1,'Modul löschen','Delete module'),
 ('CM6','Menu',40,1,'Ring kopieren','Copy loop'),
-('CM7','Menu',40,1,'Gehäuse tauschen','Change housing'),
+('CM7','Menu',40,1,'Ring-Eigenschaften','Loop properties'),
 ('CPAnzahl','Dialog',40,1,'Anzahl der Kopien','Number of copies'),
 ('CPToomany','Dialog',100,1,'Zu viele Kopien. Maximum:','Too many copies. Maximum:'),
 ('CheckForLSNI','Msg',255,3,'Das Projekt enthält LSNi-Produkte, die nach VdS nicht zulässig sind.','The project contains LSNi products that are not allowed under VdS.'),
@@ -875,12 +880,12 @@ INSERT INTO Trans (ID,Class,maxLen,Zeilen,DE,EN) VALUES
 ('F1LOESCH1','Form1',40,1,'Löschring','Extinguishing loop'),
 ('F2LOESCH1','Form2',40,1,'Löschring-Reserve','Extinguishing loop backup'),
 ('F1LOESCH2','Msg',255,2,'Ein Löschring kann nicht kopiert werden.','An extinguishing loop cannot be copied.'),
-('IMP1','Msg',255,2,'Die Importdatei verwendet einen anderen Zentralenrechner.','The import file uses a different panel controller.'),
-('IMP2','Msg',255,2,'Die Importdatei verwendet eine andere Norm.','The import file uses a different standard.'),
-('IMP3','Msg',255,2,'Die Importdatei verwendet eine andere Zentralensprache.','The import file uses a different panel language.'),
+('IMP1','Msg',255,2,'Die Importdatei hat andere Projekteinstellungen (Ruhe- oder Alarmzeit, Montage, FPA 1200, EN 54, Kabel, MICC) oder einen alten Batterie-Controller.','The import file has other project settings (standby or alarm time, mounting, FPA 1200, EN 54, cable, MICC) or an old battery controller.'),
+('IMP2','Msg',255,2,'Die Importdatei enthält mehr als eine Zentrale. Nur eine einzelne Zentrale kann importiert werden.','The import file holds more than one panel. Only a single panel can be imported.'),
+('IMP3','Msg',255,2,'Die Importdatei enthält einen Zentralenrechner MPC-A, der nicht importiert werden kann.','The import file holds an MPC-A panel controller, which cannot be imported.'),
 ('MBImpErr','Msg',255,2,'Produkt nicht im Katalog:','Product not in the catalogue:'),
 ('MBModE','Msg',255,2,'Kein freier Steckplatz für das Erweiterungsgehäuse.','No free slot for the extension housing.'),
-('MBModLV','Msg',255,2,'Kein freier Steckplatz in dieser Zentrale.','No free slot on this panel.'),
+('MBModLV','Msg',255,2,'Die Steckplätze des Erweiterungsgehäuses sind noch belegt. Entfernen Sie zuerst die Module darin.','The slots of the extension housing are still in use. Remove its modules first.'),
 ('MBModule','Msg',255,2,'Batterie-Controller-Module passen nicht in die Zentrale.','battery controller modules do not fit into the panel.'),
 ('MBStrom','Msg',255,2,'Der Strom ist für 16 Batterien zu hoch.','The current is too high for 16 batteries.'),
 ('MBZentrale1','Msg',255,1,'Zentrale löschen?','Delete panel?'),
