@@ -110,8 +110,19 @@ Public Class FileTests
     <Fact>
     Public Sub ImportAddsTheProjectAsANewTab()
         Dim f = StartForm1()
-        Answer(Sub() CallPrivate(f, "LoadFile", ProjectFile("first")))
-        Assert.Empty(Answer(Sub() CallPrivate(f, "ImportFile", ProjectFile("second"))))
+        ' Open and Import, started from another step, show the Panel step with its own title.
+        Dim painted As String = Nothing
+        AddHandler f.Paint, Sub(s, e) If e.ClipRectangle.IntersectsWith(GetPrivate(f, "Balken6")) Then painted = GetPrivate(f, "sTitle")
+        Dim fromOtherStep = Sub(load As Action)
+                                SetPrivate(f, "Submenu", 3) : SetPrivate(f, "SubMenuChoice", 4) : CallPrivate(f, "SubMenuClicked")
+                                Application.DoEvents()
+                                load()
+                                Application.DoEvents()
+                                Assert.Equal("Zentrale", GetPrivate(f, "XStep"))
+                                Assert.Equal(GetPrivate(f, "sTitle"), painted)
+                            End Sub
+        fromOtherStep(Sub() Answer(Sub() CallPrivate(f, "LoadFile", ProjectFile("first"))))
+        fromOtherStep(Sub() Assert.Empty(Answer(Sub() CallPrivate(f, "ImportFile", ProjectFile("second")))))
         Assert.Equal(2, T(f, "tZentrale").Rows.Count)
         Assert.Equal(2, GetPrivate(f, "TabControl1").TabPages.Count)
         Dim z2 = T(f, "tZentrale").Rows(1)("ZentraleID")

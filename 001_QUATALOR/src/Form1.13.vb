@@ -425,8 +425,8 @@ Partial Public Class Form1
             Submenu = 3
             SubMenuChoice = 2
 
-            Me.Invalidate()
             SubMenuClicked()
+            Me.Invalidate()
             Me.Text = MainWindowText & " - " & FName
         Catch
             ' Any failure empties the project and clears LoadFlag, so a half-loaded file never

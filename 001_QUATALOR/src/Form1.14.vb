@@ -248,8 +248,8 @@ Partial Public Class Form1
 
 			Submenu = 3
 			SubMenuChoice = 2
-			Invalidate()
 			SubMenuClicked()
+			Invalidate()
 
 
         Catch
