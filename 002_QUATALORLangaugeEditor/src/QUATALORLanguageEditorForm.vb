@@ -438,7 +438,8 @@ Partial Public Class QUATALORLanguageEditorForm
     End Sub
 
     Private Sub QUATALORTranslator_Closed(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Closed
-        End
+        ' Disposed first, so owned forms are unhooked while the window's fonts still live.
+        Me.Dispose() : End
     End Sub
 
     Private Sub TranslationGrid_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TranslationGrid.KeyUp
