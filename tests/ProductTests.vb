@@ -376,6 +376,17 @@ Public Class ProductTests
         Assert.Equal(0, Anzahl(f, Det, 2))
         Assert.Equal(0, Schleife(f, 2)("Devices"))
         Assert.Equal("0.00", C(f, "Ruhestrom").Text)
+
+        ' A count typed into the cell and left by closing the window, without Enter.
+        grid.CurrentCell = New DataGridCell(0, 0)
+        Dim cell As TextBox = CType(grid.TableStyles("Melder").GridColumnStyles(0), DataGridTextBoxColumn).TextBox
+        Assert.True(cell.Visible)
+        cell.Text = "4"
+        F2.Close()
+        Assert.False(F2.Visible)
+        Assert.Equal(4, Anzahl(f, Det, 2))
+        Assert.Equal(4, Schleife(f, 2)("Devices"))
+        Assert.NotEqual("0.00", C(f, "Ruhestrom").Text)
     End Sub
 
     ''' <summary>Clicks on the Hide column: each ticked row keeps Hide and HideAnzahl together and leaves the parts list.</summary>

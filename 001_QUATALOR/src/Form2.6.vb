@@ -105,9 +105,12 @@ Partial Public Class Form2
     ''' <summary>
     ''' Closing is cancelled and the form is only hidden, so the same instance and its field values
     ''' stay in place for the next time it is shown. Enter is sent first, so a field whose KeyPress
-    ''' handler reacts to Enter applies its value before focus returns to the main window.
+    ''' handler reacts to Enter applies its value before focus returns to the main window. A count
+    ''' being typed into the grid is committed directly: under Mono the keystroke reaches no cell.
     ''' </summary>
     Private Sub Form2_Closing(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
+        DataGrid1.EndEdit(DataGrid1.TableStyles("Melder").GridColumnStyles(DataGrid1.CurrentCell.ColumnNumber), DataGrid1.CurrentCell.RowNumber, False)
+        BindingContext(DataGrid1.DataSource).EndCurrentEdit()
         SendKeys.SendWait(vbCr)
         Form1.DefInstance.Focus()
         Me.Hide()
