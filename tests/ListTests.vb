@@ -131,6 +131,32 @@ Public Class ListTests
         f.Hide()
     End Sub
 
+    ''' <summary>The hints for SND-F, SND-W and BOX-FAP C lead to the accessory each asks for; dropping it clears a red one.</summary>
+    <Fact>
+    Public Sub SounderAndConcreteBoxHintsLeadToTheirAccessories()
+        Dim f = StartForm1()
+        ProductTests.Drop(f, 2, "")
+        ProductTests.Drop(f, 4, "4.998.137.277", 3)
+        ProductTests.Drop(f, 10, "2.799.330.865", 0, 2)
+        ProductTests.Drop(f, 10, "F.01U.032.390", 0, 2)
+        ProductTests.Drop(f, 7, "9.000.000.213", 1)
+        CallPrivate(f, "CheckPlausibilities", -1L)
+        CallPrivate(f, "CheckPlausibilities", 1L)
+        Dim keys As ArrayList = GetPrivate(f, "PLList")
+        ' Key, the product its click selects, and how many of it clear the hint (0: a blue hint).
+        For Each hint In {({"NMSKV", "2.799.330.859", 1}), ({"SMFS", "F.01U.032.389", 1}), ({"SMFB", "F.01U.064.699", 2}), ({"FK 100", "4.998.111.422", 1}), ({"FAA-500", "9.000.000.219", 0})}
+            f.JumpPL(keys.IndexOf(hint(0)))
+            Assert.Equal(hint(1), SelectedID(f))
+            If hint(2) = 0 Then Assert.Equal("BLUE", QUATALOR.Form1.PLColor(keys.IndexOf(hint(0)))) : Continue For
+            Assert.Equal("RED", QUATALOR.Form1.PLColor(keys.IndexOf(hint(0))))
+            For i As Integer = 1 To hint(2)
+                ProductTests.Drop(f, GetPrivate(f, "SubMenuChoice"), hint(1), 1)
+            Next
+            Assert.Equal("GREEN", QUATALOR.Form1.PLColor(keys.IndexOf(hint(0))))
+        Next
+        f.Hide()
+    End Sub
+
     <Fact>
     Public Sub SearchSelectsTheProductAndEnterAgainStepsToTheNextHit()
         Dim f = StartForm1()
