@@ -26,7 +26,7 @@ Public Class ListTests
         SetPrivate(f, "LoadFlag", False)
     End Sub
 
-    Private Sub GoToStep(ByVal f As Object, ByVal Choice As Integer)
+    Friend Shared Sub GoToStep(ByVal f As Object, ByVal Choice As Integer)
         SetPrivate(f, "Submenu", 3)
         SetPrivate(f, "SubMenuChoice", Choice)
         CallPrivate(f, "SubMenuClicked")

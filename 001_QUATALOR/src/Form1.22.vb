@@ -390,8 +390,7 @@ Partial Public Class Form1
         ' Delete sets the count to 0 and commits it at once (SendKeys reaches no cell under Mono).
         If e.KeyCode = Keys.Delete Then
             sender.Text = "0"
-            Form2.DataGrid1.EndEdit(Form2.DataGrid1.TableStyles("Melder").GridColumnStyles(Form2.DataGrid1.CurrentCell.ColumnNumber), Form2.DataGrid1.CurrentCell.RowNumber, False)
-            Form2.BindingContext(Form2.DataGrid1.DataSource).EndCurrentEdit()
+            Form2.CommitCell()
             e.Handled = True
         End If
     End Sub

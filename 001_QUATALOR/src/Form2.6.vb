@@ -106,15 +106,23 @@ Partial Public Class Form2
     ''' Closing is cancelled and the form is only hidden, so the same instance and its field values
     ''' stay in place for the next time it is shown. Enter is sent first, so a field whose KeyPress
     ''' handler reacts to Enter applies its value before focus returns to the main window. A count
-    ''' being typed into the grid is committed directly: under Mono the keystroke reaches no cell.
+    ''' being typed into the grid is committed directly.
     ''' </summary>
     Private Sub Form2_Closing(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
-        DataGrid1.EndEdit(DataGrid1.TableStyles("Melder").GridColumnStyles(DataGrid1.CurrentCell.ColumnNumber), DataGrid1.CurrentCell.RowNumber, False)
-        BindingContext(DataGrid1.DataSource).EndCurrentEdit()
+        CommitCell()
         SendKeys.SendWait(vbCr)
         Form1.DefInstance.Focus()
         Me.Hide()
         e.Cancel = True
+    End Sub
+
+    ''' <summary>
+    ''' Commits the grid cell being edited to its row, as Enter would: under Mono a sent keystroke
+    ''' reaches no cell.
+    ''' </summary>
+    Friend Sub CommitCell()
+        DataGrid1.EndEdit(DataGrid1.TableStyles("Melder").GridColumnStyles(DataGrid1.CurrentCell.ColumnNumber), DataGrid1.CurrentCell.RowNumber, False)
+        BindingContext(DataGrid1.DataSource).EndCurrentEdit()
     End Sub
 
     Private Sub LName_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles LName.TextChanged
