@@ -12,6 +12,7 @@ Public Class EditorTests
 
     ''' <summary>Starts the editor with the given edit language in the registry, signed in with OK.</summary>
     Private Sub StartEditor(ByVal Language As String)
+        Settle()
         Key.SetValue("Language", Language)
         ' Its shared table and view as in a new process.
         QUATALORLangaugeEditor.QUATALORLanguageEditorForm.dtTrans = New DataTable("Trans")

@@ -3,6 +3,7 @@ Public Class StartTests
 
     <Fact>
     Public Sub SplashOpensMainWindowAndShowsVersion()
+        Settle()
         Microsoft.Win32.Registry.LocalMachine.CreateSubKey("SOFTWARE\Ixdalin\QUATALOR").SetValue("Language", "EN")
         QUATALOR.Form1.DefInstance = Nothing
         Dim s As New QUATALOR.splash

@@ -11,6 +11,7 @@ Public Module TestHelpers
 
     ''' <summary>A new main window, loaded (Form1_Load run) and shown, English unless told.</summary>
     Public Function StartForm1(Optional ByVal Language As String = "EN") As QUATALOR.Form1
+        Settle()
         Microsoft.Win32.Registry.LocalMachine.CreateSubKey("SOFTWARE\Ixdalin\QUATALOR").SetValue("Language", Language)
         QUATALOR.Form1.DPI = 96
         QUATALOR.Form1.DefInstance = Nothing
@@ -19,6 +20,15 @@ Public Module TestHelpers
         Application.DoEvents()
         Return f
     End Function
+
+    ''' <summary>
+    ''' Runs the finalizers of what earlier tests left while this thread waits. Under Mono they call into
+    ''' libgdiplus, whose heap is corrupted when the UI thread draws at the same time (a native abort).
+    ''' </summary>
+    Public Sub Settle()
+        GC.Collect()
+        GC.WaitForPendingFinalizers()
+    End Sub
 
     Public Function CallPrivate(ByVal obj As Object, ByVal name As String, ByVal ParamArray args() As Object) As Object
         Dim t As Type = obj.GetType
