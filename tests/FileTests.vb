@@ -114,7 +114,7 @@ Public Class FileTests
         Dim painted As String = Nothing
         AddHandler f.Paint, Sub(s, e) If e.ClipRectangle.IntersectsWith(GetPrivate(f, "Balken6")) Then painted = GetPrivate(f, "sTitle")
         Dim fromOtherStep = Sub(load As Action)
-                                ListTests.GoToStep(f, 4)
+                                GoToStep(f, 4)
                                 Application.DoEvents()
                                 load()
                                 Application.DoEvents()

@@ -26,12 +26,6 @@ Public Class ListTests
         SetPrivate(f, "LoadFlag", False)
     End Sub
 
-    Friend Shared Sub GoToStep(ByVal f As Object, ByVal Choice As Integer)
-        SetPrivate(f, "Submenu", 3)
-        SetPrivate(f, "SubMenuChoice", Choice)
-        CallPrivate(f, "SubMenuClicked")
-    End Sub
-
     Private Function SelectedID(ByVal f As Object) As String
         Return CType(GetPrivate(f, "DVProducts"), DataView)(CType(GetPrivate(f, "ListBox1"), ListBox).SelectedIndex)("ID")
     End Function

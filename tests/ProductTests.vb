@@ -9,7 +9,7 @@ Public Class ProductTests
 
     ''' <summary>A drop from the catalogue list of step Schritt onto the plan, as Plan_DragDrop gets it.</summary>
     Friend Shared Sub Drop(f As Object, Schritt As Integer, ID As String, Optional Slot As Integer = 0, Optional LoopNR As Integer = 0)
-        ListTests.GoToStep(f, Schritt)
+        GoToStep(f, Schritt)
         Dim dv As DataView = GetPrivate(f, "DVProducts")
         Dim i As Integer = 0
         While Schritt > 2 AndAlso dv(i)(0) <> ID

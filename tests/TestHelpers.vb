@@ -21,6 +21,13 @@ Public Module TestHelpers
         Return f
     End Function
 
+    ''' <summary>Shows planning step Choice, as a click on the step menu does.</summary>
+    Public Sub GoToStep(ByVal f As Object, ByVal Choice As Integer)
+        SetPrivate(f, "Submenu", 3)
+        SetPrivate(f, "SubMenuChoice", Choice)
+        CallPrivate(f, "SubMenuClicked")
+    End Sub
+
     ''' <summary>
     ''' Runs the finalizers of what earlier tests left while this thread waits. Under Mono they call into
     ''' libgdiplus, whose heap is corrupted when the UI thread draws at the same time (a native abort).
