@@ -429,6 +429,10 @@ Partial Public Class Form1
             End Try
 
         Else
+            ' With no rows there is nothing to raise, but the new row still needs the module.
+            ADDProducts.RowFilter = "Kategorie = 'Modul'"
+            ADDProducts.Sort = "ID"
+            iAdd = ADDProducts.Find(ModuleID)
             i = -1
         End If
         If i > -1 Then

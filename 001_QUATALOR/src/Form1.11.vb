@@ -60,6 +60,10 @@ Partial Public Class Form1
             Catch
             End Try
         Else
+            ' With no rows there is nothing to raise, but the new row still needs the loop module.
+            ADDProducts.RowFilter = "Kategorie = 'Loops'"
+            ADDProducts.Sort = "ID"
+            indexAdd = ADDProducts.Find(strProdID)
             indexDView = -1
         End If
 
@@ -190,9 +194,9 @@ Partial Public Class Form1
 
             AddProduct(zID, nrLoop, ProdID, xType)
 
-            ' Validity is checked on the last loop in LoopNR order, not on nrLoop. The device that
-            ' made it invalid is moved to a new loop.
-            If LoopViewPlaner1.Item(LoopViewPlaner1.Count - 1).Item("Loopvalid") = False Then
+            ' Validity is checked on the loop just filled, nrLoop. The device that made it invalid
+            ' is moved to a new loop.
+            If LoopViewPlaner1.Item(LoopViewPlaner1.Find(nrLoop)).Item("Loopvalid") = False Then
 
                 RemoveProduct(zID, nrLoop, ProdID)
                 '  AddProduct führt bereits Reindexierung aus

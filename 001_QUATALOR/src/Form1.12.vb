@@ -364,8 +364,10 @@ Partial Public Class Form1
             End If
             If Not myStream.Length = 0 Then
                 ' The new Bitmap copies the decoded image, so it does not depend on myStream
-                ' staying open.
-                myBitmap = New Bitmap(Bitmap.FromStream(myStream))
+                ' staying open, and the decoded image is disposed after the copy.
+                Using decodedImage As System.Drawing.Image = Bitmap.FromStream(myStream)
+                    myBitmap = New Bitmap(decodedImage)
+                End Using
                 ImageList4.Images.Add(myBitmap)
             Else
                 myBitmap = CType(ImageList1.Images(28), Bitmap)

@@ -65,6 +65,7 @@ Partial Public Class Form1
                 ' each lookup.
                 LoopView3.Sort = "LoopNR"
                 CurrentLoop = LoopView3.Find(LoopBUS)
+                dummyIndex = CInt(CurrentLoop)
                 LoopZaehlen(e.Row.Item(2), e.Row.Item(4))
 
                 ' The totals are added only while mOldValue is 0. Setting it to 1 below stops
@@ -336,7 +337,7 @@ Partial Public Class Form1
                     For counter = 0 To ZView.Count - 1
                         tech = ZView.Item(counter).Item("ZentraleID")
                         LoadViewMelder.RowFilter = "Zentrale = " & tech & " AND MelderID = '4.998.137.261'"
-                        dummy = LoadViewMelder.Item(0).Item("MelderAnzahl")
+                        If LoadViewMelder.Count > 0 Then dummy = LoadViewMelder.Item(0).Item("MelderAnzahl") Else dummy = 0
                         For Each MyRule In tLoops.Rows
                             If (MyRule.Item("LoopType") = "BCM-0000-B") And (MyRule.Item("Zentrale") = tech) And (MyRule.Item("LoopPosition") = 1) Then
                                 With MyRule

@@ -15,7 +15,8 @@ Partial Public Class Form1
 	''' <summary>
 	''' Adds one saved panel to the current design as a new tab and a new Zentrale row. Every
 	''' rejection happens before the tab or any row is added, so a refused file leaves the design
-	''' unchanged. Any exception instead clears all of DSet, not just the imported rows.
+	''' unchanged. Any exception instead takes the new tab and the imported panel's rows out
+	''' again, so the design that was open before stays as it was.
 	''' </summary>
 	Private Sub ImportFile(ByVal FName As String)
 
@@ -255,7 +256,12 @@ Partial Public Class Form1
         Catch
             MsgBox(Err.Description)
             MsgBox(TString("ErrorFile"))
-            DSet.Clear()
+            If NewPage IsNot Nothing Then
+                TabControl1.TabPages.Remove(NewPage)
+                For Each rMelder In tMelder.Select("Zentrale = " & Zentrale) : rMelder.Delete() : Next
+                For Each rLoops In tLoops.Select("Zentrale = " & Zentrale) : rLoops.Delete() : Next
+                For Each tNewZ In tZentrale.Select("ZentraleID = " & Zentrale) : tNewZ.Delete() : Next
+            End If
             Plan.Invalidate()
             Plan.Update()
 			Loops = 0

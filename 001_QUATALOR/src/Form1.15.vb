@@ -69,26 +69,30 @@ Partial Public Class Form1
                         ExcelCon.ConnectionString = ConStr
                         Dim ExcelCmd As New System.Data.OleDb.OleDbCommand
                         ExcelCmd.Connection = ExcelCon
-                        ExcelCon.Open()
-                        ' Through the Jet Excel driver this creates the sheet with a header row of
-                        ' column names, which HDR=YES reads back as field names.
-                        ExcelCmd.CommandText = "CREATE TABLE Discontinued_Products (Pieces integer, TypeNumber char(255), CTN char(255), Description char(255)" & ")"
-                        ExcelCmd.ExecuteNonQuery()
-                        ExcelCon.Close()
-                        Dim ExcelDA As New System.Data.OleDb.OleDbDataAdapter
-                        ' The placeholders are positional, so the parameters must be added in the
-                        ' same order as the column list. Each one takes its value from the named
-                        ' tLegacy column.
-                        ExcelDA.InsertCommand = New System.Data.OleDb.OleDbCommand("INSERT INTO [Discontinued_Products$] (Pieces, TypeNumber, CTN, Description) VALUES (?,?,?,?)", ExcelCon)
-                        ExcelDA.InsertCommand.Parameters.Add("@Pieces", OleDb.OleDbType.Integer, 255, "MelderAnzahl")
-                        ExcelDA.InsertCommand.Parameters.Add("@TypeNumber", OleDb.OleDbType.VarChar, 255, "MelderID")
-                        ExcelDA.InsertCommand.Parameters.Add("@CTN", OleDb.OleDbType.VarChar, 255, "MelderName")
-                        ExcelDA.InsertCommand.Parameters.Add("@Description", OleDb.OleDbType.VarChar, 255, "MelderText")
-                        ExcelCon.Open()
-                        ' Every tLegacy row was added without AcceptChanges, so each one is still
-                        ' Added and gets one INSERT.
-                        ExcelDA.Update(tLegacy)
-                        ExcelCon.Close()
+                        ' A command that fails still leaves the workbook closed.
+                        Try
+                            ExcelCon.Open()
+                            ' Through the Jet Excel driver this creates the sheet with a header row of
+                            ' column names, which HDR=YES reads back as field names.
+                            ExcelCmd.CommandText = "CREATE TABLE Discontinued_Products (Pieces integer, TypeNumber char(255), CTN char(255), Description char(255)" & ")"
+                            ExcelCmd.ExecuteNonQuery()
+                            ExcelCon.Close()
+                            Dim ExcelDA As New System.Data.OleDb.OleDbDataAdapter
+                            ' The placeholders are positional, so the parameters must be added in the
+                            ' same order as the column list. Each one takes its value from the named
+                            ' tLegacy column.
+                            ExcelDA.InsertCommand = New System.Data.OleDb.OleDbCommand("INSERT INTO [Discontinued_Products$] (Pieces, TypeNumber, CTN, Description) VALUES (?,?,?,?)", ExcelCon)
+                            ExcelDA.InsertCommand.Parameters.Add("@Pieces", OleDb.OleDbType.Integer, 255, "MelderAnzahl")
+                            ExcelDA.InsertCommand.Parameters.Add("@TypeNumber", OleDb.OleDbType.VarChar, 255, "MelderID")
+                            ExcelDA.InsertCommand.Parameters.Add("@CTN", OleDb.OleDbType.VarChar, 255, "MelderName")
+                            ExcelDA.InsertCommand.Parameters.Add("@Description", OleDb.OleDbType.VarChar, 255, "MelderText")
+                            ExcelCon.Open()
+                            ' Every tLegacy row was added without AcceptChanges, so each one is still
+                            ' Added and gets one INSERT.
+                            ExcelDA.Update(tLegacy)
+                        Finally
+                            ExcelCon.Close()
+                        End Try
                     Else
 
                     End If
@@ -174,53 +178,53 @@ Partial Public Class Form1
             newRow1("ProjectStandby") = StandbyText.Text
             newRow1("ProjectAlarm") = AlarmText.Text
             newRow1("ProjectVersion") = QUATALORVersion
+            newRow1("ProjectCable") = Val(Replace(LDText.Text, ",", "."))
             tProject.Rows.Add(newRow1)
             tProject.AcceptChanges()
-        Else
-            tProject.Rows(0)("ProjectID") = 0
-            tProject.Rows(0)("ProjectName") = ProjektBez.Text
-            tProject.Rows(0)("ProjectText") = ProjektBezText.Text
-            tProject.Rows(0)("ProjectStandby") = StandbyText.Text
-            tProject.Rows(0)("ProjectAlarm") = AlarmText.Text
-            tProject.Rows(0)("ProjectVersion") = QUATALORVersion
-            If MontageWand.Checked Then
-                tProject.Rows(0)("ProjectMounting") = "Wall"
-            Else
-                tProject.Rows(0)("ProjectMounting") = "Frame"
-            End If
-            If MontageMICC.Checked Then
-                tProject.Rows(0)("ProjectMountingExtra") = 1
-            Else
-                tProject.Rows(0)("ProjectMountingExtra") = 0
-            End If
-            If MontageNZZ.Checked Then
-                tProject.Rows(0)("ProjectMountingNZZ") = 1
-            Else
-                tProject.Rows(0)("ProjectMountingNZZ") = 0
-            End If
-            If MontageNet.Checked Then
-                tProject.Rows(0)("ProjectMountingNET") = 1
-            Else
-                tProject.Rows(0)("ProjectMountingNET") = 0
-            End If
-            If MontageRing.Checked Then
-                tProject.Rows(0)("ProjectMountingRing") = 1
-            Else
-                tProject.Rows(0)("ProjectMountingRing") = 0
-            End If
-            If FPA1200 Then
-                tProject.Rows(0)("ProjectFPA1200") = 1
-            Else
-                tProject.Rows(0)("ProjectFPA1200") = 0
-            End If
-            If CheckEN54.Checked Then
-                tProject.Rows(0)("ProjectEN54") = 1
-            Else
-                tProject.Rows(0)("ProjectEN54") = 0
-            End If
-            tProject.Rows(0)("ProjectSpec") = CountrySpec
-            tProject.Rows(0)("ProjectMPC") = LanguageSelect.SelectedIndex
         End If
+        tProject.Rows(0)("ProjectID") = 0
+        tProject.Rows(0)("ProjectName") = ProjektBez.Text
+        tProject.Rows(0)("ProjectText") = ProjektBezText.Text
+        tProject.Rows(0)("ProjectStandby") = StandbyText.Text
+        tProject.Rows(0)("ProjectAlarm") = AlarmText.Text
+        tProject.Rows(0)("ProjectVersion") = QUATALORVersion
+        If MontageWand.Checked Then
+            tProject.Rows(0)("ProjectMounting") = "Wall"
+        Else
+            tProject.Rows(0)("ProjectMounting") = "Frame"
+        End If
+        If MontageMICC.Checked Then
+            tProject.Rows(0)("ProjectMountingExtra") = 1
+        Else
+            tProject.Rows(0)("ProjectMountingExtra") = 0
+        End If
+        If MontageNZZ.Checked Then
+            tProject.Rows(0)("ProjectMountingNZZ") = 1
+        Else
+            tProject.Rows(0)("ProjectMountingNZZ") = 0
+        End If
+        If MontageNet.Checked Then
+            tProject.Rows(0)("ProjectMountingNET") = 1
+        Else
+            tProject.Rows(0)("ProjectMountingNET") = 0
+        End If
+        If MontageRing.Checked Then
+            tProject.Rows(0)("ProjectMountingRing") = 1
+        Else
+            tProject.Rows(0)("ProjectMountingRing") = 0
+        End If
+        If FPA1200 Then
+            tProject.Rows(0)("ProjectFPA1200") = 1
+        Else
+            tProject.Rows(0)("ProjectFPA1200") = 0
+        End If
+        If CheckEN54.Checked Then
+            tProject.Rows(0)("ProjectEN54") = 1
+        Else
+            tProject.Rows(0)("ProjectEN54") = 0
+        End If
+        tProject.Rows(0)("ProjectSpec") = CountrySpec
+        tProject.Rows(0)("ProjectMPC") = LanguageSelect.SelectedIndex
 
         Dim Dateiname As String
         Dim SaveDialog1 As New System.Windows.Forms.SaveFileDialog
@@ -245,8 +249,7 @@ Partial Public Class Form1
                 ' A cancelled dialog writes nothing and leaves the flag set for the caller.
                 SpeichernAbbruch = True
             End If
-        End If
-        If Not sas And Not QUATALORFilename = "" Then
+        Else
             Dateiname = QUATALORFilename
 
             If Dateiname.Substring(Dateiname.Length - 9).ToUpper <> ".QUATALOR" Then Dateiname = Dateiname & ".QUATALOR"

@@ -32,6 +32,8 @@ Partial Public Class Form1
                     MontageWand.CheckState = CheckState.Unchecked
                     MontageRahmen.CheckState = CheckState.Checked
                     MontageMICC.Enabled = True
+                    ' SaveSettings writes Micc as 1 or 0. A null value keeps the current state.
+                    If Not IsDBNull(tSettings.Rows(0).Item("Micc")) Then MontageMICC.Checked = (tSettings.Rows(0).Item("Micc") = 1)
                 End If
             End If
 
@@ -282,13 +284,6 @@ Partial Public Class Form1
             End If
             ' LQ Loop Ri
             SigLoopAux = 2 * Ca * (LoopViewVolt2.Item(Loop_Row).Item(18) / 1000)  ' Hin- und Rückleitung
-            ' prüfen, ob Symmetrisch
-            If Not IsDBNull(LoopViewVolt2.Item(Loop_Row).Item("LoopSymmetrisch")) Then
-                If LoopViewVolt2.Item(Loop_Row).Item("LoopSymmetrisch") = True Then
-                    InLoop = InLoop / 2
-                    SigLoop = SigLoop / 2
-                End If
-            End If
             ' Strom pro Meter pro LSN
             If Ra1 > 0 Then
                 ' When MasterLoop is 0 and Ra1 is positive, this Single division yields infinity
@@ -305,6 +300,13 @@ Partial Public Class Form1
 
             ' InLoop IG und LD
             InLoop = InLoop1 * tmpCoFLoop
+            ' prüfen, ob Symmetrisch
+            If Not IsDBNull(LoopViewVolt2.Item(Loop_Row).Item("LoopSymmetrisch")) Then
+                If LoopViewVolt2.Item(Loop_Row).Item("LoopSymmetrisch") = True Then
+                    InLoop = InLoop / 2
+                    SigLoop = SigLoop / 2
+                End If
+            End If
             ' Prüfen, ob SIG+LD größer als 15V
             If InLoop + SigLoop > 15 Then
                 ' SIG voltage is cut so that SIG plus LD totals exactly 15 V, and the length is

@@ -37,6 +37,7 @@ Partial Public Class Form1
         Dim UPSEase As Integer
         Dim Bad As Boolean = False
         Dim ZentID As Long
+        Dim ReCalcArg As Boolean = ReCalc
         ' Sorting by ZentraleID makes z follow panel ID order. AddBatteries reads Batteries() at
         ' the position of the panel in ZView, also sorted by ZentraleID, so ZView and ZView2 must
         ' list the same panels in the same order. The arrays indexed by z must hold at least
@@ -45,6 +46,10 @@ Partial Public Class Form1
 
         For z As Long = 0 To ZView2.Count - 1
             a = 0
+            ' Vor, Bad and ReCalc belong to one panel and start afresh for each.
+            Vor = 0
+            Bad = False
+            ReCalc = ReCalcArg
             EmptyPSF(z) = 0
             ZentID = CLng((ZView2(z).Item(0)))
             StromView.RowFilter = "Zentrale = " & ZentID
@@ -213,8 +218,8 @@ Partial Public Class Form1
                         MsgBox(CStr(MEL) & " " & TString("MBModule"))
                     Else
                         ' Quantities are rewritten only when the unit count changed or ReCalc is
-                        ' set. Setting ReCalc to True here keeps it True for all remaining panels
-                        ' of this loop.
+                        ' set. Setting ReCalc to True here holds only for this panel; the next
+                        ' panel starts again from the caller's value.
                         If BCMViewMelder(TE).Item(5) <> BattExt Or ReCalc = True Then
                             If ReCalc = False Then
                                 Debug.WriteLine("CalcBatteries 10900 - " & BCMViewMelder(TE).Item(5) & "-" & BattExt)
@@ -501,6 +506,7 @@ Partial Public Class Form1
                 If TS = -1 Then
                     AddProduct(zID, 0, "4.998.153.244", "")
                     TS = AddBattViewMelder.Find("4.998.153.244")
+                    AddBattViewMelder(TS).Item(5) = CInt(Batt)
                 Else
                     AddBattViewMelder(TS).Item(5) = CInt(Batt)
                 End If

@@ -37,8 +37,8 @@ Partial Public Class Form1
             PLList.Clear() : PLColor.Clear()
         End If
         ' Two counting passes over the same views. Pass 0 has no row filter and counts the whole
-        ' network; pass 1 filters on this panel. Meldergruppen, Devices and mBusbyPMMB are reset
-        ' at the start of each pass, so after the loop they hold the pass 1 values. Only the
+        ' network; pass 1 filters on this panel. Meldergruppen, Devices, mBusbyPMMB, SD and GS are
+        ' reset at the start of each pass, so after the loop they hold the pass 1 values. Only the
         ' network address total from pass 0 is kept, in mBusbyPMMB_Afr. With zID = -1, pass 1
         ' filters on "Zentrale = -1", so the panel totals then come only from rows carrying that
         ' value.
@@ -48,7 +48,7 @@ Partial Public Class Form1
             Else
                 PLLoopView.RowFilter = "Zentrale = " & zID
             End If
-            Meldergruppen = 0 : Devices = 0 : mBusbyPMMB = 0
+            Meldergruppen = 0 : Devices = 0 : mBusbyPMMB = 0 : SD = 0 : GS = 0
             ' Columns 6 and 8 of each loop row feed both the group count and the address count;
             ' column 5 feeds only the device count. Example: a loop row with 10 in column 6 and 2
             ' in column 8 adds 12 to Meldergruppen and 12 to mBusbyPMMB.
@@ -126,9 +126,9 @@ Partial Public Class Form1
                 If PLView.Item(u).Item(0) = "4.998.117.576" Then mBusbyPMMB = mBusbyPMMB + PLView.Item(u).Item(5) * 2 ' 2279
                 If PLView.Item(u).Item(0) = "4.998.117.753EXP" Then mBusbyPMMB = mBusbyPMMB + PLView.Item(u).Item(5)      '1576-4
 
-                ' SD and GS are not reset between the two passes. They are used only by the EN54
-                ' hint and the FMC420RW hint at the end of the method.
-                If PLView.Item(u).Item(0) = "F.01U.012.534" Then SD = PLView.Item(u).Item(5)  '1525
+                ' SD and GS are used only by the EN54 hint and the FMC420RW hint at the end of the
+                ' method.
+                If PLView.Item(u).Item(0) = "F.01U.012.534" Then SD = SD + PLView.Item(u).Item(5)  '1525
                 If PLView.Item(u).Item(0) = "F.01U.012.535" Then SD = SD + PLView.Item(u).Item(5) ' 1525
                 If PLView.Item(u).Item(0) = "F.01U.012.534EXP" Then SD = SD + PLView.Item(u).Item(5)  '1525
                 If PLView.Item(u).Item(0) = "F.01U.012.535EXP" Then SD = SD + PLView.Item(u).Item(5) ' 1525
@@ -145,7 +145,7 @@ Partial Public Class Form1
                 If PLView.Item(u).Item(0) = "F.01U.073.324" Then mBusbyPMMB = mBusbyPMMB + PLView.Item(u).Item(5) * 2 '2508
 
                 '****************************************************
-                If PLView.Item(u).Item(0) = "F.01U.012.780" Then GS = PLView.Item(u).Item(5) '2818
+                If PLView.Item(u).Item(0) = "F.01U.012.780" Then GS = GS + PLView.Item(u).Item(5) '2818
                 If PLView.Item(u).Item(0) = "F.01U.012.709" Then GS = GS + PLView.Item(u).Item(5) '2841V1
 
                 ' The part numbers from here down to the weighted block below raise only the group
@@ -311,7 +311,8 @@ Partial Public Class Form1
                 PLList.Add("PLM1")
             End If
         Else
-            If Z <> -1 Then Overload1(Z) = False
+            ' With MontageNet checked the 2032 block above has already set the flag.
+            If Z <> -1 And MontageNet.CheckState = 0 Then Overload1(Z) = False
             For u = 0 To PLList.Count - 1
                 If PLList.Item(u) = "PLM1" Then
                     PL.ListBox1.Items.RemoveAt(u)
@@ -438,26 +439,29 @@ Partial Public Class Form1
                     PLList.Add("PLLOESCH3")
                 End If
             Else
-                For u = 0 To PLList.Count - 1
-                    If PLList.Item(u) = "PLLOESCH1" Then
-                        PL.ListBox1.Items.RemoveAt(u)
-                        PLList.RemoveAt(u)
-                        PLColor.RemoveAt(u)
-                        Exit For
-                    End If
-                    If PLList.Item(u) = "PLLOESCH2" Then
-                        PL.ListBox1.Items.RemoveAt(u)
-                        PLList.RemoveAt(u)
-                        PLColor.RemoveAt(u)
-                        Exit For
-                    End If
-                    If PLList.Item(u) = "PLLOESCH3" Then
-                        PL.ListBox1.Items.RemoveAt(u)
-                        PLList.RemoveAt(u)
-                        PLColor.RemoveAt(u)
-                        Exit For
-                    End If
-                Next
+                ' Each search removes the first of the three keys it meets, so it runs three times.
+                For iLoesch As Integer = 1 To 3
+                    For u = 0 To PLList.Count - 1
+                        If PLList.Item(u) = "PLLOESCH1" Then
+                            PL.ListBox1.Items.RemoveAt(u)
+                            PLList.RemoveAt(u)
+                            PLColor.RemoveAt(u)
+                            Exit For
+                        End If
+                        If PLList.Item(u) = "PLLOESCH2" Then
+                            PL.ListBox1.Items.RemoveAt(u)
+                            PLList.RemoveAt(u)
+                            PLColor.RemoveAt(u)
+                            Exit For
+                        End If
+                        If PLList.Item(u) = "PLLOESCH3" Then
+                            PL.ListBox1.Items.RemoveAt(u)
+                            PLList.RemoveAt(u)
+                            PLColor.RemoveAt(u)
+                            Exit For
+                        End If
+                    Next
+                Next iLoesch
             End If
 
             ' Same question as above, asked here when more than one of the "EA" parts is fitted
@@ -2181,7 +2185,7 @@ Partial Public Class Form1
                 Z = PLZView.Find(UGMZ)
 
                 For u = 0 To PLList.Count - 1
-                    If PLList.Item(u) = "HEAD" Then Exit For
+                    If PLList.Item(u) = "HEAD" Then Continue For
                     If PLList.Item(u) = "HEADMODULE" Then
                         ' The panel is shown as Z + 1, its 1-based position in PLZView sorted by
                         ' ZentraleID, and not as its ID.
@@ -2196,8 +2200,8 @@ Partial Public Class Form1
                     End If
                 Next
                 ' HEAD, HEADMODULE, HEADMODULE1 and HEADMODULE2 are added together as one group.
-                ' The search above stops at the first of them it meets, so any one already listed
-                ' prevents the group from being added again.
+                ' The search above passes HEAD and stops at the first module key it meets, so a
+                ' listed group is not added again and its HEADMODULE text is brought up to date.
                 If u = PLList.Count Then
                     PL.ListBox1.Items.Add(TString("PLHEAD"))
                     PLColor.Add("BLUE")

@@ -294,6 +294,7 @@ Partial Public Class Form1
                 If FPA1200 = False Then
                     ContextMenu1.MenuItems.Add(MenuItem2)
                     ContextMenu1.MenuItems.Add(MenuItem3)
+                    ContextMenu1.MenuItems.Add(MenuItem4)
                 End If
                 MarkContextZentrale = True
                 MarkContextZ = ZentraleID

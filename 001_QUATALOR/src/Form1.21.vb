@@ -103,6 +103,10 @@ Partial Public Class Form1
                             RemoveChildProducts(zID, 0, "4.998.137.292")
                             RemoveProduct(zID, 0, "4.998.139.498")
                             'note added 4.998.139.498
+                        ElseIf Form2.DIN.CheckState = CheckState.Checked Then
+                            RemoveProduct(zID, 0, "4.998.137.292")
+                            RemoveChildProducts(zID, 0, "4.998.137.292")
+                            RemoveProduct(zID, 0, "4.998.139.490")
                         Else
                             RemoveProduct(zID, 0, "4.998.137.292")
                             RemoveChildProducts(zID, 0, "4.998.137.292")
@@ -335,7 +339,8 @@ Partial Public Class Form1
             LoopView1.Item(Index)("AuxExtraAlarm") = Val(Form2.LSNAUXA.Text)
             LoopView1.Item(Index)("AlarmstromAux") += dif
 
-            If LoopView1.Item(Index)("AlarmstromAux") > 500 Then
+            ' The quiescent limit from FillLSNAuxR still holds, so an alarm edit does not clear it.
+            If LoopView1.Item(Index)("AlarmstromAux") > 500 Or LoopView1.Item(Index)("RuhestromAux") > 500 Then
                 LoopView1.Item(Index)("Loopvalid") = False
             Else
                 LoopView1.Item(Index)("Loopvalid") = True
@@ -556,7 +561,7 @@ Partial Public Class Form1
             CZMAlarm1 += Val(Form2.CZMAux.Text)
         End If
 
-        If Form2.CZMAux.Text <> "" Then
+        If Form2.CZMRuhe.Text <> "" Then
             CZMRuhe1 += Val(Form2.CZMRuhe.Text)
         End If
 

@@ -228,6 +228,8 @@ Partial Public Class Form1
                         exportzentrale = CStr(tmpTable.Rows(i).Item(8))
                         tmpTable.Rows(i).Item(8) = Replace(exportzentrale, "EXP", "")
                     End If
+                    ' The EA marker is looked for in column 0 again, not in the column 8 text read above.
+                    exportzentrale = CStr(tmpTable.Rows(i).Item(0))
                     If InStr(exportzentrale, "EA") > 0 Then
                         tmpTable.Rows(i).Item(0) = Replace(exportzentrale, "EA", "")
                         exportzentrale = CStr(tmpTable.Rows(i).Item(1))
@@ -287,7 +289,7 @@ Partial Public Class Form1
         Dim tmptablerow As DataRow
         Dim exportzentrale As String
         Dim tmpTable As New DataTable
-        Dim tmpTable1 As New DataTable
+        Dim tmpTable1 As New DataTable("SListe")
         Dim tmpColumn As DataColumn
         Dim tmpRow As DataRow
         Dim mypos As Integer
@@ -366,7 +368,7 @@ Partial Public Class Form1
             DstyleList1.MappingName = ""
             DstyleList.MappingName = "SListe"
             ' The combined table takes its columns from the first panel's result. If ZView is
-            ' empty, it stays a table without columns.
+            ' empty, it stays an empty "SListe" table without columns and is left unsorted.
             If mypos = 0 Then
                 tmpTable1 = dtStList.Clone
             End If
@@ -380,7 +382,7 @@ Partial Public Class Form1
             Next
         Next
         dtStView.Table = tmpTable1
-        dtStView.Sort = "Zentrale"
+        If tmpTable1.Columns.Count > 0 Then dtStView.Sort = "Zentrale"
 
         Stückliste.DataSource = dtStView
     End Sub

@@ -121,6 +121,7 @@ Partial Public Class Form1
         Catch e As Exception
             ErrInfo = e.Message
         Finally
+            If Not oSubKey Is Nothing Then oSubKey.Close()
             ' Runs even after an exception. The generic text is set only when no error text exists
             ' and the value is empty, so a non-empty ErrInfo passed in is kept.
             If ErrInfo = "" And Value = "" Then
@@ -295,6 +296,7 @@ Partial Public Class Form1
         e.Graphics.ResetTransform()
         rectBrush.Dispose()
         txtBrush.Dispose()
+        sf.Dispose()
 
     End Sub
 
@@ -343,6 +345,8 @@ Partial Public Class Form1
             sPointer = 0 '0 ist der erst treffer
         End If
         sString = UCase(sString)
+        ' The typed text is kept before the reformatting below, so repeating it finds it again.
+        oldSearch = sString
         Dim Row As Integer
         Dim i As Integer
         '2.0.1685.22002
@@ -439,7 +443,6 @@ Partial Public Class Form1
                 End If
             End If
         End If
-        oldSearch = sString
 
     End Sub
     ''' <summary>
@@ -571,8 +574,9 @@ Public Class DListbox
     ''' Draws straight onto the window outside the paint cycle, so the next repaint erases the line.
     ''' </summary>
     Public Sub DrawVisualQue(ByVal color As Color, ByRef rectangle As Rectangle)
-        Dim g As Graphics = Graphics.FromHwnd(Handle)
-        g.DrawLine(New Pen(color), rectangle.X, Me.lastLine, rectangle.Width, Me.lastLine)
+        Using g As Graphics = Graphics.FromHwnd(Handle), p As New Pen(color)
+            g.DrawLine(p, rectangle.X, Me.lastLine, rectangle.Width, Me.lastLine)
+        End Using
     End Sub
 
     Protected Overrides Sub OnDrawItem(ByVal e As DrawItemEventArgs)
@@ -600,6 +604,7 @@ Public Class DataGridOutTextBoxColumn
     Inherits DataGridTextBoxColumn
 
     Protected Overrides Sub Paint(ByVal g As System.Drawing.Graphics, ByVal bounds As System.Drawing.Rectangle, ByVal source As System.Windows.Forms.CurrencyManager, ByVal rowNum As Integer, ByVal backBrush As System.Drawing.Brush, ByVal foreBrush As System.Drawing.Brush, ByVal alignToRight As Boolean)
+        Dim gridBack As Brush = backBrush, gridFore As Brush = foreBrush
         Try
             backBrush = New SolidBrush(Form1.BlauHell.Color)
             foreBrush = New SolidBrush(Form1.BlauMarine.Color)
@@ -609,7 +614,9 @@ Public Class DataGridOutTextBoxColumn
             ' Called from Finally so the cell is still painted with the incoming brushes if
             ' building the blue ones fails.
             MyBase.Paint(g, bounds, source, rowNum, backBrush, foreBrush, alignToRight)
-
+            ' Only the blue brushes built here are disposed, not the grid's own.
+            If Not backBrush Is gridBack Then backBrush.Dispose()
+            If Not foreBrush Is gridFore Then foreBrush.Dispose()
         End Try
     End Sub
 

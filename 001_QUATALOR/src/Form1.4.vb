@@ -137,12 +137,12 @@ Partial Public Class Form1
         End Try
     End Sub
     Private Sub InitFirebase()
+        Dim CfirebaseConnection As OleDbConnection
         Try
             Dim connString As String = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Application.StartupPath & "\data\firebase6.mdb" & ";Jet OLEDB:Database Password=<password>;"
 
             Dim newRow As DataRow
             Dim newProduct As DataRow
-            Dim CfirebaseConnection As OleDbConnection
 
             Dim MelderidCol As DataColumn
             Dim ACCidCol As DataColumn
@@ -283,8 +283,9 @@ Partial Public Class Form1
             Me.ADDProducts.Table = Products
 
         Catch e As Exception
+            If CfirebaseConnection IsNot Nothing Then CfirebaseConnection.Close()
             Debug.WriteLine(Err.Description)
-            MsgBox(Err.GetException)
+            MsgBox(e.Message)
         End Try
 
     End Sub

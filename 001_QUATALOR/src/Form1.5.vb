@@ -18,6 +18,7 @@ Partial Public Class Form1
         format.FormatFlags = StringFormatFlags.LineLimit
         ' A fresh bitmap the size of the whole window is used for every paint. The frame is built
         ' off-screen and copied in one call at the end, so partial drawing never shows.
+        If MainBackbuffer IsNot Nothing Then MainBackbuffer.Dispose()
         MainBackbuffer = New Bitmap(Me.Width, Me.Height)
         g = Graphics.FromImage(MainBackbuffer)
 
@@ -88,7 +89,9 @@ Partial Public Class Form1
         textSize = e.Graphics.MeasureString(sProjektName, drawFontGross, layoutSize, format, nextempty2, i)
 
         g.DrawImage(LogoIxdalin, Logo)
-        g.DrawString("2.5", New Font("Arial Black", 60), New SolidBrush(Color.FromArgb(250, 250, 250)), 60, 0)
+        Using versionFont As New Font("Arial Black", 60), versionBrush As New SolidBrush(Color.FromArgb(250, 250, 250))
+            g.DrawString("2.5", versionFont, versionBrush, 60, 0)
+        End Using
         If SubMenuChoice = 0 Then
             g.DrawImage(Banner, Balken2)
         Else
@@ -198,8 +201,10 @@ Partial Public Class Form1
             g.DrawLine(SubMenuLines, 22 + iii, 0, 22 + iii, CellHeight)
         Next i1
         g.DrawString(Date.Now.ToShortDateString, drawFontTopMenu, BlauMarine, width2 - 95, 5)
-        ' Only the bitmap Graphics is disposed here. e.Graphics belongs to the paint event.
+        ' Only the bitmap Graphics and the StringFormat are disposed here. e.Graphics belongs to
+        ' the paint event.
         g.Dispose()
+        format.Dispose()
         e.Graphics.DrawImageUnscaled(MainBackbuffer, 0, 0) 'Hintergrund zeichnen
     End Sub
 

@@ -253,6 +253,8 @@ Partial Public Class Form1
             myPenhell.Color = Color.White
         End If
         e.Graphics.DrawRectangle(myPenhell, e.Bounds.X + 2, e.Bounds.Y + 2, e.Bounds.Width - 4, e.Bounds.Height - 4)
+        myPenhell.Dispose()
+        myPenRed.Dispose()
 
     End Sub
 
@@ -304,14 +306,14 @@ Partial Public Class Form1
         Dim indexOfItemUnderMouseToMove As Integer = ListBox1.IndexFromPoint(New Point(e.X, e.Y))
         If XStep <> "Zentrale" Then
             If ((e.Button And MouseButtons.Left) = MouseButtons.Left) AndAlso _
-                (indexOfItemUnderMouseToMove <> ListBox1.dragItemIndex) Then
+                (indexOfItemUnderMouseToMove <> ListBox1.dragItemIndex) AndAlso (ListBox1.dragItemIndex > -1) Then
                 Dim myDragDropEffects As System.Windows.Forms.DragDropEffects
 
                 ' Startet DragDrop mit Copy und Move
                 ' und weist das Ergebnis myDragDropEffects zu
                 ListBox1.dropIndex = -1
                 ' dragItemIndex comes from IndexFromPoint in MouseDown and is -1 when the press
-                ' was below the last entry.
+                ' was below the last entry; then no entry is dragged here.
                 Dim PString As String = ListBox1.Items.Item(ListBox1.dragItemIndex).ToString
 
                 myDragDropEffects = MyBase.DoDragDrop(PString, DragDropEffects.Copy Or DragDropEffects.Move)
@@ -416,7 +418,9 @@ Partial Public Class Form1
             Prop.Pnummer.Text = pn
             Prop.PName.Text = LangProd
             Prop.Beschr.Text = Benennung
+            Dim oldImage As System.Drawing.Image = Prop.Picture1.Image
             Prop.Picture1.Image = Nothing
+            If oldImage IsNot Nothing Then oldImage.Dispose()
             ' Column 3 holds the picture bytes. An empty array leaves the picture box cleared.
             If Not IsDBNull(DVProducts.Item(iii).Item(3)) Then
 
@@ -427,8 +431,10 @@ Partial Public Class Form1
                 If (CObj(ms.length) <> 0) Then
                     ' Image.FromStream needs its stream for the image's lifetime, so a Bitmap copy
                     ' is stored instead of the stream-backed image.
-                    Dim bmp As New System.Drawing.Bitmap(System.Drawing.Image.FromStream(ms))
-                    Prop.Picture1.Image = bmp
+                    Using streamImage As System.Drawing.Image = System.Drawing.Image.FromStream(ms)
+                        Dim bmp As New System.Drawing.Bitmap(streamImage)
+                        Prop.Picture1.Image = bmp
+                    End Using
                 End If
             End If
         Catch

@@ -18,6 +18,8 @@ Partial Public Class Form1
         If e.Effect = DragDropEffects.Move OrElse e.Effect = DragDropEffects.Copy Then
             Dim p As Point = ListBox1.PointToClient(New Point(e.X, e.Y))
             Dim Index As Integer = ListBox1.IndexFromPoint(p)
+            ' Below the last item, where DragOver draws the line under it, the drop goes to the end.
+            If Index < 0 Then Index = ListBox1.Items.Count - 1
             If Index > -1 AndAlso Index < ListBox1.Items.Count Then
                 Dim indexSource As Integer = CType(e.Data.GetData(GetType(Integer)), Integer)
                 Debug.WriteLine("OP: " & indexSource & " - index = " & Index)

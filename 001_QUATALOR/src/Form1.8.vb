@@ -10,6 +10,10 @@ Imports DataSetHelper
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
+    ' Set while a paint error is reported and until a paint succeeds, so the repaints that follow
+    ' the message box do not report the same error again.
+    Private PlanPaintError As Boolean
+
     ''' <summary>
     ''' Paints the panel of the selected tab and its loops. It also rebuilds the hit rectangles
     ''' Zentrale, Modules, LLoop, LFeuer, LErweit, LGLT and FMRect for that panel.
@@ -57,6 +61,8 @@ Partial Public Class Form1
 
                 gr.DrawRectangle(MyPen, 20, 40 + Offset, 100, 156)
                 gr.DrawString(TString("F2Label1"), drawFont, Brushes.Gainsboro, ZBox, miFormat)
+                MyPen.Dispose()
+                miFormat.Dispose()
             End If
 
             If ZView.Count > 0 Then
@@ -643,8 +649,10 @@ Partial Public Class Form1
 
                     If ModuleStype = "LSN" Then
                         ModuleColor = Moongreen
-                    ElseIf ModuleStype = "NZM" Then
+                    ElseIf ModuleStype = "NZM" OrElse ModuleStype = "CZM" Then
                         ModuleColor = BlauHell
+                    ElseIf ModuleStype = "BCM" Then
+                        ModuleColor = Brushes.Orange
                     Else
                         ModuleColor = Brushes.Yellow
                     End If
@@ -803,11 +811,16 @@ Partial Public Class Form1
             Else
                 Plan.Height = 536
             End If
+            myFormat.Dispose()
+            PlanPaintError = False
 
         Catch
             ' Any exception stops painting at that point. The rest is not drawn and Plan.Height is
-            ' not updated.
-            MsgBox("Plan.Paint Error " & Err.Description & vbCrLf & Err.GetException().StackTrace)
+            ' not updated. The error is shown once until a paint succeeds again.
+            If Not PlanPaintError Then
+                PlanPaintError = True
+                MsgBox("Plan.Paint Error " & Err.Description & vbCrLf & Err.GetException().StackTrace)
+            End If
         End Try
 
     End Sub

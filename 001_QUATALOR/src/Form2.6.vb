@@ -11,6 +11,7 @@ Partial Public Class Form2
             Dim pen As New Drawing.Pen(Drawing.Color.Gray)
             pen.Width = 5
             e.Graphics.DrawRectangle(pen, e.Bounds)
+            pen.Dispose()
             e.DrawFocusRectangle()
         End If
     End Sub
@@ -403,7 +404,7 @@ Partial Public Class Form2
     ''' new one.
     ''' </summary>
     Private Sub LSNStiche_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles LSNStiche.Enter
-        LSNSticheOld = CType(LSNStiche.Text, Integer)
+        LSNSticheOld = CInt(Val(LSNStiche.Text))
     End Sub
 
     Private Sub LSNStiche_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles LSNStiche.Leave
@@ -412,15 +413,15 @@ Partial Public Class Form2
         ' second call then gets an old value equal to the new one.
         Form1.DefInstance.FillStiche(LSNSticheOld)
         ' This runs after a Leave, and also after Enter in the key-down handler below; an empty
-        ' field counts as 0.
-        LSNSticheOld = CType(LSNStiche.Text, Integer)
+        ' or non-numeric field counts as 0.
+        LSNSticheOld = CInt(Val(LSNStiche.Text))
     End Sub
 
     Private Sub LSNStiche_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles LSNStiche.KeyDown
         If e.KeyCode = Keys.Enter Then
             If LSNStiche.Text = "" Then LSNStiche.Text = 0
             Form1.DefInstance.FillStiche(LSNSticheOld)
-            LSNSticheOld = CType(LSNStiche.Text, Integer)
+            LSNSticheOld = CInt(Val(LSNStiche.Text))
         End If
     End Sub
 

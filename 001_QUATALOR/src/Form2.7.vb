@@ -133,7 +133,7 @@ Partial Public Class Form2
 
             ' Any key that reaches dialog processing marks the entries as typed by hand.
             Form1.ManualInput = True
-
+            Return MyBase.ProcessDialogKey(keyData)
         End Function
 
 
@@ -177,6 +177,7 @@ Public Class DataGridColoredTextBoxColumn
 
 
     Protected Overrides Sub Paint(ByVal g As System.Drawing.Graphics, ByVal bounds As System.Drawing.Rectangle, ByVal source As System.Windows.Forms.CurrencyManager, ByVal rowNum As Integer, ByVal backBrush As System.Drawing.Brush, ByVal foreBrush As System.Drawing.Brush, ByVal alignToRight As Boolean)
+        Dim gridBack As Brush = backBrush, gridFore As Brush = foreBrush
         Try
             ' These brushes replace the ones passed in. If reading the colours fails, Finally
             ' still paints with the original brushes.
@@ -186,6 +187,9 @@ Public Class DataGridColoredTextBoxColumn
             Debug.WriteLine("Override Paint")
         Finally
             MyBase.Paint(g, bounds, source, rowNum, backBrush, foreBrush, alignToRight)
+            ' Only the brushes built here are disposed, not the grid's own.
+            If Not backBrush Is gridBack Then backBrush.Dispose()
+            If Not foreBrush Is gridFore Then foreBrush.Dispose()
         End Try
 
     End Sub

@@ -15,9 +15,10 @@ Public Class Prop
   Dim drawFontMittel As New Font("Tahoma", rsize, FontStyle.Regular)
 
     Private Sub Prop_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        ' The fixed 384 by 384 size replaces the designer size; the painted bands from 300 to 357
-        ' fit inside it.
+        ' The fixed width of 384 replaces the designer size; the client area is 357 high, so the
+        ' painted bands from 300 to 357 end at its bottom edge, whatever the frame takes.
         Me.Size = New Size(384, 384)
+        Me.ClientSize = New Size(Me.ClientSize.Width, 357)
         Product.BackColor = Form1.GrauHell.Color
         PName.BackColor = Form1.GrauHell.Color
         Pnummer.BackColor = Form1.GrauHell.Color

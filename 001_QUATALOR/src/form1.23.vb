@@ -190,6 +190,8 @@ Partial Public Class Form1
                         RemoveProduct(Zentrale, 0, "4.998.137.280")
                         If Form2.Neunzehnzoll.CheckState = 1 Then
                             RemoveProduct(Zentrale, 0, "4.998.139.498")
+                        ElseIf Form2.DIN.CheckState = 1 Then
+                            RemoveProduct(Zentrale, 0, "4.998.139.490")
                         Else
                             RemoveProduct(Zentrale, 0, "4.998.137.296")
                         End If
@@ -210,10 +212,12 @@ Partial Public Class Form1
                         RemoveProduct(Zentrale, 0, "F.01U.500.374")
                         RemoveProduct(Zentrale, 0, "F.01U.500.374")
                         RemoveProduct(Zentrale, 0, PanelController)
-                        ' As with the single set, the Neunzehnzoll box decides whether 139.498 or
-                        ' 137.296 is removed.
+                        ' As with the single set, the Neunzehnzoll and DIN boxes decide whether
+                        ' 139.498, 139.490 or 137.296 is removed.
                         If Form2.Neunzehnzoll.CheckState = 1 Then
                             RemoveProduct(Zentrale, 0, "4.998.139.498")
+                        ElseIf Form2.DIN.CheckState = 1 Then
+                            RemoveProduct(Zentrale, 0, "4.998.139.490")
                         Else
                             RemoveProduct(Zentrale, 0, "4.998.137.296")
                         End If
@@ -423,11 +427,11 @@ Partial Public Class Form1
         Dim ZentraleIndex As Integer = ZentraleCurrencyManager.Position
         ZView.Sort = "ZentraleID"
         Zentrale = ZView.Item(ZentraleIndex).Item(0)
-        FlushView.RowFilter = "Zentrale = " & Zentrale
+        NZZView.RowFilter = "Zentrale = " & Zentrale
         ' With DIN checked, wall mounting swaps 137.296 to .298 for 139.498 to .500. Other
         ' mounting swaps only 137.296, replacing it with F.01U.512.514.
         If Form2.DIN.Checked = True Then
-            FlushView.Sort = "MelderID"
+            NZZView.Sort = "MelderID"
             If Wandmontage Then
                 row = NZZView.Find("4.998.137.296")
                 If row <> -1 Then
@@ -482,6 +486,14 @@ Partial Public Class Form1
                 For lauf = 0 To NZZView.Item(row).Item(5) - 1
                     RemoveProduct(Zentrale, 0, "4.998.139.500")
                     AddProduct(Zentrale, 0, "4.998.137.298", "")
+                Next
+            End If
+            ' The flush frame that other mounting swapped in for 137.296 is swapped back.
+            row = NZZView.Find("F.01U.512.514")
+            If row <> -1 Then
+                For lauf = 0 To NZZView.Item(row).Item(5) - 1
+                    RemoveProduct(Zentrale, 0, "F.01U.512.514")
+                    AddProduct(Zentrale, 0, "4.998.137.296", "")
                 Next
             End If
             ZView.Item(ZentraleIndex).Item("ZentraleFlush") = False

@@ -61,6 +61,7 @@ Public Class splash
         System.Threading.Thread.CurrentThread.CurrentUICulture = New System.Globalization.CultureInfo("de", False)
         System.Threading.Thread.CurrentThread.CurrentCulture = New System.Globalization.CultureInfo("de-DE", False)
         LanguageFlag = "DE"
+        Timer1.Stop()
         Form1.DefInstance.Show()
         ' Hide rather than Close, so the Application.Run loop keeps running.
         Me.Hide()
@@ -70,6 +71,7 @@ Public Class splash
         System.Threading.Thread.CurrentThread.CurrentUICulture = New System.Globalization.CultureInfo("en", False)
         System.Threading.Thread.CurrentThread.CurrentCulture = New System.Globalization.CultureInfo("en-US", False)
         LanguageFlag = "EN"
+        Timer1.Stop()
         Form1.DefInstance.Show()
         Me.Hide()
     End Sub
@@ -96,6 +98,7 @@ Public Class splash
         ' Form1.DPI takes the vertical DPI of this form's graphics.
         Dim g As Graphics = Me.CreateGraphics
         Form1.DPI = g.DpiY
+        g.Dispose()
     End Sub
 
 
@@ -103,6 +106,7 @@ Public Class splash
     ''' Leaves both cultures and LanguageFlag unchanged.
     ''' </summary>
     Private Sub Weiter()
+        Timer1.Stop()
         Form1.DefInstance.Show()
         Me.Hide()
     End Sub
@@ -117,6 +121,7 @@ Public Class splash
 
     ''' <summary>
     ''' Timer1 is enabled at design time with 4000 ms, so Form1 opens without a language choice.
+    ''' Opening Form1 stops it, so this runs once.
     ''' </summary>
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
         Weiter()

@@ -417,9 +417,11 @@ Partial Public Class QUATALORLanguageEditorForm
         Try
             objConn.Open()
             daTrans.Update(MainDataSet, "Trans")
-            objConn.Close()
         Catch
             MsgBox(Err.Description & " " & Err.Erl)
+        Finally
+            ' Closed also after a failed update, so the next save can open it again.
+            objConn.Close()
         End Try
     End Sub
 
