@@ -50,6 +50,15 @@ Public Class EditorTests
         Return ds.Tables("Trans").Select("ID = '" & id & "'")(0)(column)
     End Function
 
+    ''' <summary>Runs an SQL statement on the database file through a new connection, as another user would.</summary>
+    Private Sub DbRun(ByVal sql As String)
+        Dim asm As Reflection.Assembly = f.GetType.Assembly
+        Dim conn As Object = Activator.CreateInstance(asm.GetType("System.Data.OleDb.OleDbConnection"), GetPrivate(f, "sConnectionString"))
+        conn.Open()
+        Activator.CreateInstance(asm.GetType("System.Data.OleDb.OleDbCommand"), sql, conn).ExecuteNonQuery()
+        conn.Close()
+    End Sub
+
     ''' <summary>One of the editor's controls (Friend).</summary>
     Private Function C(ByVal name As String) As Object
         Return GetPrivate(f, name)
@@ -102,6 +111,28 @@ Public Class EditorTests
         Assert.Equal(old & " (edited)", DbText(id, "EN"))
         QUATALORLangaugeEditor.QUATALORLanguageEditorForm.dtTrans.Select("ID = '" & id & "'")(0)("EN") = old
         CallPrivate(f, "goUp")
+        Assert.Equal(old, DbText(id, "EN"))
+    End Sub
+
+    <Fact>
+    Public Sub SaveAfterAFailedSaveReachesTheFile()
+        StartEditor("EN")
+        Dim id As String = Row()("ID")
+        Dim old As String = Row()("EN")
+        Dim sqlOld As String = "'" & old.Replace("'", "''") & "'"
+        ' Another user changes the entry meanwhile, so the editor's save of it fails with a message.
+        DbRun("UPDATE Trans SET EN = 'other' WHERE ID = '" & id & "'")
+        C("TranslationBox").Focus()
+        C("TranslationBox").Text = old & " (edited)"
+        C("bDown").Focus()
+        Assert.NotEqual(0, Boxes(Sub() CallPrivate(f, "goDown")))
+        Assert.Equal("other", DbText(id, "EN"))
+        ' Once the change is undone, the next save reaches the file.
+        DbRun("UPDATE Trans SET EN = " & sqlOld & " WHERE ID = '" & id & "'")
+        Assert.Equal(0, Boxes(Sub() CallPrivate(f, "goUp")))
+        Assert.Equal(old & " (edited)", DbText(id, "EN"))
+        QUATALORLangaugeEditor.QUATALORLanguageEditorForm.dtTrans.Select("ID = '" & id & "'")(0)("EN") = old
+        CallPrivate(f, "goDown")
         Assert.Equal(old, DbText(id, "EN"))
     End Sub
 

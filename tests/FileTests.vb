@@ -1,5 +1,6 @@
 Imports System.IO
 Imports System.Reflection
+Imports System.Text.RegularExpressions
 
 ''' <summary>
 ''' Project files, default settings and exit, through Form1's own code: Open (LoadFile), Import
@@ -31,6 +32,13 @@ Public Class FileTests
             "<ProjectMountingExtra>0</ProjectMountingExtra><ProjectMountingNZZ>0</ProjectMountingNZZ><ProjectMountingNET>1</ProjectMountingNET><ProjectMountingRing>1</ProjectMountingRing><ProjectFPA1200>0</ProjectFPA1200><ProjectEN54>1</ProjectEN54></Project></DSet>"
         Dim fn As String = Path.Combine(Dir, name & ".QUATALOR")
         File.WriteAllText(fn, xml)
+        Return fn
+    End Function
+
+    ''' <summary>ProjectFile with every match of pattern replaced.</summary>
+    Private Function Edited(ByVal name As String, ByVal pattern As String, ByVal replacement As String) As String
+        Dim fn As String = ProjectFile(name)
+        File.WriteAllText(fn, Regex.Replace(File.ReadAllText(fn), pattern, replacement))
         Return fn
     End Function
 
@@ -144,6 +152,52 @@ Public Class FileTests
     End Sub
 
     <Fact>
+    Public Sub ImportThatFailsKeepsTheDesignOpenBefore()
+        Dim f = StartForm1()
+        Answer(Sub() CallPrivate(f, "LoadFile", ProjectFile("first")))
+        Dim melder As Integer = T(f, "tMelder").Rows.Count
+        ' An empty Project table fails before the new tab is made; a detector row without its
+        ' loop fails after the tab and the panel rows were added.
+        For Each broken As String In {Edited("noproject", "<Project>.*</Project>", ""), Edited("noloop", "<Loop>7</Loop>", "")}
+            Dim seen = Answer(Sub() CallPrivate(f, "ImportFile", broken))
+            Assert.Equal(CallPrivate(f, "TString", "ErrorFile"), seen.Last)
+            Assert.Equal(1, T(f, "tZentrale").Rows.Count)
+            Assert.Equal(1, GetPrivate(f, "TabControl1").TabPages.Count)
+            Assert.Equal(melder, T(f, "tMelder").Rows.Count)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub OldBatteryModuleIsAdjustedOnYes()
+        Dim f = StartForm1()
+        ' The panel's module as older files name it; the file has no 4.998.137.261 row.
+        Dim fn As String = Edited("oldbcm", "BCM-0000-B</LoopType>", "BCM 0000 A</LoopType>")
+        Dim seen = Answer(Sub() CallPrivate(f, "LoadFile", fn), accept:=True)
+        Assert.Equal({CallPrivate(f, "TString", "F1OLDBCM")}, seen)
+        Assert.Equal(1, T(f, "tZentrale").Rows.Count)
+        Assert.Equal("BCM-0000-B", T(f, "tLoops").Select("LoopNR = 6")(0)("LoopType"))
+    End Sub
+
+    <Fact>
+    Public Sub FirstSaveIntoAnEmptyProjectTableKeepsTheSettings()
+        Dim f = StartForm1()
+        ' A file without a Project row fails to load and leaves tProject empty.
+        Answer(Sub() CallPrivate(f, "LoadFile", Edited("noproject", "<Project>.*</Project>", "")))
+        Assert.Equal(0, T(f, "tProject").Rows.Count)
+        CallPrivate(f, "MontageClicked", GetPrivate(f, "MontageWand"), EventArgs.Empty)
+        Assert.True(GetPrivate(f, "CheckEN54").Checked)
+        Dim fn As String = Path.Combine(Dir, "firstsave.QUATALOR")
+        File.Delete(fn)
+        SetPrivate(f, "QUATALORFilename", fn)
+        CallPrivate(f, "Speichern", False)
+
+        Dim g = StartForm1()
+        Assert.Empty(Answer(Sub() CallPrivate(g, "LoadFile", fn)))
+        Assert.True(GetPrivate(g, "MontageWand").Checked)
+        Assert.True(GetPrivate(g, "CheckEN54").Checked)
+    End Sub
+
+    <Fact>
     Public Sub NewClearsTheProjectBackToTheDefaults()
         Dim f = StartForm1()
         Dim standby As String = GetPrivate(f, "StandbyText").Text
@@ -165,8 +219,13 @@ Public Class FileTests
         Dim before As String = File.ReadAllText(setfname.Replace("\", "/"))
         Try
             GetPrivate(f, "StandbyText").Text = "48"
+            ' MICC, ticked on a frame-mounted panel.
+            CallPrivate(f, "MontageExtraClicked", GetPrivate(f, "MontageMICC"), EventArgs.Empty)
+            Assert.True(GetPrivate(f, "MontageRahmen").Checked)
             CallPrivate(f, "SaveButtonClicked", GetPrivate(f, "SaveButton"), EventArgs.Empty)
-            Assert.Equal("48", GetPrivate(StartForm1(), "StandbyText").Text)
+            Dim g = StartForm1()
+            Assert.Equal("48", GetPrivate(g, "StandbyText").Text)
+            Assert.True(GetPrivate(g, "MontageMICC").Checked)
         Finally
             File.WriteAllText(setfname.Replace("\", "/"), before)
         End Try

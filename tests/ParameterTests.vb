@@ -1,5 +1,6 @@
 ''' <summary>
-''' The parameter page (shared/JOBS.md 22-27) and the cable-length calculator (74-76).
+''' The parameter page (shared/JOBS.md 22-27) and the cable-length calculator (74-76), with the
+''' battery and housing parts the panels get from them.
 ''' </summary>
 Public Class ParameterTests
 
@@ -11,17 +12,29 @@ Public Class ParameterTests
         Return CType(GetPrivate(f, "tProject"), DataTable).Rows(0)
     End Function
 
-    ' One panel with a 500 mA quiescent load, placed through the program's own AddZentrale.
-    Private Function PanelWithLoad(ByVal f As Object) As Long
+    ' One panel with a quiescent load of mA (500 unless told), placed through the program's own AddZentrale.
+    Private Function PanelWithLoad(ByVal f As Object, Optional ByVal mA As Integer = 500) As Long
         Dim zID As Long = f.AddZentrale(0)
         Dim t As DataTable = GetPrivate(f, "tMelder")
         Dim r As DataRow = t.NewRow
         r("MelderID") = "LOAD" : r("MelderName") = "LOAD" : r("MelderText") = "LOAD" : r("Art") = "Zubehör"
         r("Zentrale") = zID : r("Loop") = 0 : r("MelderAnzahl") = 1
-        r("Ruhestrom") = 500 : r("Alarmstrom") = 500 : r("RuhestromAux") = 0 : r("AlarmstromAux") = 0
+        r("Ruhestrom") = mA : r("Alarmstrom") = mA : r("RuhestromAux") = 0 : r("AlarmstromAux") = 0
         r("Hide") = False : r("HideAnzahl") = 0
         t.Rows.Add(r)
         Return zID
+    End Function
+
+    ' The load row PanelWithLoad placed on panel zID.
+    Private Function LoadRow(ByVal f As Object, ByVal zID As Long) As DataRow
+        Return CType(GetPrivate(f, "tMelder"), DataTable).Select("Zentrale = " & zID & " AND MelderID = 'LOAD'")(0)
+    End Function
+
+    ' Count of ID on panel zID outside the loops (0 if absent).
+    Private Function Anzahl(ByVal f As Object, ByVal zID As Long, ByVal ID As String) As Integer
+        Dim rows() As DataRow = CType(GetPrivate(f, "tMelder"), DataTable).Select("Zentrale = " & zID & " AND Loop = 0 AND MelderID = '" & ID & "'")
+        If rows.Length = 0 Then Return 0
+        Return rows(0)("MelderAnzahl")
     End Function
 
     <Fact>
@@ -40,6 +53,73 @@ Public Class ParameterTests
         Ctl(f, "StandbyText").Text = "72"
         Assert.Equal("72", Project(f)("ProjectStandby"))
         Assert.True(GetPrivate(f, "Batteries")(0) > shortTime)
+    End Sub
+
+    <Fact>
+    Public Sub EachPanelGetsItsOwnBatteryParts()
+        Dim f = StartForm1()
+        Dim z1 As Long = PanelWithLoad(f, 1000)
+        Dim z2 As Long = PanelWithLoad(f, 1000)
+        ' 1000 mA for 30 h need four 12 Ah batteries, two battery modules, on both panels.
+        Ctl(f, "BatVarAh").Text = "12"
+        Assert.Equal(2, Anzahl(f, z1, "F.01U.081.384"))
+        Assert.Equal(2, Anzahl(f, z2, "F.01U.081.384"))
+
+        ' 10 A on panel 1 need more than 16 batteries; panel 2 is not overloaded by that.
+        LoadRow(f, z1)("Ruhestrom") = 10000
+        Boxes(Sub() CallPrivate(f, "CalcBatteries", True))
+        Assert.True(GetPrivate(f, "Overload")(0))
+        Assert.False(GetPrivate(f, "Overload")(1))
+
+        ' A wall panel with three extensions whose load grows to 2500 mA: four 24 Ah batteries,
+        ' two brackets.
+        Dim g = StartForm1()
+        CallPrivate(g, "MontageClicked", Ctl(g, "MontageWand"), EventArgs.Empty)
+        Dim zw As Long = PanelWithLoad(g, 0)
+        SetPrivate(g, "MarkContextZentrale", True)
+        For i As Integer = 1 To 3
+            g.ZentraleErweitern(zw)
+        Next
+        Assert.Equal(0, Anzahl(g, zw, "4.998.153.244"))
+        LoadRow(g, zw)("Ruhestrom") = 2500
+        CallPrivate(g, "CalcBatteries", False)
+        Assert.Equal(4, GetPrivate(g, "Batteries")(0))
+        Assert.Equal(2, Anzahl(g, zw, "4.998.153.244"))
+    End Sub
+
+    <Fact>
+    Public Sub DINFrontPlatesFollowRedundancyExtensionsAndTheDINBox()
+        Dim f = StartForm1()
+        Dim z1 As Long = f.AddZentrale(0)
+        Dim z2 As Long = f.AddZentrale(0)
+        Dim DIN As CheckBox = GetPrivate(GetPrivate(f, "Form2"), "DIN")
+        ' DIN on panel 2 swaps its 4.998.137.296 for 4.998.139.490; the redundant supply and an
+        ' extension add one more each and take it away again.
+        CallPrivate(f, "ZentraleProperties", z2, False, 0)
+        f.SwitchDINcheck()
+        Assert.Equal(1, Anzahl(f, z2, "4.998.139.490"))
+        f.SwitchRedundanz(1)
+        Assert.Equal(2, Anzahl(f, z2, "4.998.139.490"))
+        f.SwitchRedundanz(0)
+        Assert.Equal(1, Anzahl(f, z2, "4.998.139.490"))
+        SetPrivate(f, "MarkContextZentrale", True)
+        f.ZentraleErweitern(z2)
+        Assert.Equal(2, Anzahl(f, z2, "4.998.139.490"))
+        f.ZentraleVerkleinern(z2)
+        Assert.Equal(1, Anzahl(f, z2, "4.998.139.490"))
+
+        ' SwitchFlush on panel 1, now shown: the DIN box swaps its 4.998.137.296 for
+        ' F.01U.512.514 and back.
+        CallPrivate(f, "ZentraleProperties", z1, False, 0)
+        DIN.Checked = True
+        f.SwitchFlush()
+        Assert.Equal(1, Anzahl(f, z1, "F.01U.512.514"))
+        Assert.Equal(0, Anzahl(f, z1, "4.998.137.296"))
+        DIN.Checked = False
+        f.SwitchFlush()
+        Assert.Equal(0, Anzahl(f, z1, "F.01U.512.514"))
+        Assert.Equal(1, Anzahl(f, z1, "4.998.137.296"))
+        Assert.Equal(1, Anzahl(f, z2, "4.998.139.490"))
     End Sub
 
     <Fact>

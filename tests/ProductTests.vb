@@ -12,7 +12,7 @@ Public Class ProductTests
         GoToStep(f, Schritt)
         Dim dv As DataView = GetPrivate(f, "DVProducts")
         Dim i As Integer = 0
-        While Schritt > 2 AndAlso dv(i)(0) <> ID
+        While ID <> "" AndAlso dv(i)(0) <> ID
             i += 1
         End While
         SetPrivate(f, "PlanDragSource", "Listbox")
@@ -253,6 +253,11 @@ Public Class ProductTests
         Assert.Equal(3, r("AuxExtraCZM"))
         Assert.Equal(22.0F, CSng(r("RuhestromAux")))
         Assert.Equal(180.0F, CSng(r("AlarmstromAux")))
+        ' The quiescent extra counts also while the alarm extra box is empty.
+        C(f, "CZMAux").Text = ""
+        C(f, "CZMRuhe").Text = "50"
+        C(f, "Line3").Checked = True
+        Assert.Equal(83.0F, CSng(r("RuhestromAux")))
     End Sub
 
     <Fact>
@@ -266,7 +271,10 @@ Public Class ProductTests
         C(f, "LSNGLT").Text = "100"
         f.FillGLT()
         Assert.Equal(1500, Schleife(f, 2)("maxLength"))
+        ' Symmetric wiring halves the whole loop voltage (LD and SIG).
+        Dim U As Single = Schleife(f, 2)("LoopSpannung")
         C(f, "CheckSymmetry").Checked = True
+        Assert.Equal(U / 2, CSng(Schleife(f, 2)("LoopSpannung")), 4)
         C(f, "CheckATEX").Checked = True
         Assert.True(Schleife(f, 2)("LoopSymmetrisch"))
         Assert.True(Schleife(f, 2)("LoopATEX"))
@@ -285,6 +293,19 @@ Public Class ProductTests
         f.FillStiche(0)
         Assert.Equal(2, Anzahl(f, "F.01U.096.884", 2))
         Assert.Equal(2, Schleife(f, 2)("LoopStiche"))
+        ' Text that is no number counts as 0 stubs when the box is entered, left or confirmed.
+        Dim F2 As Object = GetPrivate(f, "Form2")
+        CallPrivate(F2, "LSNStiche_Enter", F2, EventArgs.Empty)
+        C(f, "LSNStiche").Text = "abc"
+        CallPrivate(F2, "LSNStiche_Leave", F2, EventArgs.Empty)
+        Assert.Equal(0, Anzahl(f, "F.01U.096.884", 2))
+        CallPrivate(F2, "LSNStiche_Enter", F2, EventArgs.Empty)
+        C(f, "LSNStiche").Text = "1"
+        CallPrivate(F2, "LSNStiche_KeyDown", F2, New KeyEventArgs(Keys.Enter))
+        Assert.Equal(1, Anzahl(f, "F.01U.096.884", 2))
+        C(f, "LSNStiche").Text = "abc"
+        CallPrivate(F2, "LSNStiche_KeyDown", F2, New KeyEventArgs(Keys.Enter))
+        Assert.Equal(0, Schleife(f, 2)("LoopStiche"))
     End Sub
 
     <Fact>
@@ -426,5 +447,59 @@ Public Class ProductTests
             Assert.Contains(s(2), C(f, s(0)).Text)
         Next
         Assert.Contains("without devices", CallPrivate(f, "TString", "F1LOESCH2"))
+    End Sub
+
+    ''' <summary>
+    ''' Modules added while Form2's list is empty (a loop's couplers, none there): AddLoop adds the
+    ''' loop module asked for, and an FPA 1200 panel (wall mounting) gets the cable of its two displays
+    ''' and its own loop module, while the first panel's count stays.
+    ''' </summary>
+    <Fact>
+    Public Sub ModulesAddedWhileTheListIsEmpty()
+        Dim f = StartForm1()
+        CallPrivate(f, "MontageClicked", GetPrivate(f, "MontageWand"), EventArgs.Empty)
+        Drop(f, 2, "")
+        Drop(f, 4, "4.998.137.277", 3)
+        CallPrivate(f, "LoopProperties", 1L, 2, "Koppler", True)
+        CallPrivate(f, "AddLoop", 1, 1L)
+        Assert.Equal(1, Anzahl(f, "4.998.137.278"))
+        Assert.Single(CType(GetPrivate(f, "tLoops"), DataTable).Select("Zentrale = 1 AND LoopType = 'LSN 1500 A'"))
+        Drop(f, 2, "F.01U.090.045FPA1200")
+        Dim dv As New DataView(GetPrivate(f, "tMelder"), "Zentrale = 2 AND Loop = 0 AND Art = 'Loops'", "MelderID", DataViewRowState.CurrentRows)
+        Assert.Equal(2, dv.Count)
+        Assert.Equal("4.998.137.265", dv(0)("MelderID"))
+        Assert.Equal("4.998.137.277", dv(1)("MelderID"))
+        Assert.Equal(1, Anzahl(f, "4.998.137.277"))
+    End Sub
+
+    ''' <summary>The bulk fill goes on with the loop it fills: a full loop hands the next device to a new loop.</summary>
+    <Fact>
+    Public Sub BulkFillOpensANewLoopWhenItsLoopIsFull()
+        Dim f = Start()
+        CallPrivate(f, "CopyLoop", 1, 2)
+        CallPrivate(f, "CopyLoop", 1, 2)
+        Dim dv As New DataView(GetPrivate(f, "tLoops"), "LoopType = 'LSN 0300 A'", "LoopNR", DataViewRowState.CurrentRows)
+        ' The middle loop is over the limit, so the fill uses the first loop (2).
+        SetPrivate(f, "maxDevices", 3)
+        CallPrivate(f, "AddProduct", 1L, dv(1)("LoopNR"), Det, "Melder")
+        CallPrivate(f, "AddProduct", 1L, dv(1)("LoopNR"), Det, "Melder")
+        ' The panel's rows in Form2's list, where the fill's AddLoop finds the loop module.
+        CallPrivate(f, "ZentraleProperties", 1L, False, 0)
+        f.FillLoops(1, Det, 2, "Melder")
+        Assert.Equal(3, Anzahl(f, Det, 2))
+        Assert.True(Schleife(f, 2)("Loopvalid"))
+        Assert.Equal(4, dv.Count)
+        Assert.Equal(1, Anzahl(f, Det, dv(3)("LoopNR")))
+    End Sub
+
+    ''' <summary>Tab in Form2's grid moves to the next cell.</summary>
+    <Fact>
+    Public Sub TabMovesToTheNextCell()
+        Dim f = Start()
+        CallPrivate(f, "LoopProperties", 1L, 2, "Devices", True)
+        Dim grid As DataGrid = C(f, "DataGrid1")
+        grid.CurrentCell = New DataGridCell(0, 0)
+        Assert.True(CallPrivate(grid, "ProcessDialogKey", Keys.Tab))
+        Assert.NotEqual(New DataGridCell(0, 0), grid.CurrentCell)
     End Sub
 End Class

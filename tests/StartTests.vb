@@ -12,6 +12,8 @@ Public Class StartTests
         CallPrivate(s, "Timer1_Tick", s, EventArgs.Empty)
         Assert.True(QUATALOR.Form1.DefInstance.Visible)
         Assert.False(s.Visible)
+        ' Opening the main window stops the timer, so it does not show the window again every 4 s.
+        Assert.False(CType(GetPrivate(s, "Timer1"), Timer).Enabled)
         Assert.Equal("Fire System Designer " & QUATALOR.Form1.QUATALORVersion, QUATALOR.Form1.DefInstance.Text)
     End Sub
 
@@ -78,6 +80,72 @@ Public Class StartTests
             CallPrivate(f, "TabControl1_Click", tabs, EventArgs.Empty)
             Assert.Equal(i + 1, zv(cm.Position)("ZentraleID"))
         Next
+    End Sub
+
+    ''' <summary>Paints the plan of the shown panel into a bitmap, as Plan.Paint does on screen.</summary>
+    Private Shared Function PaintPlan(ByVal f As QUATALOR.Form1) As Bitmap
+        Dim plan As Control = GetPrivate(f, "Plan")
+        Dim bmp As New Bitmap(900, 600)
+        Using g As Graphics = Graphics.FromImage(bmp)
+            CallPrivate(f, "Plan_Paint", plan, New PaintEventArgs(g, New Rectangle(0, 0, 900, 600)))
+        End Using
+        Return bmp
+    End Function
+
+    <Fact>
+    Public Sub PlanDrawsModuleLoopBarsAndShowsAPaintErrorOnce()
+        Dim f As QUATALOR.Form1 = StartForm1()
+        ProductTests.Drop(f, 2, "")
+        ProductTests.Drop(f, 3, "9.000.000.101", 4)
+        Dim tLoops As DataTable = GetPrivate(f, "tLoops")
+        For Each r As DataRow In tLoops.Rows
+            r("LoopVisible") = True
+        Next
+        ' The loop bars of the BCM (slot 1) and of the CZM (slot 4) take the colours of their module slots.
+        Dim bmp As Bitmap = PaintPlan(f)
+        Dim lv As DataView = GetPrivate(f, "LoopView")
+        Dim ll(,) As Rectangle = GetPrivate(f, "LLoop")
+        Assert.Equal(2, lv.Count)
+        Assert.StartsWith("BCM", lv(0)("LoopType"))
+        Assert.StartsWith("CZM", lv(1)("LoopType"))
+        Assert.Equal(Color.Orange.ToArgb, bmp.GetPixel(ll(0, 0).X + 500, ll(0, 0).Y + 25).ToArgb)
+        Assert.Equal(QUATALOR.Form1.BlauHell.Color.ToArgb, bmp.GetPixel(ll(0, 1).X + 500, ll(0, 1).Y + 25).ToArgb)
+        ' A loop outside the module slots stops the paint; its error is shown once, not on every repaint.
+        ' The window is hidden, so only the two paints here draw the plan.
+        f.Hide()
+        Dim czm As DataRow = tLoops.Select("LoopType LIKE 'CZM*'")(0)
+        czm("LoopPosition") = 200
+        Assert.Equal(1, Boxes(Sub()
+                                  PaintPlan(f)
+                                  PaintPlan(f)
+                              End Sub))
+        czm("LoopPosition") = 4
+        PaintPlan(f)
+    End Sub
+
+    <Fact>
+    Public Sub PanelBodyMenuSwapsThePanelType()
+        Dim f As QUATALOR.Form1 = StartForm1()
+        ' Frame mounting, so the panel is a case panel (ZentraleArt 2).
+        CallPrivate(f, "MontageClicked", GetPrivate(f, "MontageRahmen"), EventArgs.Empty)
+        ProductTests.Drop(f, 2, "")
+        Dim tZentrale As DataTable = GetPrivate(f, "tZentrale")
+        Assert.Equal(2, tZentrale.Rows(0)("ZentraleArt"))
+        PaintPlan(f)
+        ' A right click on the panel body, beside the module slots.
+        Dim z() As Rectangle = GetPrivate(f, "Zentrale")
+        Dim pp As Panel = GetPrivate(f, "PlanPanel")
+        Dim zoom As Single = GetPrivate(f, "ZoomFaktor")
+        Dim pointer As Point = Cursor.Position
+        Cursor.Position = f.PointToScreen(New Point(CInt((z(0).X + 80) * zoom) + pp.Left + pp.AutoScrollPosition.X, CInt((z(0).Y + 10) * zoom) + pp.Top + pp.AutoScrollPosition.Y))
+        Dim menu As ContextMenu = GetPrivate(f, "ContextMenu1")
+        CallPrivate(f, "ContextMenu1_Popup", menu, EventArgs.Empty)
+        Cursor.Position = pointer
+        Dim swap As MenuItem = GetPrivate(f, "MenuItem4")
+        Assert.Contains(swap, menu.MenuItems.Cast(Of MenuItem))
+        Assert.Equal("Change to MPH", swap.Text)
+        swap.PerformClick()
+        Assert.Equal(3, tZentrale.Rows(0)("ZentraleArt"))
     End Sub
 
     <Fact>

@@ -37,6 +37,25 @@ Public Module TestHelpers
         GC.WaitForPendingFinalizers()
     End Sub
 
+    ''' <summary>Runs act, closing every message box it shows; returns how many were shown.</summary>
+    Public Function Boxes(ByVal act As Action) As Integer
+        Dim seen As New List(Of Form)
+        Dim tm As New Timer With {.Interval = 150}
+        AddHandler tm.Tick, Sub()
+                                For Each o As Form In Application.OpenForms.Cast(Of Form).ToList
+                                    If o.GetType.Name = "MessageBoxForm" AndAlso Not seen.Contains(o) Then seen.Add(o) : o.Close()
+                                Next
+                            End Sub
+        tm.Start()
+        Try
+            act()
+        Finally
+            tm.Stop()
+            tm.Dispose()
+        End Try
+        Return seen.Count
+    End Function
+
     Public Function CallPrivate(ByVal obj As Object, ByVal name As String, ByVal ParamArray args() As Object) As Object
         Dim t As Type = obj.GetType
         Do

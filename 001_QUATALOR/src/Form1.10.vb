@@ -151,7 +151,7 @@ Partial Public Class Form1
                             Call AddProduct(ID, 0, FPA1200Manual, "")
                             Call AddChildProducts(ID, 0, FPA1200Manual) ' add child products (e.g. display IS800=>2xIS800B)
                             If FPA1200Manual = "F.01U.029.112" Then Call AddModule("4.998.137.265", ID) ' IS800 Hauptrechnerkabel wenn 2 Displays
-                            DView.RowFilter = "Loop = 0"
+                            DView.RowFilter = "Loop = 0 AND Zentrale = " & ID
                             Call AddLoop(0, ID)
                         End If
 

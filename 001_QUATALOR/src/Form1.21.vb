@@ -339,8 +339,7 @@ Partial Public Class Form1
             LoopView1.Item(Index)("AuxExtraAlarm") = Val(Form2.LSNAUXA.Text)
             LoopView1.Item(Index)("AlarmstromAux") += dif
 
-            ' The quiescent limit from FillLSNAuxR still holds, so an alarm edit does not clear it.
-            If LoopView1.Item(Index)("AlarmstromAux") > 500 Or LoopView1.Item(Index)("RuhestromAux") > 500 Then
+            If LoopView1.Item(Index)("AlarmstromAux") > 500 Then
                 LoopView1.Item(Index)("Loopvalid") = False
             Else
                 LoopView1.Item(Index)("Loopvalid") = True
