@@ -89,6 +89,11 @@ Public Class ListTests
         For Each w In want
             Assert.Contains(w, got)
         Next
+
+        ' A project without panels gives an empty list.
+        zt.Clear()
+        CallPrivate(f, "GenerateOutList")
+        Assert.Equal(0, CType(GetPrivate(f, "dtStView"), DataView).Count)
         f.Hide()
     End Sub
 
@@ -151,6 +156,68 @@ Public Class ListTests
         f.Hide()
     End Sub
 
+    ''' <summary>A panel's check counts that panel alone and takes back every hint line that no longer holds.</summary>
+    <Fact>
+    Public Sub PanelCheckCountsItsOwnPartsAndTakesBackAllItsHintLines()
+        Dim f = StartForm1()
+        ProductTests.Drop(f, 2, "")
+        ProductTests.Drop(f, 2, "")
+        Dim keys As ArrayList = GetPrivate(f, "PLList")
+        Dim msgs As ListBox = GetPrivate(GetPrivate(f, "PL"), "ListBox1")
+        ' An EA loop interface brings a heading and two lines; once it is gone, one check takes all three back.
+        AddUnits(f, 1, 0, "F.01U.080.970EA", 1, 0, "Koppler")
+        CallPrivate(f, "CheckPlausibilities", 1L)
+        Assert.True(keys.Contains("PLLOESCH3"))
+        CallPrivate(f, "RemoveProduct", 1L, 0, "F.01U.080.970EA")
+        CallPrivate(f, "CheckPlausibilities", 1L)
+        For Each k In {"PLLOESCH1", "PLLOESCH2", "PLLOESCH3"}
+            Assert.False(keys.Contains(k), k)
+        Next
+
+        ' GLT-CON 4 and 8 on both panels, a manual call point MCP-RW 2 on panel 2: each panel's hint counts its own.
+        AddUnits(f, 1, 0, "F.01U.012.534", 2, 0, "GLT")
+        AddUnits(f, 1, 0, "F.01U.012.535", 1, 0, "GLT")
+        AddUnits(f, 2, 0, "F.01U.012.535", 1, 0, "GLT")
+        AddUnits(f, 2, 1, "F.01U.012.709", 1, 0, "Manuelle Melder")
+        CallPrivate(f, "CheckPlausibilities", 2L)
+        Assert.EndsWith("FLM 420/4-CON: 1", msgs.Items(keys.IndexOf("EN54GLT")))
+        CallPrivate(f, "CheckPlausibilities", 1L)
+        Assert.EndsWith("FLM 420/4-CON: 3", msgs.Items(keys.IndexOf("EN54GLT")))
+        Assert.False(keys.Contains("FMC420RW"))
+        f.Hide()
+    End Sub
+
+    ''' <summary>With net mounting a panel over 2032 addresses stays marked; the head module hint names the panel the module moved to.</summary>
+    <Fact>
+    Public Sub NetPanelOverItsAddressLimitStaysMarkedAndTheHeadHintFollowsItsModule()
+        Dim f = StartForm1()
+        ProductTests.Drop(f, 2, "")
+        ' Net mounting, ticked by its box while there is one panel.
+        Dim net As CheckBox = GetPrivate(f, "MontageNet")
+        CallPrivate(f, "MontageExtraClicked", net, EventArgs.Empty)
+        Assert.True(net.Checked)
+        ProductTests.Drop(f, 2, "")
+        ' 1020 couplers IFC 2279 B (the count typed in the parts grid) take 2040 addresses on panel 1,
+        ' where an FPE-5000-UGM module sits too.
+        CallPrivate(f, "AddProduct", 1L, 0, "4.998.117.579", "")
+        CType(GetPrivate(f, "tMelder"), DataTable).Select("MelderID = '4.998.117.579'")(0)("MelderAnzahl") = 1020
+        ProductTests.Drop(f, 3, "9.000.000.105", 6)
+        CallPrivate(f, "CheckPlausibilities", -1L)
+        CallPrivate(f, "CheckPlausibilities", 1L)
+        Dim keys As ArrayList = GetPrivate(f, "PLList")
+        Dim msgs As ListBox = GetPrivate(GetPrivate(f, "PL"), "ListBox1")
+        Assert.Equal("RED", QUATALOR.Form1.PLColor(keys.IndexOf("PLM")))
+        Assert.True(CType(GetPrivate(f, "Overload1"), Boolean())(0))
+        Assert.EndsWith(" 1", msgs.Items(keys.IndexOf("HEADMODULE")))
+
+        ' The module moves: added on panel 2, then its loop deleted on panel 1.
+        Dim ugm As Integer = CType(GetPrivate(f, "tLoops"), DataTable).Select("LoopType = 'FPE-5000-UGM'")(0)("LoopNR")
+        CallPrivate(f, "AddProduct", 2L, 0, "9.000.000.105", "")
+        CallPrivate(f, "deleteLoop", 1, ugm)
+        Assert.EndsWith(" 2", msgs.Items(keys.IndexOf("HEADMODULE")))
+        f.Hide()
+    End Sub
+
     <Fact>
     Public Sub SearchSelectsTheProductAndEnterAgainStepsToTheNextHit()
         Dim f = StartForm1()
@@ -194,6 +261,8 @@ Public Class ListTests
         Dim p As Object = GetPrivate(f, "Prop")
         Assert.True(p.Visible)
         Assert.Equal(SelectedID(f), CType(GetPrivate(p, "Pnummer"), Control).Text)
+        ' The bands painted from 300 to 357 end at the bottom of the window's inside.
+        Assert.Equal(357, CType(p, Form).ClientSize.Height)
         f.Hide()
     End Sub
 
@@ -222,5 +291,25 @@ Public Class ListTests
         Finally
             If old Is Nothing Then IO.File.Delete(setf) Else IO.File.WriteAllBytes(setf, old)
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub TheSpaceBelowTheLastEntryStartsNoDragAndTakesADropAtTheEnd()
+        Dim f = StartForm1()
+        GoToStep(f, 9)
+        Dim lb As ListBox = GetPrivate(f, "ListBox1")
+        Dim last As Rectangle = lb.GetItemRectangle(lb.Items.Count - 1)
+        ' Pressed just below the last entry, then moved onto it with the button held (within the drag size).
+        CallPrivate(f, "ListBox1_MouseDown", lb, New MouseEventArgs(MouseButtons.Left, 1, 5, last.Bottom + 1, 0))
+        CallPrivate(f, "ListBox1_MouseMove", lb, New MouseEventArgs(MouseButtons.Left, 0, 5, last.Bottom - 1, 0))
+        CallPrivate(f, "ListBox1_MouseUp", lb, New MouseEventArgs(MouseButtons.Left, 1, 5, last.Bottom - 1, 0))
+
+        ' The first entry dropped there goes to the end.
+        Dim moved As String = CType(GetPrivate(f, "DVProducts"), DataView)(0)("ID")
+        Dim pt As Point = lb.PointToScreen(New Point(5, last.Bottom + 10))
+        CallPrivate(f, "ListBox1_DragDrop", lb, New DragEventArgs(New DataObject(0), 0, pt.X, pt.Y, DragDropEffects.All, DragDropEffects.Move))
+        Assert.Equal(lb.Items.Count - 1, lb.SelectedIndex)
+        Assert.Equal(moved, SelectedID(f))
+        f.Hide()
     End Sub
 End Class
