@@ -125,11 +125,11 @@ Public Class EditorTests
         C("TranslationBox").Focus()
         C("TranslationBox").Text = old & " (edited)"
         C("bDown").Focus()
-        Assert.NotEqual(0, Boxes(Sub() CallPrivate(f, "goDown")))
+        Assert.NotEmpty(TestHelpers.Answer(Sub() CallPrivate(f, "goDown")))
         Assert.Equal("other", DbText(id, "EN"))
         ' Once the change is undone, the next save reaches the file.
         DbRun("UPDATE Trans SET EN = " & sqlOld & " WHERE ID = '" & id & "'")
-        Assert.Equal(0, Boxes(Sub() CallPrivate(f, "goUp")))
+        Assert.Empty(TestHelpers.Answer(Sub() CallPrivate(f, "goUp")))
         Assert.Equal(old & " (edited)", DbText(id, "EN"))
         QUATALORLangaugeEditor.QUATALORLanguageEditorForm.dtTrans.Select("ID = '" & id & "'")(0)("EN") = old
         CallPrivate(f, "goDown")

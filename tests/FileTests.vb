@@ -46,38 +46,6 @@ Public Class FileTests
         Return GetPrivate(f, name)
     End Function
 
-    ''' <summary>
-    ''' Runs act and answers every box the code shows meanwhile: a MsgBox is closed, or with accept
-    ''' its default button pressed, as is a file dialog's (its text is kept); the save-first box
-    ''' (YNB) gets the button named. Returns the texts seen.
-    ''' </summary>
-    Private Function Answer(ByVal act As Action, Optional ByVal YNBButton As String = "bCancel", Optional ByVal accept As Boolean = False) As List(Of String)
-        Dim seen As New List(Of String)
-        Dim tm As New Timer With {.Interval = 150}
-        AddHandler tm.Tick, Sub()
-                                For Each o As Form In Application.OpenForms.Cast(Of Form).ToList
-                                    If o.GetType.Name = "MessageBoxForm" Then
-                                        seen.Add(o.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(o))
-                                        If accept Then CType(o.AcceptButton, Button).PerformClick() Else o.Close()
-                                    ElseIf accept AndAlso o.Modal AndAlso o.AcceptButton IsNot Nothing Then
-                                        seen.Add(o.Text)
-                                        CType(o.AcceptButton, Button).PerformClick()
-                                    ElseIf TypeOf o Is QUATALOR.YesNoBox AndAlso o.Visible Then
-                                        seen.Add("YNB")
-                                        CType(GetPrivate(o, YNBButton), Button).PerformClick()
-                                    End If
-                                Next
-                            End Sub
-        tm.Start()
-        Try
-            act()
-        Finally
-            tm.Stop()
-            tm.Dispose()
-        End Try
-        Return seen
-    End Function
-
     <Fact>
     Public Sub SavedProjectOpensAgainTheSame()
         Dim f = StartForm1()

@@ -67,7 +67,7 @@ Public Class ParameterTests
 
         ' 10 A on panel 1 need more than 16 batteries; panel 2 is not overloaded by that.
         LoadRow(f, z1)("Ruhestrom") = 10000
-        Boxes(Sub() CallPrivate(f, "CalcBatteries", True))
+        Answer(Sub() CallPrivate(f, "CalcBatteries", True))
         Assert.True(GetPrivate(f, "Overload")(0))
         Assert.False(GetPrivate(f, "Overload")(1))
 

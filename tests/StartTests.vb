@@ -115,10 +115,10 @@ Public Class StartTests
         f.Hide()
         Dim czm As DataRow = tLoops.Select("LoopType LIKE 'CZM*'")(0)
         czm("LoopPosition") = 200
-        Assert.Equal(1, Boxes(Sub()
-                                  PaintPlan(f)
-                                  PaintPlan(f)
-                              End Sub))
+        Assert.Single(Answer(Sub()
+                                 PaintPlan(f)
+                                 PaintPlan(f)
+                             End Sub))
         czm("LoopPosition") = 4
         PaintPlan(f)
     End Sub

@@ -37,13 +37,26 @@ Public Module TestHelpers
         GC.WaitForPendingFinalizers()
     End Sub
 
-    ''' <summary>Runs act, closing every message box it shows; returns how many were shown.</summary>
-    Public Function Boxes(ByVal act As Action) As Integer
-        Dim seen As New List(Of Form)
+    ''' <summary>
+    ''' Runs act and answers every box the code shows meanwhile: a MsgBox is closed, or with accept
+    ''' its default button pressed, as is a file dialog's (its text is kept); the save-first box
+    ''' (YNB) gets the button named. Returns the texts seen.
+    ''' </summary>
+    Public Function Answer(ByVal act As Action, Optional ByVal YNBButton As String = "bCancel", Optional ByVal accept As Boolean = False) As List(Of String)
+        Dim seen As New List(Of String)
         Dim tm As New Timer With {.Interval = 150}
         AddHandler tm.Tick, Sub()
                                 For Each o As Form In Application.OpenForms.Cast(Of Form).ToList
-                                    If o.GetType.Name = "MessageBoxForm" AndAlso Not seen.Contains(o) Then seen.Add(o) : o.Close()
+                                    If o.GetType.Name = "MessageBoxForm" Then
+                                        seen.Add(o.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(o))
+                                        If accept Then CType(o.AcceptButton, Button).PerformClick() Else o.Close()
+                                    ElseIf accept AndAlso o.Modal AndAlso o.AcceptButton IsNot Nothing Then
+                                        seen.Add(o.Text)
+                                        CType(o.AcceptButton, Button).PerformClick()
+                                    ElseIf TypeOf o Is QUATALOR.YesNoBox AndAlso o.Visible Then
+                                        seen.Add("YNB")
+                                        CType(GetPrivate(o, YNBButton), Button).PerformClick()
+                                    End If
                                 Next
                             End Sub
         tm.Start()
@@ -53,7 +66,7 @@ Public Module TestHelpers
             tm.Stop()
             tm.Dispose()
         End Try
-        Return seen.Count
+        Return seen
     End Function
 
     Public Function CallPrivate(ByVal obj As Object, ByVal name As String, ByVal ParamArray args() As Object) As Object

@@ -412,16 +412,17 @@ Partial Public Class Form1
         DView.Sort = "MelderID"
         Dim i As Integer
         Dim iAdd As Integer
+        ' The module is looked up also when DView holds no rows, since a new row needs it too.
+        ADDProducts.RowFilter = "Kategorie = 'Modul'"
+        ADDProducts.Sort = "ID"
+        Dim iFind As Integer = ADDProducts.Find(ModuleID)
+        iAdd = iFind
         If DView.Count > 0 Then
             Dim ModuleName As String
 
-            ADDProducts.RowFilter = "Kategorie = 'Modul'"
-            ADDProducts.Sort = "ID"
-            Dim iFind As Integer = ADDProducts.Find(ModuleID)
             ' Column 0 is the value matched against DView's MelderID sort key, so it is what Find
             ' looks up below.
             ModuleName = ADDProducts(iFind)(0)
-            iAdd = iFind
             Try
                 i = DView.Find(ModuleName)
             Catch
@@ -429,10 +430,6 @@ Partial Public Class Form1
             End Try
 
         Else
-            ' With no rows there is nothing to raise, but the new row still needs the module.
-            ADDProducts.RowFilter = "Kategorie = 'Modul'"
-            ADDProducts.Sort = "ID"
-            iAdd = ADDProducts.Find(ModuleID)
             i = -1
         End If
         If i > -1 Then

@@ -49,10 +49,11 @@ Partial Public Class Form1
 
         DView.Sort = "MelderID"
 
+        ' The loop module is looked up also when DView holds no rows, since a new row needs it too.
+        ADDProducts.RowFilter = "Kategorie = 'Loops'"
+        ADDProducts.Sort = "ID"
+        indexAdd = ADDProducts.Find(strProdID)
         If DView.Count > 0 Then
-            ADDProducts.RowFilter = "Kategorie = 'Loops'"
-            ADDProducts.Sort = "ID"
-            indexAdd = ADDProducts.Find(strProdID)
             ' The lookup key for DView becomes column 0 of the found product row.
             strProdID = CType(ADDProducts.Item(indexAdd).Item(0), String)
             Try
@@ -60,10 +61,6 @@ Partial Public Class Form1
             Catch
             End Try
         Else
-            ' With no rows there is nothing to raise, but the new row still needs the loop module.
-            ADDProducts.RowFilter = "Kategorie = 'Loops'"
-            ADDProducts.Sort = "ID"
-            indexAdd = ADDProducts.Find(strProdID)
             indexDView = -1
         End If
 
