@@ -77,7 +77,7 @@ Partial Public Class QUATALORLanguageEditorForm
     End Sub
 
 
-    Private Sub QUATALORTranslator_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub QUATALORLanguageEditorForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim LoginWin As New Login
         LoginWin.Owner = Me
         LoginWin.ShowDialog()
@@ -110,7 +110,7 @@ Partial Public Class QUATALORLanguageEditorForm
             End
         End Try
 
-        Dim DBColumn As New DataColumn
+        Dim DBColumn As DataColumn
 
         ' Every column other than ID, Class, maxLen, Zeilen and DE is offered as a language. A new
         ' language column in Trans therefore appears here without any code change.
@@ -118,7 +118,7 @@ Partial Public Class QUATALORLanguageEditorForm
             If DBColumn.Caption = "ID" Or DBColumn.Caption = "Class" Or DBColumn.Caption = "maxLen" _
                 Or DBColumn.Caption = "Zeilen" Or DBColumn.Caption = "DE" Then
             Else
-                cbLanguage.Items.Add(DBColumn.Caption.ToString)
+                cbLanguage.Items.Add(DBColumn.Caption)
             End If
         Next
 
@@ -226,7 +226,7 @@ Partial Public Class QUATALORLanguageEditorForm
 
     Private Sub TranslationGrid_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TranslationGrid.MouseDown
         Dim myHitTest As DataGrid.HitTestInfo = TranslationGrid.HitTest(e.X, e.Y)
-        If myHitTest.Type = DataGrid.HitTestType.RowHeader = True Or myHitTest.Type = DataGrid.HitTestType.Cell = True Then
+        If myHitTest.Type = DataGrid.HitTestType.RowHeader Or myHitTest.Type = DataGrid.HitTestType.Cell Then
             resizeBoxes()
             updateInfo()
             saveToDB()
@@ -279,11 +279,11 @@ Partial Public Class QUATALORLanguageEditorForm
         For Each b As Binding In Me.TranslationBox.DataBindings : b.DataSourceUpdateMode = DataSourceUpdateMode.Never : Next
         For Each b As Binding In Me.ReferenceBox.DataBindings : b.DataSourceUpdateMode = DataSourceUpdateMode.Never : Next
         Me.TranslationBox.DataBindings.Clear()
-        Me.TranslationBox.DataBindings.Add(New Binding("Text", dvTrans, cbLanguage.Text.ToString))
+        Me.TranslationBox.DataBindings.Add(New Binding("Text", dvTrans, cbLanguage.Text))
 
         Me.ReferenceBox.DataBindings.Clear()
 
-        If cbLanguage.Text.ToString <> "EN" Then
+        If cbLanguage.Text <> "EN" Then
             Me.ReferenceBox.DataBindings.Add(New Binding("Text", dvTrans, "EN"))
         Else
             Me.ReferenceBox.DataBindings.Add(New Binding("Text", dvTrans, "DE"))
@@ -304,7 +304,7 @@ Partial Public Class QUATALORLanguageEditorForm
         DCol1.MappingName = ""
         DCol1.HeaderText = ""
 
-        If cbLanguage.Text.ToString <> "EN" Then
+        If cbLanguage.Text <> "EN" Then
             DCol.MappingName = "EN"
             DCol.HeaderText = "EN"
         Else
@@ -317,8 +317,8 @@ Partial Public Class QUATALORLanguageEditorForm
         DStyle.GridColumnStyles.Clear()
         DStyle.GridColumnStyles.Add(DCol)
 
-        DCol1.MappingName = cbLanguage.Text.ToString
-        DCol1.HeaderText = cbLanguage.Text.ToString
+        DCol1.MappingName = cbLanguage.Text
+        DCol1.HeaderText = cbLanguage.Text
         DCol1.Width = 402
         DCol1.ReadOnly = True
         DStyle.GridColumnStyles.Add(DCol1)
@@ -332,7 +332,7 @@ Partial Public Class QUATALORLanguageEditorForm
         ' The timer acts as a one-shot. Its Tick runs updateInfo once after the new bindings are
         ' in place, then disables itself.
         checkerTimer.Enabled = True
-        dvTrans.Sort = cbLanguage.Text.ToString & " ASC"
+        dvTrans.Sort = cbLanguage.Text & " ASC"
     End Sub
 
     Private Sub resizeBoxes()
@@ -359,10 +359,8 @@ Partial Public Class QUATALORLanguageEditorForm
         Dim lines As String
         Dim lineCount As Integer
         Dim charCount As Integer
-        Dim refCharCount As Integer
         lineCount = 0
         charCount = 0
-        refCharCount = 0
 
         Dim lengthCheck As Int32 = SendMessage(Me.TranslationBox.Handle, EM_GETLINECOUNT, 0, 0)
         For Each lines In TranslationBox.Lines
@@ -376,9 +374,6 @@ Partial Public Class QUATALORLanguageEditorForm
                 End If
             End If
             lineCount = lineCount + 1
-        Next
-        For Each lines In ReferenceBox.Lines
-            refCharCount = CInt(IIf(refCharCount > lines.Length, charCount, lines.Length))
         Next
         ' Example: with Zeilen 2, a third line turns the box red.
         If lineCount > dvTrans(TranslationGrid.CurrentRowIndex).Item("Zeilen") Then
@@ -426,10 +421,7 @@ Partial Public Class QUATALORLanguageEditorForm
     End Sub
 
     Private Sub TranslationGrid_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TranslationGrid.MouseUp
-        Dim myPoint As Point
-        myPoint = New Point(e.X, e.Y)
-
-        Dim myHitTest As DataGrid.HitTestInfo = TranslationGrid.HitTest(myPoint)
+        Dim myHitTest As DataGrid.HitTestInfo = TranslationGrid.HitTest(e.X, e.Y)
         If myHitTest.Type = DataGrid.HitTestType.Cell Then
             ' The current cell is moved to the clicked cell and its whole row is highlighted, so
             ' the selection follows the click.
@@ -439,7 +431,7 @@ Partial Public Class QUATALORLanguageEditorForm
         End If
     End Sub
 
-    Private Sub QUATALORTranslator_Closed(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Closed
+    Private Sub QUATALORLanguageEditorForm_Closed(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Closed
         ' Disposed first, so owned forms are unhooked while the window's fonts still live.
         Me.Dispose() : End
     End Sub
