@@ -1083,7 +1083,7 @@ INSERT INTO Trans (ID,Class,maxLen,Zeilen,DE,EN) VALUES
 ('StromAlarmAux','Strom',40,1,'Alarmstrom Aux','Aux alarm current'),
 ('StromBatt','Strom',40,1,'Batterien','Batteries'),
 ('StromOverload','Strom',60,1,'Netzteil überlastet','Power supply overloaded');
--- MPC-B panel controllers that PCClicked (Form1.25.vb) chooses by panel language; F.01U.500.375/.376
+-- MPC-B panel controllers that PCClicked (Form1.Parameters.vb) chooses by panel language; F.01U.500.375/.376
 -- count as MPC-A in the code (SelectMPC, ImportFile, CheckPlausibilities).
 INSERT INTO Products (ID,Kurzname,Langtext,Kategorie_org,Kategorie,Loopart,PDF,Ruhestrom,Alarmstrom,Auxruhe,Auxalarm,LSNi,Vepos,SortProducts) VALUES
 ('9.000.000.020','MPC 0000 B-DE',NULL,'Zentrale','Zentrale',NULL,NULL,170,220,0,0,0,'01',245),
