@@ -38,20 +38,20 @@ Partial Public Class Form1
         LoeschPen.Width = 3
         LoeschPen.DashStyle = Drawing2D.DashStyle.Dash
 
-        Dim thisVal As String
-        thisVal = ""
+        Dim errInfo As String
+        errInfo = ""
 
         Dim rVal As String
-        ' When no language value comes back, whatever RegValue left in thisVal is shown to the
+        ' When no language value comes back, whatever RegValue left in errInfo is shown to the
         ' user before falling back to English.
-        rVal = RegValue(Microsoft.Win32.RegistryHive.LocalMachine, "SOFTWARE\Ixdalin\QUATALOR", "Language", thisVal)
+        rVal = RegValue(Microsoft.Win32.RegistryHive.LocalMachine, "SOFTWARE\Ixdalin\QUATALOR", "Language", errInfo)
         If rVal <> "" Then
             Sprache = rVal
             ' The language code plus "WL" names the product text table, e.g. "DE" gives "DEWL",
             ' the table joined in Product_Select.
             LocalLanguage = rVal & "WL"
         Else
-            MsgBox(thisVal)
+            MsgBox(errInfo)
             Sprache = "EN"
             LocalLanguage = "ENWL"
         End If
@@ -614,12 +614,12 @@ Partial Public Class Form1
 
         ' This must run after every DstyleList column, including the DE-only ones, has been added.
         ' DstyleList1 then holds the same columns in the same order, minus Zentrale and Hide.
-        For Each result As Object In DstyleList.GridColumnStyles
-            Dim newResult As DataGridColumnStyle
-            newResult = CType(result, DataGridColumnStyle)
-            If newResult.MappingName <> "Zentrale" And newResult.MappingName <> "Hide" Then
+        For Each col As Object In DstyleList.GridColumnStyles
+            Dim colStyle As DataGridColumnStyle
+            colStyle = CType(col, DataGridColumnStyle)
+            If colStyle.MappingName <> "Zentrale" And colStyle.MappingName <> "Hide" Then
 
-                DstyleList1.GridColumnStyles.Add(newResult)
+                DstyleList1.GridColumnStyles.Add(colStyle)
             End If
         Next
 

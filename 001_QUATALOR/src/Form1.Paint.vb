@@ -5,12 +5,12 @@ Partial Public Class Form1
 
     Private Sub Form1_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
         Dim g As Graphics
-        Dim nextempty2 As Integer
-        Dim i As Integer
+        Dim charsFitted As Integer
+        Dim linesFilled As Integer
         ' This is the window width minus both side frame borders. For example, a width of 1040
         ' with a border of 8 gives 1024. The top menu's right-aligned last entry and the date are
         ' placed from this value.
-        Dim width2 As Integer = Me.Width - SystemInformation.FrameBorderSize.Width * 2
+        Dim innerWidth As Integer = Me.Width - SystemInformation.FrameBorderSize.Width * 2
         Dim layoutSize As New SizeF(1024, 40)
         Dim uPos As Integer
         Dim format As New StringFormat()
@@ -86,7 +86,7 @@ Partial Public Class Form1
 
         g.DrawString(sTitle, drawFontGrossBold, BlauMarine, Balken6.X + 20, Balken6.Y + 3)
 
-        textSize = e.Graphics.MeasureString(sProjektName, drawFontGross, layoutSize, format, nextempty2, i)
+        textSize = e.Graphics.MeasureString(sProjektName, drawFontGross, layoutSize, format, charsFitted, linesFilled)
 
         g.DrawImage(LogoIxdalin, Logo)
         Using versionFont As New Font("Arial Black", 60), versionBrush As New SolidBrush(Color.FromArgb(250, 250, 250))
@@ -102,7 +102,7 @@ Partial Public Class Form1
         Dim CellHeight As Integer = 23
         Dim i1 As Integer
 
-        Dim iii As Integer
+        Dim xPos As Integer
 
         MainMenuEntries = 3
 
@@ -148,7 +148,7 @@ Partial Public Class Form1
         End If
         '===========================
         TopMenuEntries = 12
-        iii = 0
+        xPos = 0
         'draw
         If TopMenuChoiceSel Mod 2 = 0 Then
         Else
@@ -162,45 +162,45 @@ Partial Public Class Form1
             If i1 = 1 Or i1 = 6 Or i1 = 7 Then
                 If i1 = 1 Then
                     If ZView.Count > 0 And MontageNet.CheckState = CheckState.Checked Then
-                        g.DrawString(TString("TM" & i1 + 1), drawFontTopMenu, BlauMarine, 30 + iii, 5)
+                        g.DrawString(TString("TM" & i1 + 1), drawFontTopMenu, BlauMarine, 30 + xPos, 5)
                     Else
-                        g.DrawString(TString("TM" & i1 + 1), drawFontTopMenu, Brushes.LightGray, 30 + iii, 5)
+                        g.DrawString(TString("TM" & i1 + 1), drawFontTopMenu, Brushes.LightGray, 30 + xPos, 5)
                     End If
                 End If
                 If i1 = 6 Then
                     If XStep = "Stückliste" Then
-                        g.DrawString(TString("TM" & i1 + 1), drawFontTopMenu, BlauMarine, 30 + iii, 5)
+                        g.DrawString(TString("TM" & i1 + 1), drawFontTopMenu, BlauMarine, 30 + xPos, 5)
                     Else
-                        g.DrawString(TString("TM" & i1 + 1), drawFontTopMenu, Brushes.LightGray, 30 + iii, 5)
+                        g.DrawString(TString("TM" & i1 + 1), drawFontTopMenu, Brushes.LightGray, 30 + xPos, 5)
                     End If
 
                 End If
                 If i1 = 7 Then
                     If XStep = "Parameter" Or XStep = "Batteries" Then
-                        g.DrawString(TString("TM" & i1 + 1), drawFontTopMenu, Brushes.LightGray, 30 + iii, 5)
+                        g.DrawString(TString("TM" & i1 + 1), drawFontTopMenu, Brushes.LightGray, 30 + xPos, 5)
                     Else
-                        g.DrawString(TString("TM" & i1 + 1), drawFontTopMenu, BlauMarine, 30 + iii, 5)
+                        g.DrawString(TString("TM" & i1 + 1), drawFontTopMenu, BlauMarine, 30 + xPos, 5)
                     End If
                 End If
             Else
-                g.DrawString(TString("TM" & i1 + 1), drawFontTopMenu, BlauMarine, 30 + iii, 5)
+                g.DrawString(TString("TM" & i1 + 1), drawFontTopMenu, BlauMarine, 30 + xPos, 5)
             End If
-            textSize = e.Graphics.MeasureString(TString("TM" & i1 + 1), drawFontTopMenu, layoutSize, format, nextempty2, i)
+            textSize = e.Graphics.MeasureString(TString("TM" & i1 + 1), drawFontTopMenu, layoutSize, format, charsFitted, linesFilled)
             ' Each entry's hit area is its text width plus 16 pixels of padding, 23 pixels high,
             ' starting 7 pixels left of the text.
-            TopMenuRect(i1) = New Rectangle(23 + iii, 0, CInt(textSize.Width + 16), 23)
+            TopMenuRect(i1) = New Rectangle(23 + xPos, 0, CInt(textSize.Width + 16), 23)
             ' After the second-to-last entry, the offset jumps so the last entry sits at the right
-            ' edge. With width2 1024 and a measured width of 60, iii becomes 834. A divider is
+            ' edge. With innerWidth 1024 and a measured width of 60, xPos becomes 834. A divider is
             ' drawn at the old position first.
             If i1 = TopMenuEntries - 2 Then
-                g.DrawLine(SubMenuLines, 22 + iii + textSize.Width + 16, 0, 22 + iii + textSize.Width + 16, CellHeight)
-                iii = CInt(width2 - 130 - textSize.Width)
+                g.DrawLine(SubMenuLines, 22 + xPos + textSize.Width + 16, 0, 22 + xPos + textSize.Width + 16, CellHeight)
+                xPos = CInt(innerWidth - 130 - textSize.Width)
             Else
-                iii = CInt(iii + textSize.Width + 16)
+                xPos = CInt(xPos + textSize.Width + 16)
             End If
-            g.DrawLine(SubMenuLines, 22 + iii, 0, 22 + iii, CellHeight)
+            g.DrawLine(SubMenuLines, 22 + xPos, 0, 22 + xPos, CellHeight)
         Next i1
-        g.DrawString(Date.Now.ToShortDateString, drawFontTopMenu, BlauMarine, width2 - 95, 5)
+        g.DrawString(Date.Now.ToShortDateString, drawFontTopMenu, BlauMarine, innerWidth - 95, 5)
         ' Only the bitmap Graphics and the StringFormat are disposed here. e.Graphics belongs to
         ' the paint event.
         g.Dispose()

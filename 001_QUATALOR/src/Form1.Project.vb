@@ -141,7 +141,7 @@ Partial Public Class Form1
         Try
             Dim connString As String = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Application.StartupPath & "\data\firebase6.mdb" & ";Jet OLEDB:Database Password=<password>;"
 
-            Dim newRow As DataRow
+            Dim row As DataRow
             Dim newProduct As DataRow
 
             Dim MelderidCol As DataColumn
@@ -197,27 +197,27 @@ Partial Public Class Form1
             DV = New System.Data.DataView(Products)
             DV.Sort = "ID"
 
-            For Each newRow In Me.LLanguage.Rows
+            For Each row In Me.LLanguage.Rows
                 ' Translation rows with no matching product are only logged. Matched products get
                 ' Name and Kurztext overwritten.
-                newProduct = Products.Rows.Find(newRow("ID"))
+                newProduct = Products.Rows.Find(row("ID"))
                 If newProduct Is Nothing Then
-                    Debug.WriteLine("Not in PRODUCTS " & newRow("ID"))
+                    Debug.WriteLine("Not in PRODUCTS " & row("ID"))
                 Else
-                    newProduct("Name") = newRow("Name")
-                    newProduct("Kurztext") = newRow("Kurztext")
+                    newProduct("Name") = row("Name")
+                    newProduct("Kurztext") = row("Kurztext")
                 End If
             Next
 
-            For Each newRow In Products.Rows
-                If Not IsDBNull(newRow("PDF")) Then
+            For Each row In Products.Rows
+                If Not IsDBNull(row("PDF")) Then
 
-                    If InStr(newRow("PDF"), "EXPO") > 0 Then
+                    If InStr(row("PDF"), "EXPO") > 0 Then
                         ' The ID is changed in place, so after this the product is only reachable
                         ' under "<ID>EXP".
-                        newRow("ID") = newRow("ID") & "EXP"
+                        row("ID") = row("ID") & "EXP"
                     End If
-                    If InStr(newRow("PDF"), "OUT") > 0 Then
+                    If InStr(row("PDF"), "OUT") > 0 Then
                     End If
 
                 End If
@@ -228,18 +228,18 @@ Partial Public Class Form1
             ' renaming, so it already holds the suffixed IDs.
             EXPProducts = Products.Copy
 
-            For Each newRow In EXPProducts.Rows
-                If Not IsDBNull(newRow("PDF")) Then
+            For Each row In EXPProducts.Rows
+                If Not IsDBNull(row("PDF")) Then
 
                     ' One source row can give up to three extra rows. For ID "X", a PDF value
                     ' holding both "EXPB" and "EA" adds "XEXP" and "XEA". The tests are substring
                     ' matches.
-                    If InStr(newRow("PDF"), "EXPB") > 0 Then
+                    If InStr(row("PDF"), "EXPB") > 0 Then
                         newProduct = Products.NewRow
 
-                        newProduct.ItemArray = newRow.ItemArray
-                        newProduct("ID") = newRow("ID") & "EXP"
-                        newProduct("Kurzname") = newRow("Kurzname") & " EXP"
+                        newProduct.ItemArray = row.ItemArray
+                        newProduct("ID") = row("ID") & "EXP"
+                        newProduct("Kurzname") = row("Kurzname") & " EXP"
                         ' Only the EXP copy has Auxruhe and Auxalarm set to zero. The EA and
                         ' FPA1200 copies keep the source values.
                         newProduct("Auxruhe") = 0
@@ -250,21 +250,21 @@ Partial Public Class Form1
                         Products.Rows.Add(newProduct)
                     End If
 
-                    If InStr(newRow("PDF"), "EA") > 0 Then
+                    If InStr(row("PDF"), "EA") > 0 Then
                         newProduct = Products.NewRow
 
-                        newProduct.ItemArray = newRow.ItemArray
-                        newProduct("ID") = newRow("ID") & "EA"
-                        newProduct("Kurzname") = newRow("Kurzname") & " EA"
+                        newProduct.ItemArray = row.ItemArray
+                        newProduct("ID") = row("ID") & "EA"
+                        newProduct("Kurzname") = row("Kurzname") & " EA"
                         Products.Rows.Add(newProduct)
                     End If
 
                     'Füge noch die Alarmgabe FPA1200 als Zubehörteil hinzu
-                    If InStr(newRow("PDF"), "FPA1200") > 0 Then
+                    If InStr(row("PDF"), "FPA1200") > 0 Then
                         newProduct = Products.NewRow
 
-                        newProduct.ItemArray = newRow.ItemArray
-                        newProduct("ID") = newRow("ID") & "FPA1200"
+                        newProduct.ItemArray = row.ItemArray
+                        newProduct("ID") = row("ID") & "FPA1200"
                         newProduct("Kurzname") = "FPA 1200"
                         newProduct("Langtext") = "03"
                         Products.Rows.Add(newProduct)
