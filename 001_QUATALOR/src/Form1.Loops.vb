@@ -9,10 +9,6 @@ Imports System.ComponentModel
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-#Region " Windows Form Designer generated code "
-
-#End Region
-
     ' ----- Drag and Drop Kompo
 
     Dim LFeuer() As Rectangle

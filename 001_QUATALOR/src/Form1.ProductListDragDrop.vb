@@ -1,7 +1,3 @@
-#Region " Imports "
-
-#End Region
-
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
