@@ -147,8 +147,6 @@ Partial Public Class Form1
 
     Public Sub FillLoops(ByVal zID As Integer, ByVal ProdID As String, ByVal Anzahl As Integer, ByVal xType As String)
         Dim lIndex As Integer
-        Dim loopSearch As Integer
-        Dim Index As Integer
         Dim nrLoop As Integer
 
 
@@ -210,8 +208,6 @@ Partial Public Class Form1
         Dim lIndex As Integer
         Dim iSRM As Integer
         Dim tmpRect As Rectangle
-        Dim tZindex As Rectangle
-        Dim tKoord As Point
         Dim LKoordinate As Integer
         Dim size As Size
         Dim Zindex As Long
@@ -307,8 +303,7 @@ Partial Public Class Form1
                     ' There are five icon boxes per loop, 50 x 90, 60 apart, starting 120 right of
                     ' the loop origin and 35 above it. Box 1 is at X + 120 and box 5 at X + 360.
                     tmpRect = New Rectangle(LLoop(Zindex, LKoordinate).X + ((lIndex) * 60) + 60, LLoop(Zindex, LKoordinate).Y - 35, 50, 90)
-                    tZindex = tmpRect
-                    If CheckBox(tZindex, New Point(sender.mouseposition.x, sender.mouseposition.y)) Then
+                    If CheckBox(tmpRect, New Point(sender.mouseposition.x, sender.mouseposition.y)) Then
                         ' Columns 6 to 10 hold the device counts per category. An empty category
                         ' does not react to a click.
                         If lIndex = 1 And LoopView.Item(LKoordinate).Item(6) > 0 Then      ' Melde
@@ -334,9 +329,8 @@ Partial Public Class Form1
                     End If
                 Next
 
-                tKoord = New Point(sender.mouseposition.x, sender.mouseposition.y)
                 ' Vorsicht begrenzen mit LoopView.Count  oder break statt exit
-                If CheckLine(LLoop(Zindex, LKoordinate), tKoord) Then
+                If CheckLine(LLoop(Zindex, LKoordinate), New Point(sender.mouseposition.x, sender.mouseposition.y)) Then
                     Exit For
                 End If
 

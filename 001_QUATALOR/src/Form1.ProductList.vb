@@ -314,9 +314,7 @@ Partial Public Class Form1
                 ListBox1.dropIndex = -1
                 ' dragItemIndex comes from IndexFromPoint in MouseDown and is -1 when the press
                 ' was below the last entry; then no entry is dragged here.
-                Dim PString As String = ListBox1.Items.Item(ListBox1.dragItemIndex).ToString
-
-                myDragDropEffects = MyBase.DoDragDrop(PString, DragDropEffects.Copy Or DragDropEffects.Move)
+                myDragDropEffects = MyBase.DoDragDrop(ListBox1.Items.Item(ListBox1.dragItemIndex).ToString, DragDropEffects.Copy Or DragDropEffects.Move)
                 ' Only a Move result removes the entry from the list; Copy or a cancelled drag
                 ' leaves it in place.
                 If myDragDropEffects = DragDropEffects.Move Then

@@ -64,8 +64,7 @@ Partial Public Class Form1
     Private Sub ListBox1_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles ListBox1.DragEnter
         ' Only index payloads are accepted, and only on these product steps.
         If e.Data.GetDataPresent(GetType(Integer)) AndAlso (XStep = "Melder" Or XStep = "RAS" Or XStep = "MelderErw" Or XStep = "Koppler" Or XStep = "Manuelle Melder" Or XStep = "Signalgeber" Or XStep = "Feuerwehr" Or XStep = "FeuerwehrLSN" Or XStep = "Zubehör" Or XStep = "GLT" Or XStep = "Interface") Then
-            Dim DropEffect As DragDropEffects = IIf((Control.ModifierKeys And Keys.Control) = Keys.Control, DragDropEffects.Copy, DragDropEffects.Move)
-            e.Effect = DropEffect
+            e.Effect = IIf((Control.ModifierKeys And Keys.Control) = Keys.Control, DragDropEffects.Copy, DragDropEffects.Move)
         Else
             e.Effect = DragDropEffects.None
         End If
@@ -121,9 +120,7 @@ Partial Public Class Form1
             If Index <> ListBox1.dragItemIndex Then
                 'visualize the drop location
                 ListBox1.lastLine = r.Y + IIf(outOfBounds, r.Height, 0)
-                Dim DropEffect As DragDropEffects = IIf((Control.ModifierKeys And Keys.Control) = Keys.Control, DragDropEffects.Copy, DragDropEffects.Move)
-
-                e.Effect = DropEffect
+                e.Effect = IIf((Control.ModifierKeys And Keys.Control) = Keys.Control, DragDropEffects.Copy, DragDropEffects.Move)
             Else
                 ' Over its own item, Scroll is returned, which DragDrop ignores, so nothing moves.
                 e.Effect = DragDropEffects.Scroll
