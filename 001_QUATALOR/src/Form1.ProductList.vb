@@ -426,7 +426,7 @@ Partial Public Class Form1
                 array = CType(DVProducts.Item(iii).Item(3), Byte())
                 Dim ms As Object
                 ms = New System.IO.MemoryStream(array)
-                If (CObj(ms.length) <> 0) Then
+                If (ms.length <> 0) Then
                     ' Image.FromStream needs its stream for the image's lifetime, so a Bitmap copy
                     ' is stored instead of the stream-backed image.
                     Using streamImage As System.Drawing.Image = System.Drawing.Image.FromStream(ms)
