@@ -42,27 +42,27 @@ Partial Public Class Form1
         LoopviewFNBCM.RowFilter = "Zentrale = " & bzID
         LoopviewFNBCM.Sort = "LoopPosition"
 
-        Dim I, F, anzSlots, Pos, P As Integer
+        Dim anzBCM, F, anzSlots, Pos, P As Integer
         ZViewFNFS.Sort = "ZentraleID"
         Dim pos2 As Integer
         pos2 = ZViewFNFS.Find(bzID)
         ' The BCM count is fixed at 3 here, unlike ReOrderBCM, which reads it from column 5. So
         ' the slot count is the largest layout: with column 3 = 0 and column 6 = 1 it is 6 + 3*12
         ' + 4 = 46.
-        I = 3
-        Dim TempNetzteil As Integer = CInt(ZViewFNFS(pos2)(3))
+        anzBCM = 3
+        Dim ZentraleArt As Integer = CInt(ZViewFNFS(pos2)(3))
 
-        If TempNetzteil = 0 Or TempNetzteil = 2 Then
+        If ZentraleArt = 0 Or ZentraleArt = 2 Then
             anzSlots = 6
         Else
             anzSlots = 10
         End If
         If ZViewFNFS(pos2)(6) = 1 Then
-            anzSlots = anzSlots + I * 12 + 4
+            anzSlots = anzSlots + anzBCM * 12 + 4
         ElseIf ZViewFNFS(pos2)(6) = 2 Then
-            anzSlots = anzSlots + I * 12 + 8
+            anzSlots = anzSlots + anzBCM * 12 + 8
         Else
-            anzSlots = anzSlots + I * 12
+            anzSlots = anzSlots + anzBCM * 12
         End If
 
         ' FPA1200 overrides the computed count with 6 slots.
@@ -127,10 +127,10 @@ Partial Public Class Form1
         ' Slot count = 6 or 10 from column 3, plus 12 per BCM from column 5, plus 4 or 8 from
         ' column 6. For example, column 3 = 0, two BCMs and column 6 = 0 give 6 + 24 = 30.
         Dim anzBCM As Integer = CInt(ZViewBCM(pos)(5))
-        Dim TempNetzteil As Integer = CInt(ZViewBCM(pos)(3))
+        Dim ZentraleArt As Integer = CInt(ZViewBCM(pos)(3))
         Dim anzSlots As Integer
 
-        If TempNetzteil = 0 Or TempNetzteil = 2 Then
+        If ZentraleArt = 0 Or ZentraleArt = 2 Then
             anzSlots = 6
         Else
             anzSlots = 10
@@ -386,7 +386,7 @@ Partial Public Class Form1
             LoopViewCopy.RowFilter = "Zentrale = " & zID
             LoopViewCopy.Sort = "LoopNR"
 
-            Dim f, bla As Integer
+            Dim f, typIndex As Integer
             f = LoopViewCopy.Find(LoopID)
 
 
@@ -396,22 +396,22 @@ Partial Public Class Form1
             DView1.Sort = "MelderName"
             If DView1.Count > 0 Then
                 Try
-                    bla = DView1.Find(LoopTyp)
+                    typIndex = DView1.Find(LoopTyp)
                 Catch
                 End Try
             Else
-                bla = -1
+                typIndex = -1
             End If
-            If bla > -1 Then
-                Dim newLoopNR As Integer = DView1(bla)(5)
+            If typIndex > -1 Then
+                Dim oldAnzahl As Integer = DView1(typIndex)(5)
                 ' Column 5 of the type's Loop = 0 row is incremented. If it reads back unchanged,
                 ' the method returns at once, skipping the battery recalculation and redraw below.
-                DView1(bla)(5) += 1
-                bla = DView1.Find(LoopTyp)
+                DView1(typIndex)(5) += 1
+                typIndex = DView1.Find(LoopTyp)
 
-                If newLoopNR = DView1(bla)(5) Then Return
+                If oldAnzahl = DView1(typIndex)(5) Then Return
 
-                Debug.WriteLine("DView1: " & DView1(bla)(5))
+                Debug.WriteLine("DView1: " & DView1(typIndex)(5))
 
                 Dim oldLoopNR As Integer = LoopViewCopy(f)("LoopNR")
 

@@ -206,7 +206,7 @@ Partial Public Class Form1
     Private Sub Plan_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Plan.MouseDown
 
         Dim lIndex As Integer
-        Dim iSRM As Integer
+        Dim ModId As Integer
         Dim tmpRect As Rectangle
         Dim LKoordinate As Integer
         Dim size As Size
@@ -237,10 +237,10 @@ Partial Public Class Form1
                 MarkZentrale = Zindex + 1
                 MarkzentraleID = lZentraleID
 
-                ' Modules are indexed from 1. When no module is hit, iSRM ends at modCount(Zindex)
+                ' Modules are indexed from 1. When no module is hit, ModId ends at modCount(Zindex)
                 ' + 1.
-                For iSRM = 1 To modCount(Zindex)            'loopt durch Module Zentralen
-                    If CheckModule(Modules(Zindex, iSRM), New Point(sender.mouseposition.x, sender.mouseposition.y)) Then       ' Mouse auf Module
+                For ModId = 1 To modCount(Zindex)            'loopt durch Module Zentralen
+                    If CheckModule(Modules(Zindex, ModId), New Point(sender.mouseposition.x, sender.mouseposition.y)) Then       ' Mouse auf Module
                         Exit For
                     End If
                 Next
@@ -250,12 +250,12 @@ Partial Public Class Form1
 
                 ' Panel properties without a module are shown when no module was hit or no loop
                 ' sits at that module position.
-                If iSRM = modCount(Zindex) + 1 Or LoopView1.Find(iSRM) = -1 Then
+                If ModId = modCount(Zindex) + 1 Or LoopView1.Find(ModId) = -1 Then
                     ZentraleProperties(lZentraleID, True, 0)
                 Else
                     ' Zentrale identifizieren => Devices anzeigen
-                    ZentraleProperties(lZentraleID, True, iSRM)
-                    indexOfItemUnderMouseToDrag = iSRM
+                    ZentraleProperties(lZentraleID, True, ModId)
+                    indexOfItemUnderMouseToDrag = ModId
 
                     size = SystemInformation.DragSize
 
@@ -418,9 +418,9 @@ Partial Public Class Form1
 
     Private Function FindNextFreeSlot(ByVal bzID As Integer, ByVal itemname As String) As Integer
         Dim Index As Integer
-        Dim indexMapof1 As Integer = 3
-        Dim indexMapof2 As Integer
-        Dim indexModule As Integer
+        Dim anzBCM As Integer = 3
+        Dim anzSlots As Integer
+        Dim ZentraleArt As Integer
         Dim indexloop As Integer
         ' check ob Loop dort schon einer liegt.
 
@@ -430,33 +430,33 @@ Partial Public Class Form1
         ' bzID must exist in ZViewFNFS. Item(Index) is read without a -1 check.
         Index = ZViewFNFS.Find(bzID)
 
-        indexMapof1 = 3
+        anzBCM = 3
 
-        indexModule = CType(ZViewFNFS.Item(Index).Item(3), Integer)
+        ZentraleArt = CType(ZViewFNFS.Item(Index).Item(3), Integer)
         ' The search range is 6 or 10, plus 36 (3 * 12), plus 4 or 8 for the extra panel type. For
         ' example, column 3 = 1 and column 6 = 2 gives 10 + 36 + 8 = 54.
-        If indexModule = 0 Or indexModule = 2 Then
-            indexMapof2 = 6
+        If ZentraleArt = 0 Or ZentraleArt = 2 Then
+            anzSlots = 6
         Else
-            indexMapof2 = 10
+            anzSlots = 10
         End If
 
         ' Größe der Zentrale Modultyp addieren
 
         If ZViewFNFS.Item(Index).Item(6) = 1 Then    ' Feuerwehr paneel zusätzlich
-            indexMapof2 += (indexMapof1 * 12) + 4
+            anzSlots += (anzBCM * 12) + 4
         ElseIf ZViewFNFS.Item(Index).Item(6) = 2 Then ' Grenzflächen Modul
-            indexMapof2 += (indexMapof1 * 12) + 8
+            anzSlots += (anzBCM * 12) + 8
         Else
-            indexMapof2 += (indexMapof1 * 12)
+            anzSlots += (anzBCM * 12)
         End If
 
         ' With FPA1200, the computed range is discarded and only slots 2 to 6 are searched.
         If FPA1200 Then ' hack für sup  -  zentralen nur groß
-            indexMapof2 = 6
+            anzSlots = 6
         End If
 
-        For indexloop = 2 To indexMapof2              ' zählt bis erster freier Slot
+        For indexloop = 2 To anzSlots              ' zählt bis erster freier Slot
             ' Names starting with RMH, LSN, CZM, NZM or ANI never get slot 2. Setting the For
             ' counter here makes the search start at 3.
             If indexloop = 2 And Mid(itemname, 1, 3) = "RMH" Then indexloop = 3

@@ -97,7 +97,7 @@ Partial Public Class Form1
         End With
     End Sub
     Private Sub Plan_DragOver(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Plan.DragOver
-        Dim ModId As Integer, b As Integer, r As Long
+        Dim ModId As Integer, ModulAnzahl As Integer, r As Long
         Dim numData As Object
 
         ' Otherwise numData stays Nothing, which the late-bound comparisons below treat as 0.
@@ -108,26 +108,26 @@ Partial Public Class Form1
         ' Reset on every event, so a drop is allowed only where a branch below sets an effect.
         e.Effect = DragDropEffects.None
 
-        Dim zoomFactor As Integer
+        Dim scrollStep As Integer
         ' Autoscroll: within 20 pixels of the top edge the plan scrolls by 10, within 10 pixels by
         ' 20. It only scrolls up if it is already scrolled down.
         If PointToClient(New Point(e.X, e.Y)).Y - PlanPanel.Top < 20 Then
-            zoomFactor = 10
-            If PointToClient(New Point(e.X, e.Y)).Y - PlanPanel.Top < 10 Then zoomFactor = 20
+            scrollStep = 10
+            If PointToClient(New Point(e.X, e.Y)).Y - PlanPanel.Top < 10 Then scrollStep = 20
             If PlanPanel.AutoScrollPosition.Y < 0 Then
                 ' The AutoScrollPosition getter returns negative offsets but the setter takes
-                ' positive ones, hence the negation. Example: Y = -150 with zoomFactor 10 sets
+                ' positive ones, hence the negation. Example: Y = -150 with scrollStep 10 sets
                 ' 140, scrolling up by 10 pixels.
-                PlanPanel.AutoScrollPosition = New Point(0 - PlanPanel.AutoScrollPosition.X, 0 - PlanPanel.AutoScrollPosition.Y - zoomFactor)
+                PlanPanel.AutoScrollPosition = New Point(0 - PlanPanel.AutoScrollPosition.X, 0 - PlanPanel.AutoScrollPosition.Y - scrollStep)
                 Plan.Refresh()
             End If
         End If
         ' The bottom band is measured above the horizontal scrollbar so that the band stays
         ' visible.
         If PointToClient(New Point(e.X, e.Y)).Y - PlanPanel.Top > PlanPanel.Height - SystemInformation.HorizontalScrollBarHeight - 20 Then
-            zoomFactor = 10
-            If PointToClient(New Point(e.X, e.Y)).Y - PlanPanel.Top > PlanPanel.Height - SystemInformation.HorizontalScrollBarHeight - 10 Then zoomFactor = 20
-            PlanPanel.AutoScrollPosition = New Point(0 - PlanPanel.AutoScrollPosition.X, 0 - PlanPanel.AutoScrollPosition.Y + zoomFactor)
+            scrollStep = 10
+            If PointToClient(New Point(e.X, e.Y)).Y - PlanPanel.Top > PlanPanel.Height - SystemInformation.HorizontalScrollBarHeight - 10 Then scrollStep = 20
+            PlanPanel.AutoScrollPosition = New Point(0 - PlanPanel.AutoScrollPosition.X, 0 - PlanPanel.AutoScrollPosition.Y + scrollStep)
             Plan.Refresh()
         End If
 
@@ -191,16 +191,16 @@ Partial Public Class Form1
                XStep = "MelderErw" Or XStep = "GLT" Then
                 If ZView.Count > 0 Then
 
-                    Dim ZIndex As Long, Index As Long
+                    Dim zID As Long, Index As Long
 
                     Index = TabControl1.SelectedIndex
-                    ZIndex = ZView.Item(TabControl1.SelectedIndex).Item(0)
+                    zID = ZView.Item(TabControl1.SelectedIndex).Item(0)
 
-                    LoopViewDO.RowFilter = "Zentrale = " & ZIndex
+                    LoopViewDO.RowFilter = "Zentrale = " & zID
                     LoopViewDO.Sort = "LoopPosition"
                     If CheckZentrale(Zentrale(Index), New Point(e.X, e.Y)) Then
                         MarkZentrale = Index + 1
-                        MarkzentraleID = ZIndex
+                        MarkzentraleID = zID
                         If XStep = "Feuerwehr" Or XStep = "Zubehör" Or _
                            XStep = "Zentrale" And numData > ZAdd Or _
                            XStep = "MelderErw" Or XStep = "GLT" Then
@@ -232,12 +232,12 @@ Partial Public Class Form1
                                             ' Sums the sixth column over loop-0 Interface and
                                             ' Loops rows of this panel; the total must stay under
                                             ' 46 for a drop.
-                                            PLDragViewMelder.RowFilter = "Loop = 0 AND Zentrale = " & ZIndex & " AND (Art = 'Interface' OR Art = 'Loops')"
-                                            b = 0
+                                            PLDragViewMelder.RowFilter = "Loop = 0 AND Zentrale = " & zID & " AND (Art = 'Interface' OR Art = 'Loops')"
+                                            ModulAnzahl = 0
                                             For r = 0 To PLDragViewMelder.Count - 1
-                                                b += PLDragViewMelder.Item(r).Item(5)
+                                                ModulAnzahl += PLDragViewMelder.Item(r).Item(5)
                                             Next
-                                            If b < 46 Then
+                                            If ModulAnzahl < 46 Then
                                                 ' Index 0 in the Loops step, outside FPA1200, also
                                                 ' needs LoopPosition ModId+1 to be empty. The Find
                                                 ' relies on the LoopPosition sort set above.
@@ -269,13 +269,13 @@ Partial Public Class Form1
 
             If XStep = "Melder" Or XStep = "Koppler" Or XStep = "Manuelle Melder" _
                Or XStep = "Signalgeber" Or XStep = "FeuerwehrLSN" Or XStep = "RAS" Then
-                Dim ZIndex As Long, Index As Long
+                Dim zID As Long, Index As Long
 
                 Index = TabControl1.SelectedIndex
-                ZIndex = ZView.Item(TabControl1.SelectedIndex).Item(0)
+                zID = ZView.Item(TabControl1.SelectedIndex).Item(0)
                 ' LLoop's second index follows this filtered, sorted row order, so the filter and
                 ' sort must match how the lines were laid out.
-                LoopViewDO.RowFilter = "Zentrale = " & ZIndex & " AND LoopVisible = True"
+                LoopViewDO.RowFilter = "Zentrale = " & zID & " AND LoopVisible = True"
                 LoopViewDO.Sort = "LoopPosition"
                 For r = 0 To LoopViewDO.Count - 1
                     If CheckLine(LLoop(Index, r), New Point(e.X, e.Y)) Then Exit For
@@ -289,7 +289,7 @@ Partial Public Class Form1
                 Else
                     e.Effect = DragDropEffects.Copy
                     MarkLine = LoopViewDO.Item(r).Item(1)
-                    MarkzentraleID = ZIndex
+                    MarkzentraleID = zID
                     MarkLineZ = Index + 1
                 End If
             End If

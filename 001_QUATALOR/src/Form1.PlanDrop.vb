@@ -57,10 +57,10 @@ Partial Public Class Form1
                     LoopViewDD.Sort = "LoopPosition"
                     i = LoopViewDD.Find(obj)
                     If i <> -1 Then
-                        ' Column 1 of the dragged loop's row names a panel. It is passed to
+                        ' Column 1 of the dragged loop's row is its LoopNR. It is passed to
                         ' CopyLoop together with the marked panel.
-                        Dim SourceZentrale As Integer = LoopViewDD(i)(1)
-                        Call CopyLoop(MarkzentraleID, SourceZentrale)
+                        Dim SourceLoopNR As Integer = LoopViewDD(i)(1)
+                        Call CopyLoop(MarkzentraleID, SourceLoopNR)
                     End If
                 End If
             End If
@@ -203,12 +203,12 @@ Partial Public Class Form1
                                 DView.Sort = "MelderID"
                             End If
 
-                            Dim Art As Object
+                            Dim ProdID As Object
 
                             If DView.Count > 0 Then
-                                Art = DVProducts(obj)(0) ' e.Data hält den Index in der Listbox im Integer-Format
+                                ProdID = DVProducts(obj)(0) ' e.Data hält den Index in der Listbox im Integer-Format
                                 Try
-                                    i = DView.Find(Art)
+                                    i = DView.Find(ProdID)
                                 Catch
 
                                 End Try
@@ -418,13 +418,13 @@ Partial Public Class Form1
         Dim iFind As Integer = ADDProducts.Find(ModuleID)
         iAdd = iFind
         If DView.Count > 0 Then
-            Dim ModuleName As String
+            Dim ProdID As String
 
             ' Column 0 is the value matched against DView's MelderID sort key, so it is what Find
             ' looks up below.
-            ModuleName = ADDProducts(iFind)(0)
+            ProdID = ADDProducts(iFind)(0)
             Try
-                i = DView.Find(ModuleName)
+                i = DView.Find(ProdID)
             Catch
 
             End Try

@@ -42,7 +42,7 @@ Partial Public Class Form1
             ' Sorting by ZentraleID makes row Z correspond to tab Z.
             ZView.Sort = "ZentraleID"
 
-            Dim ZLoop As Integer
+            Dim zID As Integer
             Dim sml As Boolean
             Dim emptys, space, FMREC, bcount As Integer
             Dim k As Long
@@ -66,16 +66,16 @@ Partial Public Class Form1
             End If
 
             If ZView.Count > 0 Then
-                ' The tab index Z addresses the per-panel arrays. Column 0 (ZLoop) is the id used
+                ' The tab index Z addresses the per-panel arrays. Column 0 (zID) is the id used
                 ' in every RowFilter.
-                ZLoop = ZView(TabControl1.SelectedIndex).Item(0)
+                zID = ZView(TabControl1.SelectedIndex).Item(0)
                 Dim Z As Long = TabControl1.SelectedIndex
                 icount = 0
                 lcount = 0
                 AllCount = 0
                 ' Only loop-0 rows of type Interface or Loops count, and column 5 is the quantity.
                 ' The sum, capped at 46, limits how many loop rows are placed in slots.
-                ModuleView.RowFilter = "Loop = 0 AND Zentrale = " & ZLoop & " AND (Art = 'Interface' OR Art = 'Loops')"
+                ModuleView.RowFilter = "Loop = 0 AND Zentrale = " & zID & " AND (Art = 'Interface' OR Art = 'Loops')"
                 For CountView As Long = 0 To ModuleView.Count - 1
                     If ModuleView.Item(CountView).Item(3) = "Interface" Then
                         icount += ModuleView.Item(CountView).Item(5)
@@ -153,7 +153,7 @@ Partial Public Class Form1
 
 
                 ' Adr Box zeichnen
-                ModuleView.RowFilter = "Zentrale = " & ZLoop & " AND (PLtype = 'ADR')"
+                ModuleView.RowFilter = "Zentrale = " & zID & " AND (PLtype = 'ADR')"
                 For CountView As Long = 0 To ModuleView.Count - 1
                     adrnull += ModuleView.Item(CountView).Item(5)
                 Next
@@ -290,9 +290,9 @@ Partial Public Class Form1
 
                 For i As Long = 0 To 2
 
-                    If i = 0 Then ModuleView.RowFilter = "Loop = 0 AND Zentrale = " & ZLoop & " AND Art = 'Feuerwehr' "
-                    If i = 1 Then ModuleView.RowFilter = "Loop = 0 AND Zentrale = " & ZLoop & " AND (Art = 'Zubehör'  OR Art = 'MelderErw') " : Leerfeld = 0
-                    If i = 2 Then ModuleView.RowFilter = "Loop = 0 AND Zentrale = " & ZLoop & " AND Art = 'GLT'  " : Leerfeld = 0
+                    If i = 0 Then ModuleView.RowFilter = "Loop = 0 AND Zentrale = " & zID & " AND Art = 'Feuerwehr' "
+                    If i = 1 Then ModuleView.RowFilter = "Loop = 0 AND Zentrale = " & zID & " AND (Art = 'Zubehör'  OR Art = 'MelderErw') " : Leerfeld = 0
+                    If i = 2 Then ModuleView.RowFilter = "Loop = 0 AND Zentrale = " & zID & " AND Art = 'GLT'  " : Leerfeld = 0
 
                     If (ModuleView.Count > 0) Then
                         ErwPen.DashStyle = Drawing2D.DashStyle.Dash
@@ -431,7 +431,7 @@ Partial Public Class Form1
                 ' Keypads are matched by MelderID, and only the first matching row's quantity
                 ' (column 5) is used. Each keypad is 52 high on a 54 pitch, and FMRect collects
                 ' their rectangles in drawing order.
-                Dim FilterFM As String = "Loop = 0 AND Zentrale = " & ZLoop & " AND MelderID = '" & RemoteKeyPad & "' "
+                Dim FilterFM As String = "Loop = 0 AND Zentrale = " & zID & " AND MelderID = '" & RemoteKeyPad & "' "
                 ModuleView.RowFilter = FilterFM
 
                 ' 5-px gap between the batteries and the keypads.
@@ -451,7 +451,7 @@ Partial Public Class Form1
 
                 ' Extension keypads use the same id with EXP appended. They continue the FMRect
                 ' numbering after the plain keypads.
-                FilterFM = "Loop = 0 AND Zentrale = " & ZLoop & " AND MelderID = '" & RemoteKeyPad & "EXP' "
+                FilterFM = "Loop = 0 AND Zentrale = " & zID & " AND MelderID = '" & RemoteKeyPad & "EXP' "
                 ModuleView.RowFilter = FilterFM
 
                 If ModuleView.Count > 0 Then
@@ -554,7 +554,7 @@ Partial Public Class Form1
 
                 ' Loops zeichnen
                 '***************
-                LoopView.RowFilter = "Zentrale = " & ZLoop
+                LoopView.RowFilter = "Zentrale = " & zID
 
                 ModulePen.Width = 1
                 ModulePen.Color = Color.Gray
@@ -615,7 +615,7 @@ Partial Public Class Form1
 
 
                 ' Loops zeichnen
-                LoopView.RowFilter = "Zentrale = " & ZLoop & " AND LoopVisible = True"
+                LoopView.RowFilter = "Zentrale = " & zID & " AND LoopVisible = True"
                 ' Only visible loops are drawn, one per 100-px row starting 40 below the housing
                 ' top. k is the index among visible loops, which LLoop and DrawConnectionL also
                 ' use.

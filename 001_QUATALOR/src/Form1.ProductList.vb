@@ -391,25 +391,25 @@ Partial Public Class Form1
         End If
     End Sub
     Private Sub ListBox1_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ListBox1.DoubleClick
-        Dim iii As Integer
+        Dim Index As Integer
         Dim pn As String, Benennung As String, Beschreibung As String, LangProd As String
         If XStep = "Zentrale" Then
-            iii = ListBox1.SelectedIndex
+            Index = ListBox1.SelectedIndex
         Else
-            iii = ListBox1.SelectedIndex
+            Index = ListBox1.SelectedIndex
         End If
         Try
-            If Not IsDBNull(DVProducts.Item(iii).Row.Item(0)) Then
-                pn = CStr(DVProducts.Item(iii).Row.Item(0))
+            If Not IsDBNull(DVProducts.Item(Index).Row.Item(0)) Then
+                pn = CStr(DVProducts.Item(Index).Row.Item(0))
             End If
-            If Not IsDBNull(DVProducts.Item(iii).Row.Item(2)) Then
-                Beschreibung = CStr(DVProducts.Item(iii).Row.Item(2))
+            If Not IsDBNull(DVProducts.Item(Index).Row.Item(2)) Then
+                Beschreibung = CStr(DVProducts.Item(Index).Row.Item(2))
             End If
-            If Not IsDBNull(DVProducts.Item(iii).Row.Item(4)) Then
-                Benennung = CStr(DVProducts.Item(iii).Row.Item(4))
+            If Not IsDBNull(DVProducts.Item(Index).Row.Item(4)) Then
+                Benennung = CStr(DVProducts.Item(Index).Row.Item(4))
             End If
-            If Not IsDBNull(DVProducts.Item(iii).Row.Item(1)) Then
-                LangProd = CStr(DVProducts.Item(iii).Row.Item(1))
+            If Not IsDBNull(DVProducts.Item(Index).Row.Item(1)) Then
+                LangProd = CStr(DVProducts.Item(Index).Row.Item(1))
             End If
 
             Prop.Product.Text = Beschreibung
@@ -420,10 +420,10 @@ Partial Public Class Form1
             Prop.Picture1.Image = Nothing
             If oldImage IsNot Nothing Then oldImage.Dispose()
             ' Column 3 holds the picture bytes. An empty array leaves the picture box cleared.
-            If Not IsDBNull(DVProducts.Item(iii).Item(3)) Then
+            If Not IsDBNull(DVProducts.Item(Index).Item(3)) Then
 
                 Dim array() As Byte
-                array = CType(DVProducts.Item(iii).Item(3), Byte())
+                array = CType(DVProducts.Item(Index).Item(3), Byte())
                 Dim ms As Object
                 ms = New System.IO.MemoryStream(array)
                 If (ms.length <> 0) Then
