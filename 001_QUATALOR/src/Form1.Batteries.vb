@@ -26,11 +26,11 @@ Partial Public Class Form1
 
         Dim RStrom1, RStrom2, RStrom1Limit, I1 As Single
         Dim ASTrom1, ASTrom2, I2 As Single
-        Dim OldZentr, a As Integer
-        Dim eAs, Leer, TH, TE, BE, BCM, BCMzu, AL, BS As Integer
+        Dim a As Integer
+        Dim TE, BS As Integer
         Dim Rest, RX As Single
-        Dim jj, kk, TS, MEL As Integer
-        Dim F500, BattExt, ZN, MaxStr As Integer
+        Dim jj, TS, MEL As Integer
+        Dim BattExt, MaxStr As Integer
         Dim Bat, BatBase, BI, BC, BaseCount As Integer
         Dim Vor As Single
         Dim Anlagenstrom As Single
@@ -378,13 +378,12 @@ Partial Public Class Form1
     ''' adding or removing one item at a time. zID must exist in ZView, or ZView(-1) throws.
     ''' </summary>
     Public Sub AddBatteries(ByVal zID As Long)
-        Dim BS, beD, BE, TS, MEL, beG, jj, kk As Integer
-        Dim BattExt, BattInt, BattExtM As Integer
+        Dim BS, beD, BE, TS As Integer
+        Dim BattExt, BattInt As Integer
         Dim bIsNZZ As Boolean
         Dim bDisableDisable As Boolean
         Dim eww As Integer
         Dim BatteryDiff As Integer
-        Dim TE As Integer
         Dim q As Long
         Dim BatBase As Integer
         ZView.Sort = "ZentraleID"

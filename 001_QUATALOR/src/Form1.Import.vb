@@ -20,7 +20,6 @@ Partial Public Class Form1
 	''' </summary>
 	Private Sub ImportFile(ByVal FName As String)
 
-        Dim SmokeDetector As Boolean = False
         Dim tNewZ, tNeuM As DataRow
 
         Dim Zentrale, Melderfind As Integer
@@ -328,7 +327,6 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub ReplaceOutphased(ByVal zID As Long)
         Dim Faktor As Integer
-        Dim rWork As DataRow
         Try
 
             Dim tCopy As New DataTable
@@ -399,7 +397,6 @@ Partial Public Class Form1
 	''' </summary>
 	Private Sub ImportEXP()
 		Dim Faktor As Integer
-		Dim sWork As String
 		Try
 
 			Dim tCopy As New DataTable

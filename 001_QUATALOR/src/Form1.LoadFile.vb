@@ -30,7 +30,6 @@ Partial Public Class Form1
     ''' recalculated from scratch.
     ''' </summary>
     Private Sub tMelder_RowChanged(ByVal sender As Object, ByVal e As System.Data.DataRowChangeEventArgs) Handles tMelder.RowChanged
-        Dim BusChange As Integer
         Dim CurrentLoop As Long
 
         Dim dummy As Single
