@@ -122,11 +122,11 @@ Partial Public Class Form1
             Else
                 RStrom1 = CSng(((SRuhestrom(z) + SRuhestromAux(z)) / 1000 * tStandby + ((SAlarmstrom(z) + SAlarmstromAux(z)) / 1000 * (tAlarm / 60))))
             End If
-            Bat = CInt(Batteries(z))
+            Bat = Batteries(z)
             ' Battery count is the capacity divided by the Ah per battery in BatVarAh, rounded up,
             ' e.g. 30 Ah with 12 Ah batteries gives ceiling(2.5) = 3. BatVarAh must hold a
             ' positive number.
-            Batteries(z) = CInt(System.Math.Ceiling(RStrom1 / Val(BatVarAh.Text.ToString)))
+            Batteries(z) = CInt(System.Math.Ceiling(RStrom1 / Val(BatVarAh.Text)))
             If Batteries(z) > 16 Then
                 MsgBox(TString("MBStrom"))
                 Batteries(z) = 16
@@ -141,7 +141,7 @@ Partial Public Class Form1
             BattExt = CInt(System.Math.Ceiling(Batteries(z) / 2))
             ' I2 now holds installed capacity in Ah. UPSEase is that divided by 20 and rounded by
             ' CInt, e.g. 4 × 12 Ah = 48 → 2.4 → 2.
-            I2 = CSng(Batteries(z) * Val(BatVarAh.Text.ToString))
+            I2 = CSng(Batteries(z) * Val(BatVarAh.Text))
             UPSEase = CInt(I2 / 20)
             Vor = Vor / 1000
             'UPSEase ist Strom für UPS
@@ -155,7 +155,7 @@ Partial Public Class Form1
             Anlagenstrom = Max(RX, Rest) + Vor
             ' Each BattExt unit allows 6 in the unit of Anlagenstrom. Example: Anlagenstrom 13
             ' needs ceiling(13/6) = 3 units; with BattExt 2 that sets a = 1 and BattExt = 3.
-            MaxStr = CInt(BattExt * 6)
+            MaxStr = BattExt * 6
             Debug.WriteLine("Anlagenstrom = " & Anlagenstrom & " -- Maxstr: " & MaxStr)
             Debug.WriteLine(Math.Ceiling(Anlagenstrom / 6))
             If RStrom1 > 640 Or MaxStr < Anlagenstrom Then
@@ -339,7 +339,7 @@ Partial Public Class Form1
                         End If
 
                         If Wandmontage = False Then
-                            EmptyPSF(z) = CInt(a)
+                            EmptyPSF(z) = a
                             Debug.WriteLine("ADD Leergehäuse :" & a)
                             If EmptyPSF(z) > 0 Then
                                 'Leergehäuse
@@ -409,15 +409,15 @@ Partial Public Class Form1
                 ' Wall NZZ mounting sets aside two batteries plus BatBase and splits the rest into
                 ' pairs and one remainder. Example: 7 batteries with BatBase 1 → 4 → BattInt 2, BE
                 ' 0; without NZZ 7 - 1 - 1 = 5 → 2 and 1. Negative results are clamped to 0.
-                BattInt = CInt(Batteries(CInt(q)) - 2 - BatBase) \ 2
-                BE = CInt(Batteries(CInt(q)) - 2 - BatBase) Mod 2 'Ext Batt
+                BattInt = (Batteries(CInt(q)) - 2 - BatBase) \ 2
+                BE = (Batteries(CInt(q)) - 2 - BatBase) Mod 2 'Ext Batt
 
                 If BE < 0 Then BE = 0
                 If BattInt < 0 Then BattInt = 0
                 BattExt = 1
             Else
                 BattInt = (Batteries(CInt(q)) - 1 - BatBase) \ 2
-                BE = CInt(Batteries(CInt(q)) - 1 - BatBase) Mod 2 'Ext Batt
+                BE = (Batteries(CInt(q)) - 1 - BatBase) Mod 2 'Ext Batt
                 If BE < 0 Then BE = 0
                 If BattInt < 0 Then BattInt = 0
                 BattExt = 0
@@ -435,7 +435,7 @@ Partial Public Class Form1
 
             If beD <> BE Then
                 If BE > beD Then
-                    eww = CInt(BE - beD)
+                    eww = BE - beD
                     For BS = 1 To eww
 
                         AddProduct(zID, 0, "4.998.137.288", "")
@@ -444,7 +444,7 @@ Partial Public Class Form1
 
                 Else
 
-                    eww = CInt(beD - BE)
+                    eww = beD - BE
                     For BS = 1 To eww
                         RemoveChildProducts(zID, 0, "4.998.137.288")
 
@@ -464,7 +464,7 @@ Partial Public Class Form1
             End If
             If beD <> BattInt Then
                 If BattInt > beD Then
-                    eww = CInt(BattInt - beD)
+                    eww = BattInt - beD
                     For BS = 1 To eww
 
                         AddProduct(zID, 0, "4.998.137.289", "")
@@ -474,7 +474,7 @@ Partial Public Class Form1
 
                 Else
 
-                    eww = CInt(beD - BattInt)
+                    eww = beD - BattInt
 
                     For BS = 1 To eww
                         RemoveChildProducts(zID, 0, "4.998.137.289")
@@ -505,9 +505,9 @@ Partial Public Class Form1
                 If TS = -1 Then
                     AddProduct(zID, 0, "4.998.153.244", "")
                     TS = AddBattViewMelder.Find("4.998.153.244")
-                    AddBattViewMelder(TS).Item(5) = CInt(Batt)
+                    AddBattViewMelder(TS).Item(5) = Batt
                 Else
-                    AddBattViewMelder(TS).Item(5) = CInt(Batt)
+                    AddBattViewMelder(TS).Item(5) = Batt
                 End If
             Else
                 If TS <> -1 Then
@@ -527,8 +527,8 @@ Partial Public Class Form1
                     ' Option 2: NZZ sets aside two batteries, otherwise one. Option 4+: NZZ sets
                     ' aside one, otherwise none. Example: 5 batteries with option 2 and NZZ → 3 →
                     ' BattInt 1, BE 1.
-                    BattInt = CInt(Batteries(CInt(q)) - 2) \ 2
-                    BE = CInt(Batteries(CInt(q)) - 2) Mod 2 'Ext Batt
+                    BattInt = (Batteries(CInt(q)) - 2) \ 2
+                    BE = (Batteries(CInt(q)) - 2) Mod 2 'Ext Batt
 
                     If BE < 0 Then BE = 0
 
@@ -537,7 +537,7 @@ Partial Public Class Form1
                 Else
 
                     BattInt = (Batteries(CInt(q)) - 1) \ 2
-                    BE = CInt(Batteries(CInt(q)) - 1) Mod 2 'Ext Batt
+                    BE = (Batteries(CInt(q)) - 1) Mod 2 'Ext Batt
                     BattExt = 0
 
                 End If
@@ -548,8 +548,8 @@ Partial Public Class Form1
 
                 If ZView(CInt(q)).Item(6) = 1 Then  'NZZ Montage
 
-                    BattInt = CInt(Batteries(CInt(q)) - 1) \ 2
-                    BE = CInt(Batteries(CInt(q)) - 1) Mod 2 'Ext Batt
+                    BattInt = (Batteries(CInt(q)) - 1) \ 2
+                    BE = (Batteries(CInt(q)) - 1) Mod 2 'Ext Batt
 
                     BattExt = 1
 
@@ -573,16 +573,16 @@ Partial Public Class Form1
                 End If
                 ' With Sprache "DE" this part is kept at twice the battery count, e.g. 5 batteries
                 ' → 10.
-                BatteryDiff = CInt(Batteries(CInt(q)) * 2)
+                BatteryDiff = Batteries(CInt(q)) * 2
                 If beD <> BatteryDiff Then
                     If BatteryDiff > beD Then
-                        eww = CInt(BatteryDiff - beD)
+                        eww = BatteryDiff - beD
                         For BS = 1 To eww
                             AddProduct(zID, 0, "2.799.380.000", "")
                         Next BS
 
                     Else
-                        eww = CInt(beD - BatteryDiff)
+                        eww = beD - BatteryDiff
                         For BS = 1 To eww
                             RemoveProduct(zID, 0, "2.799.380.000")
                         Next BS
@@ -600,7 +600,7 @@ Partial Public Class Form1
             End If
             If beD <> BE Then
                 If BE > beD Then
-                    eww = CInt(BE - beD)
+                    eww = BE - beD
 
                     For BS = 1 To eww
 
@@ -615,7 +615,7 @@ Partial Public Class Form1
                         End If '"ZentraleNZZ"
                     Next BS
                 Else
-                    eww = CInt(beD - BE)
+                    eww = beD - BE
                     For BS = 1 To eww
                         If ZView(CInt(q)).Item("ZentraleNZZ") = True Then
 
@@ -641,7 +641,7 @@ Partial Public Class Form1
             End If
             If beD <> BattInt Then
                 If BattInt > beD Then
-                    eww = CInt(BattInt - beD)
+                    eww = BattInt - beD
 
                     For BS = 1 To eww
 
@@ -651,7 +651,7 @@ Partial Public Class Form1
                     Next BS
                 Else
 
-                    eww = CInt(beD - BattInt)
+                    eww = beD - BattInt
                     For BS = 1 To eww
                         If ZView(CInt(q)).Item("ZentraleNZZ") = True Then
 
