@@ -28,7 +28,7 @@ Partial Public Class Form1
         Dim ASTrom1, ASTrom2, I2 As Single
         Dim a As Integer
         Dim TE, BS As Integer
-        Dim Rest, RX As Single
+        Dim Rest As Single
         Dim jj, TS, MEL As Integer
         Dim BattExt, MaxStr As Integer
         Dim Bat, BatBase, BI, BC, BaseCount As Integer
@@ -147,12 +147,11 @@ Partial Public Class Form1
             'UPSEase ist Strom für UPS
             RStrom1Limit = (BattExt * 6) - ((I2 - (Rest * 0.5)) / Val(tStandby))
             RStrom2 = ((SRuhestrom(z)) + (SRuhestromAux(z))) / 1000 + (UPSEase)
-            RX = RStrom2
             Debug.WriteLine("Rstrom1 (begrenzt) = " & RStrom1Limit & " <---> Rstrom2 = " & RStrom2)
             Rest = (SAlarmstrom(z) + SAlarmstromAux(z)) / 1000
 
             'Anlagenstrom berechnen
-            Anlagenstrom = Max(RX, Rest) + Vor
+            Anlagenstrom = Max(RStrom2, Rest) + Vor
             ' Each BattExt unit allows 6 in the unit of Anlagenstrom. Example: Anlagenstrom 13
             ' needs ceiling(13/6) = 3 units; with BattExt 2 that sets a = 1 and BattExt = 3.
             MaxStr = BattExt * 6
@@ -676,12 +675,9 @@ Partial Public Class Form1
 
 
     Private Sub CheckPlausibilitiesAll()
-        Dim Q As Long
-
         ZViewPL.Sort = "ZentraleID"
         For a As Integer = 0 To ZViewPL.Count - 1
-            Q = CLng(ZViewVolt(a)(0))
-            CheckPlausibilities(Q)
+            CheckPlausibilities(CLng(ZViewVolt(a)(0)))
 
         Next a
 
@@ -691,10 +687,8 @@ Partial Public Class Form1
     End Sub
 
     Public Sub CheckPlausibilities_extern()
-        Dim z As Integer
         ' The selected tab index is taken as the panel's position in ZView.
-        z = CInt(ZView(TabControl1.SelectedIndex).Item(0))
-        CheckPlausibilities(z)
+        CheckPlausibilities(CInt(ZView(TabControl1.SelectedIndex).Item(0)))
 
     End Sub
 
