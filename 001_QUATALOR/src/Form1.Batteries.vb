@@ -26,7 +26,7 @@ Partial Public Class Form1
 
         Dim RStrom1, RStrom2, RStrom1Limit, I1 As Single
         Dim ASTrom1, ASTrom2, I2 As Single
-        Dim a As Integer
+        Dim DiffBC As Integer
         Dim TE, BS As Integer
         Dim Rest As Single
         Dim jj, TS, MEL As Integer
@@ -45,7 +45,7 @@ Partial Public Class Form1
         ZView2.Sort = "ZentraleID"
 
         For z As Long = 0 To ZView2.Count - 1
-            a = 0
+            DiffBC = 0
             ' Vor, Bad and ReCalc belong to one panel and start afresh for each.
             Vor = 0
             Bad = False
@@ -153,15 +153,15 @@ Partial Public Class Form1
             'Anlagenstrom berechnen
             Anlagenstrom = Max(RStrom2, Rest) + Vor
             ' Each BattExt unit allows 6 in the unit of Anlagenstrom. Example: Anlagenstrom 13
-            ' needs ceiling(13/6) = 3 units; with BattExt 2 that sets a = 1 and BattExt = 3.
+            ' needs ceiling(13/6) = 3 units; with BattExt 2 that sets DiffBC = 1 and BattExt = 3.
             MaxStr = BattExt * 6
             Debug.WriteLine("Anlagenstrom = " & Anlagenstrom & " -- Maxstr: " & MaxStr)
             Debug.WriteLine(Math.Ceiling(Anlagenstrom / 6))
             If RStrom1 > 640 Or MaxStr < Anlagenstrom Then
                 If BattExt < 8 Then
-                    a = CInt(Math.Ceiling(Anlagenstrom / 6) - BattExt)
+                    DiffBC = CInt(Math.Ceiling(Anlagenstrom / 6) - BattExt)
                     BattExt = CInt(Math.Ceiling(Anlagenstrom / 6))
-                    Debug.WriteLine("DiffBC(z) :" & a)
+                    Debug.WriteLine("DiffBC(z) :" & DiffBC)
                 Else
                     OverLoad(z) = True
                 End If
@@ -338,8 +338,8 @@ Partial Public Class Form1
                         End If
 
                         If Wandmontage = False Then
-                            EmptyPSF(z) = a
-                            Debug.WriteLine("ADD Leergehäuse :" & a)
+                            EmptyPSF(z) = DiffBC
+                            Debug.WriteLine("ADD Leergehäuse :" & DiffBC)
                             If EmptyPSF(z) > 0 Then
                                 'Leergehäuse
                                 For y As Integer = 0 To EmptyPSF(z) - 1
@@ -381,8 +381,8 @@ Partial Public Class Form1
         Dim BattExt, BattInt As Integer
         Dim bIsNZZ As Boolean
         Dim bDisableDisable As Boolean
-        Dim eww As Integer
-        Dim BatteryDiff As Integer
+        Dim Diff As Integer
+        Dim TargetCount As Integer
         Dim q As Long
         Dim BatBase As Integer
         ZView.Sort = "ZentraleID"
@@ -434,8 +434,8 @@ Partial Public Class Form1
 
             If beD <> BE Then
                 If BE > beD Then
-                    eww = BE - beD
-                    For BS = 1 To eww
+                    Diff = BE - beD
+                    For BS = 1 To Diff
 
                         AddProduct(zID, 0, "4.998.137.288", "")
                         AddChildProducts(zID, 0, "4.998.137.288")
@@ -443,8 +443,8 @@ Partial Public Class Form1
 
                 Else
 
-                    eww = beD - BE
-                    For BS = 1 To eww
+                    Diff = beD - BE
+                    For BS = 1 To Diff
                         RemoveChildProducts(zID, 0, "4.998.137.288")
 
                         RemoveProduct(zID, 0, "4.998.137.288")
@@ -463,8 +463,8 @@ Partial Public Class Form1
             End If
             If beD <> BattInt Then
                 If BattInt > beD Then
-                    eww = BattInt - beD
-                    For BS = 1 To eww
+                    Diff = BattInt - beD
+                    For BS = 1 To Diff
 
                         AddProduct(zID, 0, "4.998.137.289", "")
 
@@ -473,9 +473,9 @@ Partial Public Class Form1
 
                 Else
 
-                    eww = beD - BattInt
+                    Diff = beD - BattInt
 
-                    For BS = 1 To eww
+                    For BS = 1 To Diff
                         RemoveChildProducts(zID, 0, "4.998.137.289")
 
                         RemoveProduct(zID, 0, "4.998.137.289")
@@ -572,17 +572,17 @@ Partial Public Class Form1
                 End If
                 ' With Sprache "DE" this part is kept at twice the battery count, e.g. 5 batteries
                 ' → 10.
-                BatteryDiff = Batteries(CInt(q)) * 2
-                If beD <> BatteryDiff Then
-                    If BatteryDiff > beD Then
-                        eww = BatteryDiff - beD
-                        For BS = 1 To eww
+                TargetCount = Batteries(CInt(q)) * 2
+                If beD <> TargetCount Then
+                    If TargetCount > beD Then
+                        Diff = TargetCount - beD
+                        For BS = 1 To Diff
                             AddProduct(zID, 0, "2.799.380.000", "")
                         Next BS
 
                     Else
-                        eww = beD - BatteryDiff
-                        For BS = 1 To eww
+                        Diff = beD - TargetCount
+                        For BS = 1 To Diff
                             RemoveProduct(zID, 0, "2.799.380.000")
                         Next BS
 
@@ -599,9 +599,9 @@ Partial Public Class Form1
             End If
             If beD <> BE Then
                 If BE > beD Then
-                    eww = BE - beD
+                    Diff = BE - beD
 
-                    For BS = 1 To eww
+                    For BS = 1 To Diff
 
                         AddProduct(zID, 0, "4.998.137.293", "")
                         If ZView(CInt(q)).Item("ZentraleNZZ") = True Then
@@ -614,8 +614,8 @@ Partial Public Class Form1
                         End If '"ZentraleNZZ"
                     Next BS
                 Else
-                    eww = beD - BE
-                    For BS = 1 To eww
+                    Diff = beD - BE
+                    For BS = 1 To Diff
                         If ZView(CInt(q)).Item("ZentraleNZZ") = True Then
 
                             RemoveProduct(zID, 0, "4.998.139.500")
@@ -640,9 +640,9 @@ Partial Public Class Form1
             End If
             If beD <> BattInt Then
                 If BattInt > beD Then
-                    eww = BattInt - beD
+                    Diff = BattInt - beD
 
-                    For BS = 1 To eww
+                    For BS = 1 To Diff
 
                         AddProduct(zID, 0, "4.998.137.294", "")
                         AddChildProducts(zID, 0, "4.998.137.294")
@@ -650,8 +650,8 @@ Partial Public Class Form1
                     Next BS
                 Else
 
-                    eww = beD - BattInt
-                    For BS = 1 To eww
+                    Diff = beD - BattInt
+                    For BS = 1 To Diff
                         If ZView(CInt(q)).Item("ZentraleNZZ") = True Then
 
                             RemoveProduct(zID, 0, "4.998.139.499")

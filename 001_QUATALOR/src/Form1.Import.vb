@@ -400,7 +400,7 @@ Partial Public Class Form1
 		Try
 
 			Dim tCopy As New DataTable
-			Dim icx, ic3, ic4, zNr As Integer
+			Dim icx, LNr, ic4, zNr As Integer
 
 
 			tCopy = tMelder.Copy
@@ -410,58 +410,58 @@ Partial Public Class Form1
 					'Faktor als Menge laden!!!
 					Faktor = tCopy.DefaultView.Item(ic4).Item("MelderAnzahl")
 					zNr = tCopy.DefaultView.Item(ic4).Item("Zentrale")
-					ic3 = tCopy.DefaultView.Item(ic4).Item("Loop")
+					LNr = tCopy.DefaultView.Item(ic4).Item("Loop")
 					For icx = 0 To Faktor - 1
-						RemoveProduct(zNr, ic3, "F.01U.012.594EXP")
+						RemoveProduct(zNr, LNr, "F.01U.012.594EXP")
 					Next
 					For icx = 0 To Faktor - 1
-                        AddProduct(zNr, ic3, "F.01U.012.594", "Koppler")
+                        AddProduct(zNr, LNr, "F.01U.012.594", "Koppler")
                     Next
                 End If
                 If tCopy.DefaultView.Item(ic4).Item("MelderID") = "F.01U.012.591EXP" Then	'Zündelement aussen OUTPHASED
                     'Faktor als Menge laden!!!
                     Faktor = tCopy.DefaultView.Item(ic4).Item("MelderAnzahl")
                     zNr = tCopy.DefaultView.Item(ic4).Item("Zentrale")
-                    ic3 = tCopy.DefaultView.Item(ic4).Item("Loop")
+                    LNr = tCopy.DefaultView.Item(ic4).Item("Loop")
                     For icx = 0 To Faktor - 1
-                        RemoveProduct(zNr, ic3, "F.01U.012.591EXP")
+                        RemoveProduct(zNr, LNr, "F.01U.012.591EXP")
                     Next
                     For icx = 0 To Faktor - 1
-                        AddProduct(zNr, ic3, "F.01U.012.591", "Koppler")
+                        AddProduct(zNr, LNr, "F.01U.012.591", "Koppler")
                     Next
                 End If
                 If tCopy.DefaultView.Item(ic4).Item("MelderID") = "F.01U.012.587EXP" Then	'Pilot OUTPHASED
 					Faktor = tCopy.DefaultView.Item(ic4).Item("MelderAnzahl")
 					zNr = tCopy.DefaultView.Item(ic4).Item("Zentrale")
-					ic3 = tCopy.DefaultView.Item(ic4).Item("Loop")
+					LNr = tCopy.DefaultView.Item(ic4).Item("Loop")
 					For icx = 0 To Faktor - 1
-						RemoveProduct(zNr, ic3, "F.01U.012.587EXP")
+						RemoveProduct(zNr, LNr, "F.01U.012.587EXP")
 					Next
 					For icx = 0 To Faktor - 1
-                        AddProduct(zNr, ic3, "F.01U.012.587", "Koppler")
+                        AddProduct(zNr, LNr, "F.01U.012.587", "Koppler")
                     Next
                 End If
 
                 If tCopy.DefaultView.Item(ic4).Item("MelderID") = "F.01U.012.586EXP" Then	'Voralarm OUTPHASED
 					Faktor = tCopy.DefaultView.Item(ic4).Item("MelderAnzahl")
 					zNr = tCopy.DefaultView.Item(ic4).Item("Zentrale")
-					ic3 = tCopy.DefaultView.Item(ic4).Item("Loop")
+					LNr = tCopy.DefaultView.Item(ic4).Item("Loop")
 					For icx = 0 To Faktor - 1
-						RemoveProduct(zNr, ic3, "F.01U.012.586EXP")
+						RemoveProduct(zNr, LNr, "F.01U.012.586EXP")
 					Next
 					For icx = 0 To Faktor - 1
-                        AddProduct(zNr, ic3, "F.01U.012.586", "Koppler")
+                        AddProduct(zNr, LNr, "F.01U.012.586", "Koppler")
                     Next
                 End If
                 If tCopy.DefaultView.Item(ic4).Item("MelderID") = "F.01U.012.585EXP" Then	'Meldung OUTPHASED
                     Faktor = tCopy.DefaultView.Item(ic4).Item("MelderAnzahl")
                     zNr = tCopy.DefaultView.Item(ic4).Item("Zentrale")
-                    ic3 = tCopy.DefaultView.Item(ic4).Item("Loop")
+                    LNr = tCopy.DefaultView.Item(ic4).Item("Loop")
                     For icx = 0 To Faktor - 1
-                        RemoveProduct(zNr, ic3, "F.01U.012.585EXP")
+                        RemoveProduct(zNr, LNr, "F.01U.012.585EXP")
                     Next
                     For icx = 0 To Faktor - 1
-                        AddProduct(zNr, ic3, "F.01U.012.585", "Koppler")
+                        AddProduct(zNr, LNr, "F.01U.012.585", "Koppler")
                     Next
 				End If
             Next

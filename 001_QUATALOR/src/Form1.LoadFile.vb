@@ -32,12 +32,12 @@ Partial Public Class Form1
     Private Sub tMelder_RowChanged(ByVal sender As Object, ByVal e As System.Data.DataRowChangeEventArgs) Handles tMelder.RowChanged
         Dim CurrentLoop As Long
 
-        Dim dummy As Single
-        Dim dummy1 As Single
-        Dim dummy2 As Single
-        Dim dummy3 As Single
+        Dim Ruhestrom As Single
+        Dim Alarmstrom As Single
+        Dim RuhestromAux As Single
+        Dim AlarmstromAux As Single
         Dim LoopBUS As Integer
-        Dim dummyIndex As Integer
+        Dim LoopIndex As Integer
 
         ' LoadFile sets LoadFlag for the whole load, so rows read from a file are never added to
         ' loop totals a second time.
@@ -64,31 +64,31 @@ Partial Public Class Form1
                 ' each lookup.
                 LoopView3.Sort = "LoopNR"
                 CurrentLoop = LoopView3.Find(LoopBUS)
-                dummyIndex = CInt(CurrentLoop)
+                LoopIndex = CInt(CurrentLoop)
                 LoopZaehlen(e.Row.Item(2), e.Row.Item(4))
 
                 ' The totals are added only while mOldValue is 0. Setting it to 1 below stops
                 ' further row changes from adding again until mOldValue is reset to 0.
                 If (mOldValue = 0) And (e.Row.Item(5) > 0) Then
-                    dummy = LoopView3.Item(CInt(CurrentLoop)).Item(11)
-                    dummy1 = LoopView3.Item(CInt(CurrentLoop)).Item(12)
-                    dummy2 = LoopView3.Item(CInt(CurrentLoop)).Item(17)
-                    dummy3 = LoopView3.Item(CInt(CurrentLoop)).Item(18)
+                    Ruhestrom = LoopView3.Item(CInt(CurrentLoop)).Item(11)
+                    Alarmstrom = LoopView3.Item(CInt(CurrentLoop)).Item(12)
+                    RuhestromAux = LoopView3.Item(CInt(CurrentLoop)).Item(17)
+                    AlarmstromAux = LoopView3.Item(CInt(CurrentLoop)).Item(18)
 
                     ' Columns 6, 7, 9 and 10 of the row are summed into loop columns 11, 12, 17
                     ' and 18. For example, loop 11 at 3.5 plus a row value of 0.5 gives 4.0.
-                    dummy = dummy + e.Row(6)
-                    dummy1 = dummy1 + e.Row(7)
-                    dummy2 = dummy2 + e.Row(9)
-                    dummy3 = dummy3 + e.Row(10)
+                    Ruhestrom = Ruhestrom + e.Row(6)
+                    Alarmstrom = Alarmstrom + e.Row(7)
+                    RuhestromAux = RuhestromAux + e.Row(9)
+                    AlarmstromAux = AlarmstromAux + e.Row(10)
 
-                    dummy2 = dummy2 + LoopView3.Item(dummyIndex).Item(20)
-                    dummy3 = dummy3 + LoopView3.Item(dummyIndex).Item(23)
+                    RuhestromAux = RuhestromAux + LoopView3.Item(LoopIndex).Item(20)
+                    AlarmstromAux = AlarmstromAux + LoopView3.Item(LoopIndex).Item(23)
 
-                    LoopView3.Item(CInt(CurrentLoop)).Item(11) = dummy
-                    LoopView3.Item(CInt(CurrentLoop)).Item(12) = dummy1
-                    LoopView3.Item(CInt(CurrentLoop)).Item(17) = dummy2
-                    LoopView3.Item(CInt(CurrentLoop)).Item(18) = dummy3
+                    LoopView3.Item(CInt(CurrentLoop)).Item(11) = Ruhestrom
+                    LoopView3.Item(CInt(CurrentLoop)).Item(12) = Alarmstrom
+                    LoopView3.Item(CInt(CurrentLoop)).Item(17) = RuhestromAux
+                    LoopView3.Item(CInt(CurrentLoop)).Item(18) = AlarmstromAux
 
                     ' Loop column 16 stays True only while every row added to it has column 11
                     ' True; one False row clears it, and nothing here sets it back.
@@ -140,19 +140,19 @@ Partial Public Class Form1
     Private Sub LoadFile(ByVal FName As String)
         Dim MyRule As DataRow
         Dim counter As Integer
-        Dim x As TabPage
+        Dim NewPage As TabPage
 
-        Dim dummy As Integer
+        Dim MelderAnzahl As Integer
 
         Dim resp As Object
 
-        Dim tech As Long
+        Dim zID As Long
 
         Dim Index As Integer
 
         Dim RemoveL As Boolean = False
         Dim restored As Boolean = False
-        Dim dummy1 As Single
+        Dim CableDiameter As Single
         Dim CableArea As Single
 
         Try
@@ -176,11 +176,11 @@ Partial Public Class Form1
                 End If
                 LDText.Text = tProject.Rows(0).Item("ProjectCable")
                 ' Val reads only "." as the decimal sign, so "0,8" becomes 0.8.
-                dummy1 = Val(Replace(LDText.Text, ",", "."))
-                If dummy1 > 0 Then
+                CableDiameter = Val(Replace(LDText.Text, ",", "."))
+                If CableDiameter > 0 Then
                     ' This is the cross-section from the diameter: (0.8 / 2)^2 * 3.1415 = 0.50264,
                     ' shown as "0.50".
-                    CableArea = CSng(Convert.ToString(((dummy1 / 2) ^ 2) * 3.1415))
+                    CableArea = CSng(Convert.ToString(((CableDiameter / 2) ^ 2) * 3.1415))
                     LQText.Text = Format(CableArea, "0.00")
                 End If
             Else
@@ -334,13 +334,13 @@ Partial Public Class Form1
 
                     restored = True
                     For counter = 0 To ZView.Count - 1
-                        tech = ZView.Item(counter).Item("ZentraleID")
-                        LoadViewMelder.RowFilter = "Zentrale = " & tech & " AND MelderID = '4.998.137.261'"
-                        If LoadViewMelder.Count > 0 Then dummy = LoadViewMelder.Item(0).Item("MelderAnzahl") Else dummy = 0
+                        zID = ZView.Item(counter).Item("ZentraleID")
+                        LoadViewMelder.RowFilter = "Zentrale = " & zID & " AND MelderID = '4.998.137.261'"
+                        If LoadViewMelder.Count > 0 Then MelderAnzahl = LoadViewMelder.Item(0).Item("MelderAnzahl") Else MelderAnzahl = 0
                         For Each MyRule In tLoops.Rows
-                            If (MyRule.Item("LoopType") = "BCM-0000-B") And (MyRule.Item("Zentrale") = tech) And (MyRule.Item("LoopPosition") = 1) Then
+                            If (MyRule.Item("LoopType") = "BCM-0000-B") And (MyRule.Item("Zentrale") = zID) And (MyRule.Item("LoopPosition") = 1) Then
                                 With MyRule
-                                    .Item("RuhestromAux") += (dummy * 6)
+                                    .Item("RuhestromAux") += (MelderAnzahl * 6)
                                 End With
                             End If
                         Next
@@ -352,8 +352,8 @@ Partial Public Class Form1
 
             ' Outdated parts are replaced for each panel after the module renaming above.
             For counter = 0 To ZView.Count - 1
-                tech = ZView.Item(counter).Item("ZentraleID")
-                ReplaceOutphased(tech)
+                zID = ZView.Item(counter).Item("ZentraleID")
+                ReplaceOutphased(zID)
             Next
             If Sprache = "DE" Then
                 LanguageSelect.SelectedIndex = 0
@@ -369,9 +369,9 @@ Partial Public Class Form1
             TabControl1.TabPages.Clear()
             If ZView.Count > 0 Then
                 For counter = 0 To ZView.Count - 1
-                    x = New TabPage()
-                    x.Text = TString("F2Label1") & " " & counter + 1
-                    TabControl1.TabPages.Add(x)
+                    NewPage = New TabPage()
+                    NewPage.Text = TString("F2Label1") & " " & counter + 1
+                    TabControl1.TabPages.Add(NewPage)
                 Next
             End If
 

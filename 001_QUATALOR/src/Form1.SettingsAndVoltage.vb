@@ -241,7 +241,7 @@ Partial Public Class Form1
 
         Dim Length, lengthAux As Integer
         Dim Ra, Ra1, Ra2, Rg, Rh As Single
-        Dim Loop_Row, MasterLoop, availLSN, LSNCount As Integer
+        Dim Loop_Row, DeviceCount, availLSN, LSNCount As Integer
         Dim InLoop1, SigLoop, InLoop, SigLoopAux As Single
 
         Dim Ri_LD As Integer = 300
@@ -257,8 +257,8 @@ Partial Public Class Form1
         Debug.WriteLine("LSNicount = " & LoopViewVolt2.Item(Loop_Row).Item(24))
 
         LSNCount = LoopViewVolt2.Item(Loop_Row).Item(24)
-        MasterLoop = LoopViewVolt2.Item(Loop_Row).Item(5)
-        availLSN = MasterLoop - LSNCount
+        DeviceCount = LoopViewVolt2.Item(Loop_Row).Item(5)
+        availLSN = DeviceCount - LSNCount
         ' Querschnitt des Loopkabels
         Dim A1 As Single = CSng(Convert.ToString(Math.Pow(tProject.Rows(0).Item(7) / 2, 2) * 3.1415))
         ' Widerstand pro Meter Loopkabel
@@ -286,17 +286,17 @@ Partial Public Class Form1
             SigLoopAux = 2 * Ca * (LoopViewVolt2.Item(Loop_Row).Item(18) / 1000)  ' Hin- und Rückleitung
             ' Strom pro Meter pro LSN
             If Ra1 > 0 Then
-                ' When MasterLoop is 0 and Ra1 is positive, this Single division yields infinity
+                ' When DeviceCount is 0 and Ra1 is positive, this Single division yields infinity
                 ' rather than an exception.
-                tmpCbLoop = Ra1 / MasterLoop
+                tmpCbLoop = Ra1 / DeviceCount
             Else
                 tmpCbLoop = 0
             End If
             ' Active units count 0.7 and the Item(24) units 0.35. Example: 10 in Item(5) and 4 in
             ' Item(24) gives 6 × 0.7 + 4 × 0.35 = 5.6.
             tmpCoFLoop = ((LoopViewVolt2.Item(Loop_Row).Item(5) - LoopViewVolt2.Item(Loop_Row).Item(24)) * 0.7) + (LoopViewVolt2.Item(Loop_Row).Item(24) * 0.35)
-            ' Example: MasterLoop 10 and tmpCbLoop 0.02 give 4.5 × 0.02 + 0.024 = 0.114.
-            InLoop1 = CSng(((MasterLoop - 1) / 2) * tmpCbLoop + cliffvolt)
+            ' Example: DeviceCount 10 and tmpCbLoop 0.02 give 4.5 × 0.02 + 0.024 = 0.114.
+            InLoop1 = CSng(((DeviceCount - 1) / 2) * tmpCbLoop + cliffvolt)
 
             ' InLoop IG und LD
             InLoop = InLoop1 * tmpCoFLoop
@@ -399,12 +399,12 @@ Partial Public Class Form1
             End If
             ' Strom pro Meter pro LSN
             If Ra1 > 0 Then
-                tmpCbLoop = Ra1 / MasterLoop
+                tmpCbLoop = Ra1 / DeviceCount
             Else
                 tmpCbLoop = 0
             End If
             tmpCoFLoop = ((LoopViewVolt2.Item(Loop_Row).Item(5) - LoopViewVolt2.Item(Loop_Row).Item(24)) * 0.7) + (LoopViewVolt2.Item(Loop_Row).Item(24) * 0.35)
-            InLoop1 = CSng(((MasterLoop - 1) / 2) * tmpCbLoop + cliffvolt)
+            InLoop1 = CSng(((DeviceCount - 1) / 2) * tmpCbLoop + cliffvolt)
 
             Rg = A1 * (15 - (tmpCoFLoop * InLoop1))
             Rh = 0.035714F * Ra

@@ -10,7 +10,7 @@ Partial Public Class Form1
         ' Shows the step chosen in submenu 3. It hides every panel, filters DVProducts for the
         ' step and fills ListBox1 from it, then rebuilds the tab strip with one page per ZView
         ' panel.
-        Dim i, k As Integer
+        Dim i, zID As Integer
         ' The previous step is kept because XStep is cleared below, and the tab index translation
         ' needs to know whether the parts list was showing.
         Dim oldXstep As String = XStep
@@ -560,17 +560,17 @@ Partial Public Class Form1
                             If oldXstep <> "Stückliste" Then
                                 ' Column 0 of the ZView row is read as the panel number passed to
                                 ' the checks and the list.
-                                k = CInt(ZView(TabControl1.SelectedIndex)(0))
+                                zID = CInt(ZView(TabControl1.SelectedIndex)(0))
                             Else
                                 ' If one of the two leading pages is selected, the first panel
                                 ' page is chosen instead.
                                 If TabControl1.SelectedIndex < 2 Then
                                     TabControl1.SelectedIndex = 2
                                 End If
-                                k = CInt(ZView(TabControl1.SelectedIndex - 2)(0))
+                                zID = CInt(ZView(TabControl1.SelectedIndex - 2)(0))
                             End If
-                            CheckPlausibilities(k)
-                            GenerateSList(k)
+                            CheckPlausibilities(zID)
+                            GenerateSList(zID)
                         Else
                             ' -1 stands for no panel in ZView.
                             CheckPlausibilities(-1)
