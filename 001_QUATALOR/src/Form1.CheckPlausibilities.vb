@@ -20,12 +20,12 @@ Partial Public Class Form1
         Dim SPZentralen As Integer = 0, MPLW2000 As Integer = 0, FAT_II As Integer = 0, FBF As Integer = 0, GM As Integer = 0, PLZ As Integer = 0, MPLWPLZ As Integer = 0, [SUB] As Integer = 0, MAR As Integer = 0
         Dim IOP20 As Integer = 0, BZPL As Integer = 0, CPU20 As Integer = 0, IOS As Integer = 0, IOSin As Integer = 0
         Dim AT2000 As Integer = 0, ENO22 As Integer = 0, IOP20_MMIO As Integer = 0, MMIO As Integer = 0, ENO2200 As Integer = 0
-        Dim FAT2002 As Integer = 0, FBS As Integer = 0, KabelS As Integer = 0, MBox As Integer = 0, ENO As Integer = 0, Box As Integer = 0, TAE2000 As Integer = 0, MPCC As Integer = 0
+        Dim FAT2002 As Integer = 0, FBS As Integer = 0, KabelS As Integer = 0, MBox As Integer = 0, ENO As Integer = 0, Box As Integer = 0, TAE2000 As Integer = 0
         Dim MPLWSUB As Integer = 0, MPLWLanlayer As Integer = 0, MPLWSubLayer As Integer = 0
         Dim IOP_EM As Integer = 0, CPD_RS As Integer = 0, IOP_RS4 As Integer = 0, MPL20 As Integer = 0, RASMS As Integer = 0, RASMS2 As Integer = 0, UAR1 As Integer = 0, UAR As Integer = 0
         Dim MKRNTC As Integer = 0, MKRTerm As Integer = 0, AddInserts As Integer = 0, DBB As Integer = 0, Rauchmelder As Integer = 0, Dach As Integer = 0
         Dim com As Integer = 0, PE As Integer = 0, PU As Integer = 0, PUE As Integer = 0
-        Dim UhrSchnittstellen As Integer = 0, MUPS As Integer = 0, LWL As Integer = 0, UGMZ As Integer = 0, iauxex As Integer = 0, MAP_VIT As Integer = 0, GAE As Integer = 0
+        Dim UhrSchnittstellen As Integer = 0, MUPS As Integer = 0, LWL As Integer = 0, UGMZ As Integer = 0, MAP_VIT As Integer = 0, GAE As Integer = 0
         Dim u, ii, jj, kk, LoopPos As Integer
         Dim Q As Boolean = False, UGM As Boolean = False
         Dim add01 As Integer = 0
@@ -964,7 +964,7 @@ Partial Public Class Form1
             ' declarations.
             PLView.RowFilter = "Zentrale = " & zID & "AND  (Art = 'Feuerwehr' or Art = 'Interface' or Art = 'FeuerwehrLSN' or Art = 'Zubehör') "
             PLView.Sort = "MelderID"
-            MPLWSUB = 0 : ENO = 0 : MPCC = 0 : Box = 0 : FAT2002 = 0
+            MPLWSUB = 0 : ENO = 0 : Box = 0 : FAT2002 = 0
             IOS = 0 : PLZ = 0 : CPU20 = 0 : MPLWLanlayer = 0 : MPLWSubLayer = 0
             AT2000 = 0 : IOP20_MMIO = 0 : ENO22 = 0 : MMIO = 0 : ENO2200 = 0
             MAR = 0 : [SUB] = 0 : MPLWPLZ = 0
@@ -1099,7 +1099,7 @@ Partial Public Class Form1
             ' The largest of the four counts is taken by sorting. After Array.Sort, which sorts
             ' ascending, index 3 holds the maximum. Example: SPZentralen 2, MPLW2000 0, FAT_II 5
             ' and ENO22 1 give MPLWSUB 5.
-            Dim ListSubNet(3) As Integer, SortSubNet(3) As Integer
+            Dim ListSubNet(3) As Integer
             ListSubNet(0) = SPZentralen : ListSubNet(1) = MPLW2000 : ListSubNet(2) = FAT_II : ListSubNet(3) = ENO22
             Array.Sort(ListSubNet)
             MPLWSUB = ListSubNet(3)
@@ -2138,7 +2138,6 @@ Partial Public Class Form1
             ' Runs only for networks with more than 512 addresses and MontageNet checked.
             ' Otherwise UGMZ stays 0 and the HEAD entries are removed below.
             If mBusbyPMMB_Afr > 512 And MontageNet.CheckState = 1 Then
-                iauxex = 0
                 PLLoopView.RowFilter = "LoopType = 'FPE-5000-UGM'"
                 If PLLoopView.Count > 0 Then
                     ' The loop does not exit early, so the last UGM loop without the value 4 bit

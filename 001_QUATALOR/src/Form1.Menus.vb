@@ -113,11 +113,8 @@ Partial Public Class Form1
                         PageSetupDialog1.PageSettings = New PageSettings
                         PageSetupDialog1.PrinterSettings = New PrinterSettings
                         PageSetupDialog1.ShowNetwork = True
-                        'Return code of Page Setup Dialog
-                        Dim rt As DialogResult
-                        rt = PageSetupDialog1.ShowDialog()
                         'OK Button was clicked
-                        If rt = DialogResult.OK Then
+                        If PageSetupDialog1.ShowDialog() = DialogResult.OK Then
                             ' Reset before every print run so the page count does not carry over
                             ' from the last run.
                             Druckseite = 0
