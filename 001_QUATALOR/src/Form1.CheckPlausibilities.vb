@@ -269,7 +269,7 @@ Partial Public Class Form1
         ' The panel address limit depends on MontageNet: 2032 while it is checked (CheckState 1)
         ' and 4096 while it is unchecked (CheckState 0). The two limits use separate keys, "PLM"
         ' and "PLM1", so toggling the box replaces one entry with the other.
-        If mBusbyPMMB > 2032 And MontageNet.CheckState = 1 Then
+        If mBusbyPMMB > 2032 And MontageNet.CheckState = CheckState.Checked Then
             PL.Show()
             If Z <> -1 Then Overload1(Z) = True
             For u = 0 To PLList.Count - 1
@@ -296,7 +296,7 @@ Partial Public Class Form1
         End If
 
 
-        If mBusbyPMMB > 4096 And MontageNet.CheckState = 0 Then
+        If mBusbyPMMB > 4096 And MontageNet.CheckState = CheckState.Unchecked Then
             PL.Show()
             If Z <> -1 Then Overload1(Z) = True
             For u = 0 To PLList.Count - 1
@@ -312,7 +312,7 @@ Partial Public Class Form1
             End If
         Else
             ' With MontageNet checked the 2032 block above has already set the flag.
-            If Z <> -1 And MontageNet.CheckState = 0 Then Overload1(Z) = False
+            If Z <> -1 And MontageNet.CheckState = CheckState.Unchecked Then Overload1(Z) = False
             For u = 0 To PLList.Count - 1
                 If PLList.Item(u) = "PLM1" Then
                     PL.ListBox1.Items.RemoveAt(u)
@@ -2137,7 +2137,7 @@ Partial Public Class Form1
             UGMZ = 0
             ' Runs only for networks with more than 512 addresses and MontageNet checked.
             ' Otherwise UGMZ stays 0 and the HEAD entries are removed below.
-            If mBusbyPMMB_Afr > 512 And MontageNet.CheckState = 1 Then
+            If mBusbyPMMB_Afr > 512 And MontageNet.CheckState = CheckState.Checked Then
                 PLLoopView.RowFilter = "LoopType = 'FPE-5000-UGM'"
                 If PLLoopView.Count > 0 Then
                     ' The loop does not exit early, so the last UGM loop without the value 4 bit

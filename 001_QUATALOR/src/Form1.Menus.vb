@@ -347,9 +347,9 @@ Partial Public Class Form1
         QUATALOR.Form1.ManualInput = False
 
         If MarkContextZentrale = True Then
-            ' 4100 is Yes/No (4) plus system modal (4096); 6 is the Yes result.
+            ' 4100 is Yes/No (4) plus system modal (4096).
             ResultMsg = MsgBox(TString("MBZentrale1"), 4100, TString("MBZentrale1"))
-            If ResultMsg = 6 Then
+            If ResultMsg = MsgBoxResult.Yes Then
                 delViewMelder.RowFilter = "Zentrale = " & MarkContextZ
                 ' Deleting a row drops it from the filtered view, so the loop runs backwards to
                 ' keep the remaining indexes valid.
