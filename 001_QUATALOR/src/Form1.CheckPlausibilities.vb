@@ -24,11 +24,11 @@ Partial Public Class Form1
         Dim MPLWSUB As Integer = 0, MPLWLanlayer As Integer = 0, MPLWSubLayer As Integer = 0
         Dim IOP_EM As Integer = 0, CPD_RS As Integer = 0, IOP_RS4 As Integer = 0, MPL20 As Integer = 0, RASMS As Integer = 0, RASMS2 As Integer = 0, UAR1 As Integer = 0, UAR As Integer = 0
         Dim MKRNTC As Integer = 0, MKRTerm As Integer = 0, AddInserts As Integer = 0, DBB As Integer = 0, Rauchmelder As Integer = 0, Dach As Integer = 0
-        Dim com As Integer = 0, PE As Integer = 0, PU As Integer = 0, PUE As Integer = 0
+        Dim Loesch300 As Integer = 0, Leer300 As Integer = 0, Loesch1500 As Integer = 0, Leer1500 As Integer = 0
         Dim UhrSchnittstellen As Integer = 0, MUPS As Integer = 0, LWL As Integer = 0, UGMZ As Integer = 0, MAP_VIT As Integer = 0, GAE As Integer = 0
-        Dim u, ii, jj, kk, LoopPos As Integer
-        Dim Q As Boolean = False, UGM As Boolean = False
-        Dim add01 As Integer = 0
+        Dim u, ii, jj, maxZentralen, LoopPos As Integer
+        Dim GATon1500A As Boolean = False, UGM As Boolean = False
+        Dim pass As Integer = 0
         ' Only a network run clears the list. A panel run keeps the entries from earlier calls, so
         ' each check below must remove its own key once its condition no longer holds, or a stale
         ' entry stays visible.
@@ -42,8 +42,8 @@ Partial Public Class Form1
         ' network address total from pass 0 is kept, in mBusbyPMMB_Afr. With zID = -1, pass 1
         ' filters on "Zentrale = -1", so the panel totals then come only from rows carrying that
         ' value.
-        For add01 = 0 To 1
-            If add01 = 0 Then
+        For pass = 0 To 1
+            If pass = 0 Then
                 PLLoopView.RowFilter = ""
             Else
                 PLLoopView.RowFilter = "Zentrale = " & zID
@@ -59,7 +59,7 @@ Partial Public Class Form1
                 ' This line only writes debug output; no count changes.
                 If Not PLLoopView.Item(u).Item("AuxExtraCZM") = 0 And PLLoopView.Item(u).Item("LoopType") = "CZM 0004 A" Then Debug.WriteLine("AuxextraCZM = " & PLLoopView.Item(u).Item("AuxExtraCZM"))
             Next
-            If add01 = 0 Then
+            If pass = 0 Then
                 PLView.RowFilter = ""
             Else
                 PLView.RowFilter = "Zentrale = " & zID
@@ -224,7 +224,7 @@ Partial Public Class Form1
             ' The snapshot must be taken here, after pass 0 and before pass 1 resets the counter.
             ' It is the only network-wide address total. The 32512 check, the summary label, the
             ' FMS2000 hint and the UGMZ search all read it.
-            If add01 = 0 Then mBusbyPMMB_Afr = mBusbyPMMB
+            If pass = 0 Then mBusbyPMMB_Afr = mBusbyPMMB
         Next
 
         ' Network address limit. Example: a total of 33000 gives a red entry ending in "33000
@@ -323,22 +323,22 @@ Partial Public Class Form1
             Next
         End If
 
-        ' kk only supplies the number shown as the maximum in the message below.
-        If checkBus = True Then kk = 8 Else kk = 32
+        ' maxZentralen only supplies the number shown as the maximum in the message below.
+        If checkBus = True Then maxZentralen = 8 Else maxZentralen = 32
 
 
         ' And binds tighter than Or, so this reads (more than 32 panels and checkBus off) Or (more
-        ' than 8 panels and checkBus on). kk above only feeds the limit in the message; the test
-        ' itself repeats 8 and 32.
+        ' than 8 panels and checkBus on). maxZentralen above only feeds the limit in the message;
+        ' the test itself repeats 8 and 32.
         If GetZCount() > 32 And checkBus = False Or GetZCount() > 8 And checkBus = True Then
             For u = 0 To PLList.Count - 1
                 If PLList.Item(u) = "PLZGES" Then
-                    PL.ListBox1.Items(u) = TString("SNET1") & " : " & GetZCount() & " (max. " & kk & ")"
+                    PL.ListBox1.Items(u) = TString("SNET1") & " : " & GetZCount() & " (max. " & maxZentralen & ")"
                     Exit For
                 End If
             Next
             If u = PLList.Count Then
-                PL.ListBox1.Items.Add(TString("SNET1") & " : " & GetZCount() & " (max. " & kk & ")")
+                PL.ListBox1.Items.Add(TString("SNET1") & " : " & GetZCount() & " (max. " & maxZentralen & ")")
                 PLColor.Add("RED")
                 PLList.Add("PLZGES")
             End If
@@ -1697,7 +1697,7 @@ Partial Public Class Form1
                     End If
                 Next
             End If
-            Q = False
+            GATon1500A = False
             PLView.RowFilter = "Zentrale = " & zID & " AND Hide = 'false' AND Out = 'false' AND  (PLType = 'GAT')"
             For u = 0 To PLView.Count - 1
                 ' Find searches on the Sort column, so Sort is set to LoopNR before the lookup.
@@ -1708,9 +1708,9 @@ Partial Public Class Form1
                 ' Chr(160) is the non-breaking space. Replacing it lets loop types stored with
                 ' either kind of space match "LSN 1500 A". A LoopPos of -1 means the loop of this
                 ' row was not found, and the row is skipped.
-                If LoopPos <> -1 Then If Replace(PLLoopView.Item(LoopPos).Item("LoopType"), Chr(160), " ") = "LSN 1500 A" Then Q = True
+                If LoopPos <> -1 Then If Replace(PLLoopView.Item(LoopPos).Item("LoopType"), Chr(160), " ") = "LSN 1500 A" Then GATon1500A = True
             Next
-            If Q = True Then
+            If GATon1500A = True Then
                 For u = 0 To PLList.Count - 1
                     If PLList.Item(u) = "GAT" Then
                         Exit For
@@ -1923,7 +1923,7 @@ Partial Public Class Form1
                 Next
             End If
 
-            com = 0 : PE = 0 : PU = 0 : PUE = 0
+            Loesch300 = 0 : Leer300 = 0 : Loesch1500 = 0 : Leer1500 = 0
             PLLoopView.RowFilter = "Zentrale = " & zID
             ' Loops whose Loesch is DBNull are skipped entirely, including for the spare count. A
             ' loop of the same type with Loesch above 1 and devices on it needs one spare loop of
@@ -1932,22 +1932,22 @@ Partial Public Class Form1
             For u = 0 To PLLoopView.Count - 1
                 If Not IsDBNull(PLLoopView.Item(u).Item("Loesch")) Then
                     If Replace(PLLoopView.Item(u).Item("LoopType"), Chr(160), " ") = "LSN 0300 A" And PLLoopView.Item(u).Item("Loesch") > 1 And PLLoopView.Item(u).Item("Devices") > 0 Then
-                        com = com + 1
+                        Loesch300 = Loesch300 + 1
                     End If
                     If Replace(PLLoopView.Item(u).Item("LoopType"), Chr(160), " ") = "LSN 0300 A" And PLLoopView.Item(u).Item("Devices") = 0 Then
-                        PE = PE + 1
+                        Leer300 = Leer300 + 1
                     End If
-                    If Replace(PLLoopView.Item(u).Item("LoopType"), Chr(160), " ") = "LSN 1500 A" And PLLoopView.Item(u).Item("Loesch") > 1 And PLLoopView.Item(u).Item("Devices") > 0 Then PU = PU + 1
+                    If Replace(PLLoopView.Item(u).Item("LoopType"), Chr(160), " ") = "LSN 1500 A" And PLLoopView.Item(u).Item("Loesch") > 1 And PLLoopView.Item(u).Item("Devices") > 0 Then Loesch1500 = Loesch1500 + 1
 
-                    If Replace(PLLoopView.Item(u).Item("LoopType"), Chr(160), " ") = "LSN 1500 A" And PLLoopView.Item(u).Item("Devices") = 0 Then PUE = PUE + 1
+                    If Replace(PLLoopView.Item(u).Item("LoopType"), Chr(160), " ") = "LSN 1500 A" And PLLoopView.Item(u).Item("Devices") = 0 Then Leer1500 = Leer1500 + 1
                 End If
             Next
 
-            If com > 0 Then
+            If Loesch300 > 0 Then
                 For u = 0 To PLList.Count - 1
                     If PLList.Item(u) = "LSN300BACK" Then
-                        If PE < com Then
-                            PL.ListBox1.Items(u) = TString("F1Loesch1") & ": " & com - PE & " " & TString("PLLSN300BACKUP2")
+                        If Leer300 < Loesch300 Then
+                            PL.ListBox1.Items(u) = TString("F1Loesch1") & ": " & Loesch300 - Leer300 & " " & TString("PLLSN300BACKUP2")
                             PLColor(u) = "RED"
                         Else
                             PL.ListBox1.Items(u) = TString("PLLSN300BACKUP3")
@@ -1957,8 +1957,8 @@ Partial Public Class Form1
                     End If
                 Next
                 If u = PLList.Count Then
-                    If PE < com Then
-                        PL.ListBox1.Items.Add(TString("F1Loesch1") & ": " & com - PE & " " & TString("PLLSN300BACKUP2"))
+                    If Leer300 < Loesch300 Then
+                        PL.ListBox1.Items.Add(TString("F1Loesch1") & ": " & Loesch300 - Leer300 & " " & TString("PLLSN300BACKUP2"))
                         PLColor.Add("RED")
                     Else
                         PL.ListBox1.Items.Add(TString("PLLSN300BACKUP3"))
@@ -1977,11 +1977,11 @@ Partial Public Class Form1
                 Next
             End If
 
-            If PU > 0 Then
+            If Loesch1500 > 0 Then
                 For u = 0 To PLList.Count - 1
                     If PLList.Item(u) = "LSN1500BACK" Then
-                        If PUE < PU Then
-                            PL.ListBox1.Items(u) = TString("F1Loesch1") & ": " & PU - PUE & " " & TString("PLLSN1500BACKUP2")
+                        If Leer1500 < Loesch1500 Then
+                            PL.ListBox1.Items(u) = TString("F1Loesch1") & ": " & Loesch1500 - Leer1500 & " " & TString("PLLSN1500BACKUP2")
                             PLColor(u) = "RED"
                         Else
                             PL.ListBox1.Items(u) = TString("PLLSN1500BACKUP3")
@@ -1991,8 +1991,8 @@ Partial Public Class Form1
                     End If
                 Next
                 If u = PLList.Count Then
-                    If PUE < PU Then
-                        PL.ListBox1.Items.Add(TString("F1Loesch1") & ": " & PU - PUE & " " & TString("PLLSN1500BACKUP2"))
+                    If Leer1500 < Loesch1500 Then
+                        PL.ListBox1.Items.Add(TString("F1Loesch1") & ": " & Loesch1500 - Leer1500 & " " & TString("PLLSN1500BACKUP2"))
                         PLColor.Add("RED")
                     Else
                         PL.ListBox1.Items.Add(TString("PLLSN1500BACKUP3"))
