@@ -1,8 +1,6 @@
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-    ' Katalogliste, Suche und Plausibilitätsfenster
-
     ''' <summary>
     ''' Position of product ID in DVProducts as the list shows it (the view is not re-sorted), -1
     ''' if it is not listed.

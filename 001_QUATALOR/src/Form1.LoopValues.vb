@@ -5,10 +5,6 @@ Imports dbautotrack.PDFWriter
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-#Region " Windows Form Designer generated code "
-
-#End Region
-
     Dim WithEvents LoopCurrencyManager As CurrencyManager 
     Dim ZentraleCurrencyManager As CurrencyManager 
     Dim MainMenuEntries As Integer 

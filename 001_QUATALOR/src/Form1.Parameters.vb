@@ -1,8 +1,6 @@
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-    ' Handler der Parameterseite
-
     Private Sub StandbyClicked(ByVal sender As Object, ByVal e As System.EventArgs)
         ' Ruhezeit in Stunden, Alarmzeit in Minuten. Keine Zahl: Fehlermarke, das Schrittmenü
         ' bleibt gesperrt (ParameterError), bis beide wieder Zahlen sind.

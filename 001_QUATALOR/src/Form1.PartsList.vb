@@ -4,9 +4,6 @@ Imports System.Drawing.Drawing2D
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-#Region " Windows Form Designer generated code "
-#End Region
-
     Dim dtStList As DataTable
     Dim dtStView As DataView
     Dim DstyleList As DataGridTableStyle

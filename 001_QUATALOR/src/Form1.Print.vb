@@ -1,8 +1,6 @@
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-    ' Druck und Export
-
     ' Nächste Zeile der Stückliste, die gedruckt wird.
     Dim DruckZeile As Integer
 

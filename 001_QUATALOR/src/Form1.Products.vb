@@ -1,8 +1,6 @@
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-    ' Produkte, Loops und das Eigenschaftsfenster
-
     ''' <summary>
     ''' Adds one unit of ProductID to panel zID on loop LoopNr (0 = the panel itself). A product
     ''' already there only gets its count raised; otherwise a row is made from the catalogue as in
