@@ -131,11 +131,7 @@ Partial Public Class Form1
         Return Value
     End Function
     Private Function CheckForLSNI() As Boolean
-        Dim CurrentSort As String
         Dim i As Integer
-        Dim Modul As Integer
-        Dim Ring As Integer
-        Dim LSN As Long
         ' The filter stays set on LoopViewVolt after return, so later readers of this view see
         ' only panel 1's rows until the filter is changed.
         LoopViewVolt.RowFilter = "Zentrale = 1"
@@ -197,7 +193,6 @@ Partial Public Class Form1
 
     End Sub
     Private Sub TabControl1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TabControl1.Click
-        Dim RowNr As Integer
         Dim ZentraleID As Integer
         If XStep = "Stückliste" Then
             ' In parts-list mode tab 0 is the total over all panels (-1) and tab 1 is the output
@@ -230,8 +225,7 @@ Partial Public Class Form1
             ZView.Sort = "ZentraleID"
             ' Find needs the view sorted on ZentraleID. The position it returns is where the
             ' currency manager is moved.
-            RowNr = ZView.Find(ZentraleID)
-            ZentraleCurrencyManager.Position = RowNr
+            ZentraleCurrencyManager.Position = ZView.Find(ZentraleID)
             ZentraleProperties(ZentraleID, False, 0)
             CheckPlausibilities(ZentraleID)
             Plan.Invalidate()
@@ -508,12 +502,10 @@ Partial Public Class Form1
 #Region "neue prozeduren"
     Private Sub TabControl1_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TabControl1.MouseMove
         Dim iTab As Integer
-        Dim pt As Point
 
 
-        pt = New Point(e.X, e.Y)
         '2196.34701 mouseposition übergeben.
-        iTab = TestTab(pt)
+        iTab = TestTab(New Point(e.X, e.Y))
         If iTab >= 0 Then
             If TabControl1.TabPages(iTab).Text = TString("SL1") Then ' Sammelmeldung
                 '2196.34780 und tooltips eingebaut.

@@ -612,9 +612,8 @@ Partial Public Class Form1
 
 
     Public Sub FillBCMStoerung()
-        Dim Ruhe, CZMWert As Integer
+        Dim Ruhe As Integer
         Ruhe = 0
-        CZMWert = 0
         Dim Index2 As Integer = LoopCurrencyManager.Position
         Dim cnt As Integer
         ' Battery, main and sum faults set bits 1, 2 and 4, each adding 20 quiescent current.

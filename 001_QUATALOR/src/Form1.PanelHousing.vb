@@ -16,7 +16,7 @@ Partial Public Class Form1
     ''' </summary>
     Public Sub SwitchRedundanz(ByVal Gehäuseart As Integer)
         ' Routine zum Wechsel von einfacher zu redundanter Einspeisung
-        Dim i, ende As Integer
+        Dim ende As Integer
         Dim Zentrale As Long
         ' The position is used as an index into ZView, so the sort is fixed first to make the same
         ' index land on the same row every call.
@@ -26,7 +26,7 @@ Partial Public Class Form1
         'nun die Produkte
         LoopView1.Sort = "LoopPosition"
         Zentrale = ZView.Item(ZentraleIndex).Item(0)
-        Dim startprodukt, endprodukt As Integer
+        Dim startprodukt As Integer
         ' Unchecked means no redundant set is in the list yet. Gehäuseart 1 or 2 picks which set
         ' to add. Wall mounting picks the 137.285/.286 variant, other mounting the 137.290/.291
         ' one.
@@ -238,7 +238,6 @@ Partial Public Class Form1
     End Sub
     Public Sub SwitchNZZcheck()
         ' Routine zum Wechsel der Flushmelder von 14" zu 19" und Selberstrom DIN
-        Dim Zentrale As Long
         Dim ZentraleIndex As Integer = ZentraleCurrencyManager.Position
         ZView.Sort = "ZentraleID"
         ' Turning 19-inch on clears ZentraleFlush. Turning it off leaves ZentraleFlush as it was.
@@ -252,7 +251,6 @@ Partial Public Class Form1
     End Sub
     Public Sub SwitchDINcheck()
         ' Routine zum Wechsel der Flushmelder von 14" zu 19" und Selberstrom DIN
-        Dim Zentrale As Long
         Dim ZentraleIndex As Integer = ZentraleCurrencyManager.Position
         ZView.Sort = "ZentraleID"
         ' Turning DIN on clears ZentraleNZZ. Turning it off leaves ZentraleNZZ as it was.
