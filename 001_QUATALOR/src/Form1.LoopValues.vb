@@ -634,7 +634,7 @@ Partial Public Class Form1
         LoopView1.Item(Index2)("AuxExtraRuhe") = Ruhe
         ' The displayed own quiescent current is 31 plus the fault currents. Example: all three
         ' checked gives cnt 7, Ruhe 60 and 91 shown.
-        Form2.EigenRuhe.Text = Format(CInt(31 + Ruhe), "Fixed")
+        Form2.EigenRuhe.Text = Format(31 + Ruhe, "Fixed")
         Plan.Invalidate()
         
         LoopCurrencyManager.EndCurrentEdit()
