@@ -30,7 +30,7 @@ Partial Public Class Form1
         ' Unchecked means no redundant set is in the list yet. Gehäuseart 1 or 2 picks which set
         ' to add. Wall mounting picks the 137.285/.286 variant, other mounting the 137.290/.291
         ' one.
-        If Form2.Redundant.CheckState = 0 Then
+        If Form2.Redundant.CheckState = CheckState.Unchecked Then
             If Wallmounted = True Then
                 Select Case Gehäuseart
                     Case 1
@@ -103,7 +103,7 @@ Partial Public Class Form1
 
             ' The box mirrors the list state. The removal branches clear it only when parts are
             ' actually removed, so a blocked removal leaves it checked.
-            Form2.Redundant.CheckState = 1
+            Form2.Redundant.CheckState = CheckState.Checked
         Else
             ' Definition Startprodukt
             If ZView.Item(ZentraleIndex).Item(6) = 1 Then
@@ -151,7 +151,7 @@ Partial Public Class Form1
                         RemoveProduct(Zentrale, 0, PanelController)
                         RemoveProduct(Zentrale, 0, "4.998.137.279")
                         RemoveProduct(Zentrale, 0, "4.998.137.280")
-                        Form2.Redundant.CheckState = 0
+                        Form2.Redundant.CheckState = CheckState.Unchecked
                     End If
                     ' Einspeisung doppelt, Flush, Flush
                     If ZView.Item(ZentraleIndex).Item(6) = 2 Then
@@ -170,7 +170,7 @@ Partial Public Class Form1
                         RemoveProduct(Zentrale, 0, "4.998.137.279")
                         RemoveProduct(Zentrale, 0, "4.998.137.280")
                         RemoveProduct(Zentrale, 0, "4.998.137.280")
-                        Form2.Redundant.CheckState = 0
+                        Form2.Redundant.CheckState = CheckState.Unchecked
                     End If
                 End If
             Else
@@ -188,15 +188,15 @@ Partial Public Class Form1
                         RemoveProduct(Zentrale, 0, PanelController)
                         RemoveProduct(Zentrale, 0, "4.998.137.279")
                         RemoveProduct(Zentrale, 0, "4.998.137.280")
-                        If Form2.Neunzehnzoll.CheckState = 1 Then
+                        If Form2.Neunzehnzoll.CheckState = CheckState.Checked Then
                             RemoveProduct(Zentrale, 0, "4.998.139.498")
-                        ElseIf Form2.DIN.CheckState = 1 Then
+                        ElseIf Form2.DIN.CheckState = CheckState.Checked Then
                             RemoveProduct(Zentrale, 0, "4.998.139.490")
                         Else
                             RemoveProduct(Zentrale, 0, "4.998.137.296")
                         End If
 
-                        Form2.Redundant.CheckState = 0
+                        Form2.Redundant.CheckState = CheckState.Unchecked
                     End If
                     ' Einspeisung doppelt, Flush, Flush
                     If ZView.Item(ZentraleIndex).Item(6) = 2 Then
@@ -214,9 +214,9 @@ Partial Public Class Form1
                         RemoveProduct(Zentrale, 0, PanelController)
                         ' As with the single set, the Neunzehnzoll and DIN boxes decide whether
                         ' 139.498, 139.490 or 137.296 is removed.
-                        If Form2.Neunzehnzoll.CheckState = 1 Then
+                        If Form2.Neunzehnzoll.CheckState = CheckState.Checked Then
                             RemoveProduct(Zentrale, 0, "4.998.139.498")
-                        ElseIf Form2.DIN.CheckState = 1 Then
+                        ElseIf Form2.DIN.CheckState = CheckState.Checked Then
                             RemoveProduct(Zentrale, 0, "4.998.139.490")
                         Else
                             RemoveProduct(Zentrale, 0, "4.998.137.296")
@@ -225,7 +225,7 @@ Partial Public Class Form1
                         RemoveProduct(Zentrale, 0, "4.998.137.279")
                         RemoveProduct(Zentrale, 0, "4.998.137.280")
                         RemoveProduct(Zentrale, 0, "4.998.137.280")
-                        Form2.Redundant.CheckState = 0
+                        Form2.Redundant.CheckState = CheckState.Unchecked
                     End If
                 End If
             End If
@@ -350,7 +350,7 @@ Partial Public Class Form1
                     Next
                 End If
             End If
-            Form2.Neunzehnzoll.CheckState = 1
+            Form2.Neunzehnzoll.CheckState = CheckState.Checked
         Else
             If Wandmontage Then
                 NZZView.Sort = "MelderID"
@@ -360,7 +360,7 @@ Partial Public Class Form1
                         RemoveProduct(Zentrale, 0, "F.01U.511.304")
                     Next
                 End If
-                Form2.Neunzehnzoll.CheckState = 0
+                Form2.Neunzehnzoll.CheckState = CheckState.Unchecked
 
             Else ' Einbau
                 NZZView.Sort = "MelderID"
@@ -385,10 +385,10 @@ Partial Public Class Form1
                         AddProduct(Zentrale, 0, "4.998.137.298", "")
                     Next
                 End If
-                Form2.Neunzehnzoll.CheckState = 0
+                Form2.Neunzehnzoll.CheckState = CheckState.Unchecked
             End If
         End If
-        If MontageFlush.CheckState = 1 Then
+        If MontageFlush.CheckState = CheckState.Checked Then
         End If
 
         ' Every branch above sets NZZView.Sort to MelderID, and this Find depends on it. This step
@@ -402,7 +402,7 @@ Partial Public Class Form1
                     AddProduct(Zentrale, 0, "4.998.139.490", "")
                 Next
             End If
-            Form2.DIN.CheckState = 1
+            Form2.DIN.CheckState = CheckState.Checked
         Else
             ' andersrum
             row = NZZView.Find("4.998.139.490")
@@ -412,7 +412,7 @@ Partial Public Class Form1
                     AddProduct(Zentrale, 0, "4.998.137.296", "")
                 Next
             End If
-            Form2.DIN.CheckState = 0
+            Form2.DIN.CheckState = CheckState.Unchecked
         End If
         tZentrale.AcceptChanges()
     End Sub
