@@ -33,7 +33,7 @@ Partial Public Class Form1
         Dim modend As Integer
         Dim i As Integer
         Dim zIndex As Integer
-        Dim temp1 As Integer
+        Dim iRow As Integer
 
         'note	26.07.06	Funktion zur bearbeitung bei kontextmenu falls Zentrale verkleinert werden soll
         zIndex = ZView1.Find(zID)
@@ -66,9 +66,9 @@ Partial Public Class Form1
                         ' than the shift of 12. A row moved down is never found again by a later
                         ' i.
                         For i = Index To modCount(zIndex)
-                            temp1 = LoopViewErw.Find(i)
-                            If temp1 <> -1 Then
-                                With LoopViewErw(temp1)
+                            iRow = LoopViewErw.Find(i)
+                            If iRow <> -1 Then
+                                With LoopViewErw(iRow)
                                     .Item("LoopPosition") -= 12
                                 End With
                             End If
@@ -77,9 +77,9 @@ Partial Public Class Form1
                     If ZView1(zIndex).Item(6) = 2 Then
                         Index = (modCount(zIndex) - 7)
                         For i = Index To modCount(zIndex)
-                            temp1 = LoopViewErw.Find(i)
-                            If temp1 <> -1 Then
-                                With LoopViewErw(temp1)
+                            iRow = LoopViewErw.Find(i)
+                            If iRow <> -1 Then
+                                With LoopViewErw(iRow)
                                     .Item("LoopPosition") -= 12
                                 End With
                             End If
@@ -303,11 +303,11 @@ Partial Public Class Form1
     Public Sub FillLSNAuxR()
         If Form2.LSNAUXR.Text <> "" Then
             Dim Index As Integer = LoopCurrencyManager.Position
-            Dim dif, dif1 As Integer
-            dif1 = LoopView1.Item(Index)("AuxExtraRuhe")
+            Dim dif, altWert As Integer
+            altWert = LoopView1.Item(Index)("AuxExtraRuhe")
             ' Only the change is added to RuhestromAux, so other parts of that total stay.
             ' Example: stored 20, total 50, new entry 35 gives dif 15 and total 65.
-            dif = Val(Form2.LSNAUXR.Text) - dif1
+            dif = Val(Form2.LSNAUXR.Text) - altWert
             LoopView1.Item(Index)("AuxExtraRuhe") = Val(Form2.LSNAUXR.Text)
             LoopView1.Item(Index)("RuhestromAux") += dif
 
@@ -328,10 +328,10 @@ Partial Public Class Form1
     Public Sub FillLSNAuxA()
         If Form2.LSNAUXA.Text <> "" Then
             Dim Index As Integer = LoopCurrencyManager.Position
-            Dim dif, dif1 As Integer
-            dif1 = LoopView1.Item(Index)("AuxExtraAlarm")
+            Dim dif, altWert As Integer
+            altWert = LoopView1.Item(Index)("AuxExtraAlarm")
             ' Same delta rule as FillLSNAuxR, applied to the alarm current.
-            dif = Val(Form2.LSNAUXA.Text) - dif1
+            dif = Val(Form2.LSNAUXA.Text) - altWert
             LoopView1.Item(Index)("AuxExtraAlarm") = Val(Form2.LSNAUXA.Text)
             LoopView1.Item(Index)("AlarmstromAux") += dif
 
@@ -380,10 +380,10 @@ Partial Public Class Form1
     End Sub
 
     Public Sub FillStiche(ByVal OldWert As Integer)
-        Dim start, ende, Index As Integer
-        Dim LoopIndex, ZIndex, ZentraleID, stichetemp, stichealt As Integer
-        LoopIndex = ZentraleCurrencyManager.Position
-        ZentraleID = ZView.Item(LoopIndex)(0)
+        Dim LoopNr, ende, Index As Integer
+        Dim zIndex, i, ZentraleID, stichediff, stichealt As Integer
+        zIndex = ZentraleCurrencyManager.Position
+        ZentraleID = ZView.Item(zIndex)(0)
         ' Negative input is reset to 0 in the box, which then passes the check below as zero
         ' stubs.
         If Val(Form2.LSNStiche.Text) < 0 Then
@@ -393,25 +393,25 @@ Partial Public Class Form1
         If Form2.LSNStiche.Text <> "" And Val(Form2.LSNStiche.Text) >= 0 Then
 
             Index = LoopCurrencyManager.Position
-            start = LoopView1.Item(Index).Item(1)
+            LoopNr = LoopView1.Item(Index).Item(1)
             stichealt = LoopView1.Item(Index).Item("LoopStiche")
 
             ' OldWert is the previous stub count, and only the difference changes the coupler
             ' products. Example: old 3, new 1 gives -2 and removes two.
-            stichetemp = Val(Form2.LSNStiche.Text) - OldWert
-            If stichetemp < 0 Then
-                ende = Math.Abs(stichetemp)
+            stichediff = Val(Form2.LSNStiche.Text) - OldWert
+            If stichediff < 0 Then
+                ende = Math.Abs(stichediff)
                 ' No more couplers are removed than the loop's stored LoopStiche.
                 If ende > stichealt Then ende = stichealt
 
-                For ZIndex = 0 To ende - 1
-                    RemoveProduct(ZentraleID, start, "F.01U.096.884")
+                For i = 0 To ende - 1
+                    RemoveProduct(ZentraleID, LoopNr, "F.01U.096.884")
                 Next
             End If
-            If stichetemp > 0 Then
+            If stichediff > 0 Then
 
-                For ZIndex = 0 To stichetemp - 1
-                    AddProduct(ZentraleID, start, "F.01U.096.884", "Koppler")
+                For i = 0 To stichediff - 1
+                    AddProduct(ZentraleID, LoopNr, "F.01U.096.884", "Koppler")
                 Next
             End If
 
@@ -446,33 +446,33 @@ Partial Public Class Form1
 
     Public Sub FillNAC()
         If Form2.NAC1.Text <> "" Then
-            Dim Index1 As Integer = LoopCurrencyManager.Position
-            Dim AuxExtraRuhe1, AlarmstromAux1 As Single
+            Dim Index As Integer = LoopCurrencyManager.Position
+            Dim RuhestromAux1, AlarmstromAux1 As Single
             Dim cnt As Integer
 
-            AuxExtraRuhe1 = 0
+            RuhestromAux1 = 0
             AlarmstromAux1 = 0
 
             ' AuxExtraCZM stores the zones as bits: zone 1 adds 1, zone 2 adds 2. Each zone adds
             ' 3.8 quiescent and 7.6 alarm current.
             If Form2.Zone1Check.Checked Then
                 cnt += 1
-                AuxExtraRuhe1 += 3.8
+                RuhestromAux1 += 3.8
                 AlarmstromAux1 += 3.8 * 2
-                LoopView1.Item(Index1)("AuxExtraRuhe") = Val(Form2.NAC1.Text)
+                LoopView1.Item(Index)("AuxExtraRuhe") = Val(Form2.NAC1.Text)
             End If
             If Form2.Zone2Check.Checked Then
                 cnt += 2
-                AuxExtraRuhe1 += 3.8
+                RuhestromAux1 += 3.8
                 AlarmstromAux1 += 3.8 * 2
-                LoopView1.Item(Index1)("AuxExtraAlarm") = Val(Form2.NAC2.Text)
+                LoopView1.Item(Index)("AuxExtraAlarm") = Val(Form2.NAC2.Text)
             End If
             ' Both NAC values are added whether or not their zone is checked. Example: both zones,
             ' NAC1 100, NAC2 50 gives quiescent 7.6 and alarm 15.2 + 150 = 165.2.
             AlarmstromAux1 += Val(Form2.NAC1.Text) + Val(Form2.NAC2.Text)
-            LoopView1.Item(Index1)("AlarmstromAux") = AlarmstromAux1
-            LoopView1.Item(Index1)("RuhestromAux") = AuxExtraRuhe1
-            LoopView1.Item(Index1)("AuxExtraCZM") = cnt
+            LoopView1.Item(Index)("AlarmstromAux") = AlarmstromAux1
+            LoopView1.Item(Index)("RuhestromAux") = RuhestromAux1
+            LoopView1.Item(Index)("AuxExtraCZM") = cnt
             Plan.Invalidate()
             LoopCurrencyManager.EndCurrentEdit()
             CalcBatteries(False)
@@ -484,35 +484,35 @@ Partial Public Class Form1
 
         If Form2.NAC2.Text <> "" Then
 
-            Dim Index2 As Integer = LoopCurrencyManager.Position
+            Dim Index As Integer = LoopCurrencyManager.Position
 
-            Dim dif1 As Integer = LoopView1.Item(Index2)("AuxExtraAlarm")
+            Dim altWert As Integer = LoopView1.Item(Index)("AuxExtraAlarm")
             ' As in FillLSNAuxA, only the change is added to AlarmstromAux.
-            Dim dif As Integer = Val(Form2.NAC2.Text) - dif1
-            LoopView1.Item(Index2)("AuxExtraAlarm") = Val(Form2.NAC2.Text)
-            LoopView1.Item(Index2)("AlarmstromAux") += dif
+            Dim dif As Integer = Val(Form2.NAC2.Text) - altWert
+            LoopView1.Item(Index)("AuxExtraAlarm") = Val(Form2.NAC2.Text)
+            LoopView1.Item(Index)("AlarmstromAux") += dif
 
-            Dim AuxExtraRuhe1 As Single
+            Dim RuhestromAux1 As Single
             Dim cnt As Integer
             If Form2.Zone1Check.Checked Then
                 cnt += 1
-                AuxExtraRuhe1 = 3.8
+                RuhestromAux1 = 3.8
             End If
 
             If Form2.Zone2Check.Checked Then
                 cnt += 2
-                AuxExtraRuhe1 += 3.8
-                If LoopView1.Item(Index2)("Alarmstrom") = 0 Then
-                    LoopView1.Item(Index2)("Alarmstrom") = 3.8 * 2
+                RuhestromAux1 += 3.8
+                If LoopView1.Item(Index)("Alarmstrom") = 0 Then
+                    LoopView1.Item(Index)("Alarmstrom") = 3.8 * 2
                 End If
-                LoopView1.Item(Index2)("AuxExtraRuhe") = Val(Form2.NAC2.Text)
-                LoopView1.Item(Index2)("Alarmstrom") += dif
+                LoopView1.Item(Index)("AuxExtraRuhe") = Val(Form2.NAC2.Text)
+                LoopView1.Item(Index)("Alarmstrom") += dif
             End If
 
             ' The quiescent aux current is overwritten with 3.8 per checked zone, not adjusted by
             ' a delta.
-            LoopView1.Item(Index2)("RuhestromAux") = AuxExtraRuhe1
-            LoopView1.Item(Index2)("AuxExtraCZM") = cnt
+            LoopView1.Item(Index)("RuhestromAux") = RuhestromAux1
+            LoopView1.Item(Index)("AuxExtraCZM") = cnt
             Plan.Invalidate()
             LoopCurrencyManager.EndCurrentEdit()
             CalcBatteries(False)
@@ -526,7 +526,7 @@ Partial Public Class Form1
         Dim CZMRuhe1, CZMAlarm1 As Integer
         CZMRuhe1 = 0
         CZMAlarm1 = 0
-        Dim Index2 As Integer = LoopCurrencyManager.Position
+        Dim Index As Integer = LoopCurrencyManager.Position
         Dim cnt As Integer
         If Form2.Line1.Checked Then
             cnt += 1
@@ -550,7 +550,7 @@ Partial Public Class Form1
         End If
 
 
-        LoopView1.Item(Index2)("AuxExtraCZM") = cnt
+        LoopView1.Item(Index)("AuxExtraCZM") = cnt
 
         If Form2.CZMAux.Text <> "" Then
             CZMAlarm1 += Val(Form2.CZMAux.Text)
@@ -560,11 +560,11 @@ Partial Public Class Form1
             CZMRuhe1 += Val(Form2.CZMRuhe.Text)
         End If
 
-        LoopView1.Item(Index2)("RuhestromAux") = Val(CZMRuhe1)
-        LoopView1.Item(Index2)("AlarmstromAux") = Val(CZMAlarm1)
+        LoopView1.Item(Index)("RuhestromAux") = Val(CZMRuhe1)
+        LoopView1.Item(Index)("AlarmstromAux") = Val(CZMAlarm1)
 
-        LoopView1.Item(Index2)("AuxExtraRuhe") = Val(Form2.CZMRuhe.Text)
-        LoopView1.Item(Index2)("AuxExtraAlarm") = Val(Form2.CZMAux.Text)
+        LoopView1.Item(Index)("AuxExtraRuhe") = Val(Form2.CZMRuhe.Text)
+        LoopView1.Item(Index)("AuxExtraAlarm") = Val(Form2.CZMAux.Text)
 
 
         ' EN54 markers show only for checked lines, and only while CheckEN54 is checked.
@@ -614,7 +614,7 @@ Partial Public Class Form1
     Public Sub FillBCMStoerung()
         Dim Ruhe As Integer
         Ruhe = 0
-        Dim Index2 As Integer = LoopCurrencyManager.Position
+        Dim Index As Integer = LoopCurrencyManager.Position
         Dim cnt As Integer
         ' Battery, main and sum faults set bits 1, 2 and 4, each adding 20 quiescent current.
         If Form2.chkBattery.Checked Then
@@ -630,8 +630,8 @@ Partial Public Class Form1
             Ruhe += 20
         End If
       
-        LoopView1.Item(Index2)("AuxExtraCZM") = cnt
-        LoopView1.Item(Index2)("AuxExtraRuhe") = Ruhe
+        LoopView1.Item(Index)("AuxExtraCZM") = cnt
+        LoopView1.Item(Index)("AuxExtraRuhe") = Ruhe
         ' The displayed own quiescent current is 31 plus the fault currents. Example: all three
         ' checked gives cnt 7, Ruhe 60 and 91 shown.
         Form2.EigenRuhe.Text = Format(31 + Ruhe, "Fixed")

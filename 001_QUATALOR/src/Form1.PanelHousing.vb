@@ -16,7 +16,7 @@ Partial Public Class Form1
     ''' </summary>
     Public Sub SwitchRedundanz(ByVal Gehäuseart As Integer)
         ' Routine zum Wechsel von einfacher zu redundanter Einspeisung
-        Dim ende As Integer
+        Dim slotstart As Integer
         Dim Zentrale As Long
         ' The position is used as an index into ZView, so the sort is fixed first to make the same
         ' index land on the same row every call.
@@ -26,7 +26,7 @@ Partial Public Class Form1
         'nun die Produkte
         LoopView1.Sort = "LoopPosition"
         Zentrale = ZView.Item(ZentraleIndex).Item(0)
-        Dim startprodukt As Integer
+        Dim slotende As Integer
         ' Unchecked means no redundant set is in the list yet. Gehäuseart 1 or 2 picks which set
         ' to add. Wall mounting picks the 137.285/.286 variant, other mounting the 137.290/.291
         ' one.
@@ -105,35 +105,35 @@ Partial Public Class Form1
             ' actually removed, so a blocked removal leaves it checked.
             Form2.Redundant.CheckState = CheckState.Checked
         Else
-            ' Definition Startprodukt
+            ' Definition slotstart und slotende
             If ZView.Item(ZentraleIndex).Item(6) = 1 Then
                 If ZView.Item(ZentraleIndex).Item(3) = 0 Or ZView.Item(ZentraleIndex).Item(3) = 2 Then
                     ' Example: with column 6 = 1, column 3 = 0 and column 5 = 1, the check covers
                     ' slots 19 to 22. With column 6 = 2, column 3 = 1 and column 5 = 0, it covers
                     ' 11 to 18. Column 3 values 0 and 2 share the lower bounds, and all other
                     ' values use the higher ones.
-                    ende = 7 + ZView.Item(ZentraleIndex).Item(5) * 12
-                    startprodukt = 10 + ZView.Item(ZentraleIndex).Item(5) * 12
+                    slotstart = 7 + ZView.Item(ZentraleIndex).Item(5) * 12
+                    slotende = 10 + ZView.Item(ZentraleIndex).Item(5) * 12
                 Else
-                    ende = 11 + ZView.Item(ZentraleIndex).Item(5) * 12
-                    startprodukt = 14 + ZView.Item(ZentraleIndex).Item(5) * 12
+                    slotstart = 11 + ZView.Item(ZentraleIndex).Item(5) * 12
+                    slotende = 14 + ZView.Item(ZentraleIndex).Item(5) * 12
                 End If
             End If
             If ZView.Item(ZentraleIndex).Item(6) = 2 Then
                 If ZView.Item(ZentraleIndex).Item(3) = 0 Or ZView.Item(ZentraleIndex).Item(3) = 2 Then
-                    ende = 7 + ZView.Item(ZentraleIndex).Item(5) * 12
-                    startprodukt = 14 + ZView.Item(ZentraleIndex).Item(5) * 12
+                    slotstart = 7 + ZView.Item(ZentraleIndex).Item(5) * 12
+                    slotende = 14 + ZView.Item(ZentraleIndex).Item(5) * 12
                 Else
-                    ende = 11 + ZView.Item(ZentraleIndex).Item(5) * 12
-                    startprodukt = 18 + ZView.Item(ZentraleIndex).Item(5) * 12
+                    slotstart = 11 + ZView.Item(ZentraleIndex).Item(5) * 12
+                    slotende = 18 + ZView.Item(ZentraleIndex).Item(5) * 12
                 End If
             End If
 
-            ' The filter covers slots ende to startprodukt of this panel. If any product sits
+            ' The filter covers slots slotstart to slotende of this panel. If any product sits
             ' there, removal is blocked with the MBModE message and nothing changes.
             LoopView1.RowFilter = "Zentrale = " & Zentrale & " AND (" & _
-            "LoopPosition >= " & ende & " AND " & _
-            "LoopPosition <= " & startprodukt & ")"
+            "LoopPosition >= " & slotstart & " AND " & _
+            "LoopPosition <= " & slotende & ")"
             If Wallmounted = True Then
                 If LoopView1.Count > 0 Then
                     MsgBox(TString("MBModE"))

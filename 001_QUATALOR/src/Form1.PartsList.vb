@@ -14,57 +14,57 @@ Partial Public Class Form1
     ''' runs from 0 to 3.
     ''' </summary>
     Public Sub FillLWL(ByVal sendername As String)
-        Dim LWLOut As Integer = 0
-        Dim LWLIn As Integer = 0
-        Dim a As Integer = 0
+        Dim LWLWert As Integer = 0
+        Dim AnzahlAlt As Integer = 0
+        Dim AnzahlNeu As Integer = 0
         Dim j As Integer
         Dim i As Integer
-        Dim tmpHMD As Long
+        Dim zID As Long
         Dim mypos As Integer = ZentraleCurrencyManager.Position()
-        tmpHMD = ZView(mypos).Item(0)
+        zID = ZView(mypos).Item(0)
 
         If Form2.chkLWLIN.Checked = True Then
-            LWLOut = LWLOut + 1
-            a = a + 1
+            LWLWert = LWLWert + 1
+            AnzahlNeu = AnzahlNeu + 1
         End If
 
         If Form2.chkLWLOut.Checked = True Then
-            LWLOut = LWLOut + 2
-            a = a + 1
+            LWLWert = LWLWert + 2
+            AnzahlNeu = AnzahlNeu + 1
         End If
 
         ' Counts the options already stored before the new value overwrites them further down, so
         ' the old and new counts can be compared.
         If IsDBNull(ZView(mypos).Item("ZentraleLWL")) = False Then
             If (ZView(mypos).Item("ZentraleLWL") And 1) = 1 Then
-                LWLIn = LWLIn + 1
+                AnzahlAlt = AnzahlAlt + 1
             End If
             If (ZView(mypos).Item("ZentraleLWL") And 2) = 2 Then
-                LWLIn = LWLIn + 1
+                AnzahlAlt = AnzahlAlt + 1
             End If
         End If
-        j = a - LWLIn
+        j = AnzahlNeu - AnzahlAlt
 
         If j < 0 Then
             For i = 0 To Math.Abs(j) - 1
-                RemoveProduct(tmpHMD, 0, "0.000.000.003")
+                RemoveProduct(zID, 0, "0.000.000.003")
             Next
         End If
 
         If j > 0 Then
             For i = 0 To j - 1
-                AddProduct(tmpHMD, 0, "0.000.000.003", "")
+                AddProduct(zID, 0, "0.000.000.003", "")
             Next
         End If
 
 
         ' Must come after the part adjustment, which reads the previous value.
-        ZView(mypos).Item("ZentraleLWL") = LWLOut
+        ZView(mypos).Item("ZentraleLWL") = LWLWert
 
         Plan.Invalidate()
 
         CalcBatteries(False)
-        ZentraleProperties(CInt(tmpHMD), False, 0)
+        ZentraleProperties(CInt(zID), False, 0)
 
 
     End Sub
@@ -72,8 +72,8 @@ Partial Public Class Form1
     Public Sub FillVAS()
         Dim VAS As Integer = 0
         Dim mypos As Integer = ZentraleCurrencyManager.Position()
-        Dim tmpHMD As Long
-        tmpHMD = ZView(mypos).Item(0)
+        Dim zID As Long
+        zID = ZView(mypos).Item(0)
 
         If Form2.chkVAS.Checked = True Then
             ' -1 is the numeric value of True in Visual Basic.
@@ -86,7 +86,7 @@ Partial Public Class Form1
 
         Plan.Invalidate()
         CalcBatteries(False)
-        ZentraleProperties(CInt(tmpHMD), False, 0)
+        ZentraleProperties(CInt(zID), False, 0)
 
     End Sub
 
@@ -150,7 +150,7 @@ Partial Public Class Form1
         Dim i As Integer
         Dim iRow As Integer
         Dim tmptablerow As DataRow
-        Dim exportzentrale As String
+        Dim zelltext As String
         Dim tmpTable As New DataTable
         Dim tmpColumn As DataColumn
         Dim tmpRow As DataRow
@@ -215,22 +215,22 @@ Partial Public Class Form1
             End If
             For i = 0 To tmpTable.Rows.Count - 1
                 If Not IsDBNull(tmpTable.Rows(i).Item(0)) Then
-                    exportzentrale = CStr(tmpTable.Rows(i).Item(0))
+                    zelltext = CStr(tmpTable.Rows(i).Item(0))
                     ' Strips the "EXP" marker from columns 0, 1 and 8, so export variants are
                     ' listed under the same text.
-                    If InStr(exportzentrale, "EXP") > 0 Then
-                        tmpTable.Rows(i).Item(0) = Replace(exportzentrale, "EXP", "")
-                        exportzentrale = CStr(tmpTable.Rows(i).Item(1))
-                        tmpTable.Rows(i).Item(1) = Replace(exportzentrale, "EXP", "")
-                        exportzentrale = CStr(tmpTable.Rows(i).Item(8))
-                        tmpTable.Rows(i).Item(8) = Replace(exportzentrale, "EXP", "")
+                    If InStr(zelltext, "EXP") > 0 Then
+                        tmpTable.Rows(i).Item(0) = Replace(zelltext, "EXP", "")
+                        zelltext = CStr(tmpTable.Rows(i).Item(1))
+                        tmpTable.Rows(i).Item(1) = Replace(zelltext, "EXP", "")
+                        zelltext = CStr(tmpTable.Rows(i).Item(8))
+                        tmpTable.Rows(i).Item(8) = Replace(zelltext, "EXP", "")
                     End If
                     ' The EA marker is looked for in column 0 again, not in the column 8 text read above.
-                    exportzentrale = CStr(tmpTable.Rows(i).Item(0))
-                    If InStr(exportzentrale, "EA") > 0 Then
-                        tmpTable.Rows(i).Item(0) = Replace(exportzentrale, "EA", "")
-                        exportzentrale = CStr(tmpTable.Rows(i).Item(1))
-                        tmpTable.Rows(i).Item(1) = Replace(exportzentrale, "EA", "")
+                    zelltext = CStr(tmpTable.Rows(i).Item(0))
+                    If InStr(zelltext, "EA") > 0 Then
+                        tmpTable.Rows(i).Item(0) = Replace(zelltext, "EA", "")
+                        zelltext = CStr(tmpTable.Rows(i).Item(1))
+                        tmpTable.Rows(i).Item(1) = Replace(zelltext, "EA", "")
                     End If
                 End If
             Next
@@ -284,7 +284,7 @@ Partial Public Class Form1
         Dim i As Integer
         Dim iRow As Integer
         Dim tmptablerow As DataRow
-        Dim exportzentrale As String
+        Dim zelltext As String
         Dim tmpTable As New DataTable
         Dim tmpTable1 As New DataTable("SListe")
         Dim tmpColumn As DataColumn
@@ -330,13 +330,13 @@ Partial Public Class Form1
             Next
             For i = 0 To tmpTable.Rows.Count - 1
                 If Not IsDBNull(tmpTable.Rows(i).Item(0)) Then
-                    exportzentrale = CStr(tmpTable.Rows(i).Item(0))
-                    If InStr(exportzentrale, "EXP") > 0 Then
-                        tmpTable.Rows(i).Item(0) = Replace(exportzentrale, "EXP", "")
-                        exportzentrale = CStr(tmpTable.Rows(i).Item(1))
-                        tmpTable.Rows(i).Item(1) = Replace(exportzentrale, "EXP", "")
-                        exportzentrale = CStr(tmpTable.Rows(i).Item(8))
-                        tmpTable.Rows(i).Item(8) = Replace(exportzentrale, "EXP", "")
+                    zelltext = CStr(tmpTable.Rows(i).Item(0))
+                    If InStr(zelltext, "EXP") > 0 Then
+                        tmpTable.Rows(i).Item(0) = Replace(zelltext, "EXP", "")
+                        zelltext = CStr(tmpTable.Rows(i).Item(1))
+                        tmpTable.Rows(i).Item(1) = Replace(zelltext, "EXP", "")
+                        zelltext = CStr(tmpTable.Rows(i).Item(8))
+                        tmpTable.Rows(i).Item(8) = Replace(zelltext, "EXP", "")
                     End If
                 End If
             Next

@@ -88,20 +88,20 @@ Partial Public Class Form1
     End Function
 
     ''' <summary>
-    ''' flag True: das ganze Projekt (Pläne und Stückliste), False: die gezeigte Stückliste.
+    ''' alles True: das ganze Projekt (Pläne und Stückliste), False: die gezeigte Stückliste.
     ''' </summary>
-    Private Sub Export(ByVal flag As Boolean)
+    Private Sub Export(ByVal alles As Boolean)
         Dim SaveDialog1 As New System.Windows.Forms.SaveFileDialog
         SaveDialog1.Filter = "PDF files (*.PDF)|*.PDF"
         SaveDialog1.FilterIndex = 1
         SaveDialog1.RestoreDirectory = True
         If SaveDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
-            ExportPDF(SaveDialog1.FileName, flag)
+            ExportPDF(SaveDialog1.FileName, alles)
         End If
     End Sub
 
     ' Jede Seite wird wie beim Druck in ein Bild (A4, 200 dpi) gezeichnet und als Seite ins PDF gestellt.
-    Private Sub ExportPDF(ByVal Dateiname As String, ByVal flag As Boolean)
+    Private Sub ExportPDF(ByVal Dateiname As String, ByVal alles As Boolean)
         Dim pdf As New PdfSharp.Pdf.PdfDocument
         Dim weiter As Boolean = True
         Druckseite = 0
@@ -110,7 +110,7 @@ Partial Public Class Form1
             Dim gr As Graphics = Graphics.FromImage(Seite)
             gr.Clear(Color.White)
             gr.ScaleTransform(2, 2)
-            weiter = SeiteZeichnen(gr, New Rectangle(50, 50, 727, 1069), flag)
+            weiter = SeiteZeichnen(gr, New Rectangle(50, 50, 727, 1069), alles)
             gr.Dispose()
             Dim ms As New IO.MemoryStream
             Seite.Save(ms, Imaging.ImageFormat.Png)
