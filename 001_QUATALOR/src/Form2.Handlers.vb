@@ -18,7 +18,7 @@ Partial Public Class Form2
     Private Sub Form2_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Divides out the screen scaling so the grid text keeps the pixel size of 8 pt at 96 DPI.
         ' Example: at 120 DPI, 8 / 120 * 96 = 6.4 pt.
-        rsize = CType(8 / Form1.DPI * 96, Single)
+        rsize = 8 / Form1.DPI * 96
         DataGrid1.Font = New Font("Arial", rsize, FontStyle.Regular)
         Size = New System.Drawing.Size(384, 455)
         Owner = Form1.DefInstance

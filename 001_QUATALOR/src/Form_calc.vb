@@ -89,7 +89,7 @@ Public Class Form_calc
         Dim g As Graphics = e.Graphics
         g.Clear(Color.White)
         g.FillRectangle(Form1.Blau, 0, 40, Width, 25)
-        g.DrawImage(Form1.LogoIxdalin, CInt(160), CInt(5), CInt(125), CInt(28))
+        g.DrawImage(Form1.LogoIxdalin, 160, 5, 125, 28)
         g.DrawString(FCalcLabel, Form1.drawFontMittel, Form1.BlauMarine, 16, 45)
         g.FillRectangle(Form1.GrauDunkel, 0, 300, Width, 77)
         g.FillRectangle(Form1.Blau, 0, 377, Width, 20)
