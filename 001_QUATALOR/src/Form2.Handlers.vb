@@ -7,7 +7,6 @@ Partial Public Class Form2
         ' The index is -1 when there is no item to draw, and nothing is drawn then.
         If e.Index >= 0 Then
             e.DrawBackground()
-            Dim brush As Drawing.Brush = Brushes.Black
             Dim pen As New Drawing.Pen(Drawing.Color.Gray)
             pen.Width = 5
             e.Graphics.DrawRectangle(pen, e.Bounds)

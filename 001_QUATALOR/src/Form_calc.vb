@@ -109,7 +109,6 @@ Public Class Form_calc
 
     Private Sub btnCalcCANBUS_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCalcCANBUS.Click
         Dim AnzahlTeilnehmer As Integer
-        Dim s As String
         Dim w As Double
         Dim v As Double
         Dim maxr As Double
@@ -119,8 +118,7 @@ Public Class Form_calc
 
         ' Val reads only "." as the decimal point, so a comma typed as the separator is replaced
         ' first. Val stops at the first non-numeric character and gives 0 for empty text.
-        s = cCross.Text.Replace(",", ".")
-        w = Val(s)
+        w = Val(cCross.Text.Replace(",", "."))
 
         'M(i) = (Q(i) - 1) * T + K
         maxr = 1657180 / (125 * 200 + (AnzahlTeilnehmer - 1) * 118)
@@ -169,20 +167,15 @@ Public Class Form_calc
 
     Private Sub btnCalcFMR_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCalcFMR.Click
         Dim v As Double
-        Dim s As String
-
-        s = pCross.Text.Replace(",", ".")
 
         ' Example: 1.5 mm² gives 434 × 1.5 = 651.0 m.
-        v = 434 * Val(s)
+        v = 434 * Val(pCross.Text.Replace(",", "."))
 
         pLength.Text = Format(CSng(v), "####.0") & " m"
 
     End Sub
 
     Private Sub LChanged(ByVal sender As Object, ByVal e As System.EventArgs)
-        Dim ls As String
-        Dim se As String
         Dim t As Single
         Dim p As Single
         ' Dispatch goes by the control's Name as a string. Renaming a control in the designer
@@ -190,8 +183,7 @@ Public Class Form_calc
         Dim h As Object = sender.name()
         Select Case h
             Case "cDiameter"
-                se = Replace(cDiameter.Text, ",", ".")
-                t = Val(se)
+                t = Val(Replace(cDiameter.Text, ",", "."))
                 ' The ActiveControl test stops a feedback loop: writing cCross raises its
                 ' TextChanged, but cCross is not active, so it does not write back. Example: 0.8
                 ' mm gives 0.4² × 3.1415 = 0.503 mm².
@@ -200,8 +192,7 @@ Public Class Form_calc
                     cCross.Text = Format(p, "0.000")
                 End If
             Case "cCross"
-                se = Replace(cCross.Text, ",", ".")
-                t = Val(se)
+                t = Val(Replace(cCross.Text, ",", "."))
                 ' Example: 0.5 mm² gives √(0.5 / 3.1415) × 2 = 0.798 mm.
                 If ((t > 0) And (Me.ActiveControl Is cCross)) Then
                     p = Convert.ToString((Math.Sqrt(t / 3.1415) * 2))
@@ -261,16 +252,13 @@ Public Class Form_calc
     End Sub
 
     Private Sub PChanged(ByVal sender As Object, ByVal e As System.EventArgs)
-        Dim ls As String
-        Dim se As String
         Dim t As Single
         Dim p As Single
         Dim h As Object = sender.name()
 
         Select Case h
             Case "pDiameter"
-                se = Replace(pDiameter.Text, ",", ".")
-                t = Val(se)
+                t = Val(Replace(pDiameter.Text, ",", "."))
                 ' Same guard as in LChanged; only the field the user is typing in drives the other
                 ' one.
                 If ((t > 0) And (Me.ActiveControl Is pDiameter)) Then
@@ -278,8 +266,7 @@ Public Class Form_calc
                     pCross.Text = Format(p, "0.000")
                 End If
             Case "pCross"
-                se = Replace(pCross.Text, ",", ".")
-                t = Val(se)
+                t = Val(Replace(pCross.Text, ",", "."))
                 If ((t > 0) And (Me.ActiveControl Is pCross)) Then
                     p = Convert.ToString((Math.Sqrt(t / 3.1415) * 2))
                     pDiameter.Text = Format(p, "0.000")
