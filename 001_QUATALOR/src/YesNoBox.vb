@@ -17,17 +17,5 @@ Public Class YesNoBox
 	End Sub
 
 #End Region
-#Region "Variables"
-
-#End Region
-#Region "Business"
-
-#End Region
-#Region "Data Access"
-
-#End Region
-#Region "Event Handlers"
-
-#End Region
 
 End Class
