@@ -391,7 +391,7 @@ Public Class ProductTests
         Assert.Equal("100.00", C(f, "RuhestromAux").Text)
         Dim grid As DataGrid = C(f, "DataGrid1")
         grid.CurrentCell = New DataGridCell(0, 0)
-        CallPrivate(f, "Grid_Enter", CType(grid.TableStyles("Melder").GridColumnStyles(0), DataGridTextBoxColumn).TextBox, New KeyEventArgs(Keys.Delete))
+        CallPrivate(f, "Grid_KeyDown", CType(grid.TableStyles("Melder").GridColumnStyles(0), DataGridTextBoxColumn).TextBox, New KeyEventArgs(Keys.Delete))
         Assert.Equal(0, Anzahl(f, Det, 2))
         Assert.Equal(0, Schleife(f, 2)("Devices"))
         Assert.Equal("0.00", C(f, "Ruhestrom").Text)

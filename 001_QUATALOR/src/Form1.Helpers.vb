@@ -565,7 +565,7 @@ Public Class DListbox
     ''' <summary>
     ''' Draws straight onto the window outside the paint cycle, so the next repaint erases the line.
     ''' </summary>
-    Public Sub DrawVisualQue(ByVal color As Color, ByRef rectangle As Rectangle)
+    Public Sub DrawVisualCue(ByVal color As Color, ByRef rectangle As Rectangle)
         Using g As Graphics = Graphics.FromHwnd(Handle), p As New Pen(color)
             g.DrawLine(p, rectangle.X, Me.lastLine, rectangle.Width, Me.lastLine)
         End Using

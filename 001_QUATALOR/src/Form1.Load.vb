@@ -462,10 +462,10 @@ Partial Public Class Form1
         DCol1.MappingName = "MelderAnzahl"
         DCol1.HeaderText = TString("DCol2")
         DCol1.Width = 40
-        ' AcceptsReturn and Multiline let the Enter key reach the cell TextBox, and so Grid_Enter,
+        ' AcceptsReturn and Multiline let the Enter key reach the cell TextBox, and so Grid_KeyDown,
         ' instead of being taken by the grid for navigation. DCol13 below has the handler but not
         ' these two settings.
-        AddHandler DCol1.TextBox.KeyDown, AddressOf Me.Grid_Enter
+        AddHandler DCol1.TextBox.KeyDown, AddressOf Me.Grid_KeyDown
         DCol1.TextBox.AcceptsReturn = True
         DCol1.TextBox.Multiline = True
 
@@ -516,7 +516,7 @@ Partial Public Class Form1
         DCol13.Width = 50
         DCol13.ReadOnly = False
         DStyleZ.GridColumnStyles.Add(DCol13)
-        AddHandler DCol13.TextBox.KeyDown, AddressOf Me.Grid_Enter
+        AddHandler DCol13.TextBox.KeyDown, AddressOf Me.Grid_KeyDown
 
         Dim DCol11 As New DataGridNoActiveCellColumn
         DCol11.MappingName = "MelderID"
@@ -1140,22 +1140,22 @@ Partial Public Class Form1
 
         ' The row is filled by column name, so the ColumnName values of the columns above must be
         ' exactly these strings. An unknown name throws.
-        newRow4 = tSettings.NewRow()
-        newRow4("Mounting") = 2
-        newRow4("Micc") = 0
-        newRow4("NZZ") = 0
-        newRow4("Countryspec") = 1
-        newRow4("Panelcontroller") = 0
-        newRow4("Standby") = StandbyText.Text
-        newRow4("Alarm") = AlarmText.Text
-        newRow4("Battery") = BatVarAh.Text
-        newRow4("LD") = LDText.Text
-        newRow4("LQ") = LQText.Text
-        newRow4("NET") = 0
-        newRow4("BUS") = 0
-        newRow4("MPCB") = 1
-        newRow4("EN54") = 1
-        tSettings.Rows.Add(newRow4)
+        SettingsDefaultRow = tSettings.NewRow()
+        SettingsDefaultRow("Mounting") = 2
+        SettingsDefaultRow("Micc") = 0
+        SettingsDefaultRow("NZZ") = 0
+        SettingsDefaultRow("Countryspec") = 1
+        SettingsDefaultRow("Panelcontroller") = 0
+        SettingsDefaultRow("Standby") = StandbyText.Text
+        SettingsDefaultRow("Alarm") = AlarmText.Text
+        SettingsDefaultRow("Battery") = BatVarAh.Text
+        SettingsDefaultRow("LD") = LDText.Text
+        SettingsDefaultRow("LQ") = LQText.Text
+        SettingsDefaultRow("NET") = 0
+        SettingsDefaultRow("BUS") = 0
+        SettingsDefaultRow("MPCB") = 1
+        SettingsDefaultRow("EN54") = 1
+        tSettings.Rows.Add(SettingsDefaultRow)
 
         tSorting.Columns.Add(csID)
         tSorting.Columns.Add(csSort)

@@ -384,7 +384,7 @@ Partial Public Class Form1
         Stückliste.DataSource = dtStView
     End Sub
 
-    Private Sub Grid_Enter(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub Grid_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
         'Getestet und verworfen. Habe keine flüssigen Eingaben hinbekommen.
         ' Delete sets the count to 0 and commits it at once (SendKeys reaches no cell under Mono).
         If e.KeyCode = Keys.Delete Then

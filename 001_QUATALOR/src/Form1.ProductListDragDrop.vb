@@ -73,7 +73,7 @@ Partial Public Class Form1
     End Sub
     Private Sub ListBox1_DragLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles ListBox1.DragLeave
         If ListBox1.lastLine > -1 Then
-            ListBox1.DrawVisualQue(Color.White, ListBox1.GetItemRectangle(0))
+            ListBox1.DrawVisualCue(Color.White, ListBox1.GetItemRectangle(0))
         End If
     End Sub
     Private Sub ListBox1_DragOver(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles ListBox1.DragOver
@@ -115,7 +115,7 @@ Partial Public Class Form1
             Dim r As Rectangle = ListBox1.GetItemRectangle(Index)
             'remove last visual cue
             If ListBox1.lastLine > -1 Then
-                ListBox1.DrawVisualQue(Color.White, r)
+                ListBox1.DrawVisualCue(Color.White, r)
             End If
             If Index <> ListBox1.dragItemIndex Then
                 'visualize the drop location

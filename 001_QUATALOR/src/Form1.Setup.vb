@@ -56,7 +56,7 @@ Partial Public Class Form1
     Private Overload1(63) As Boolean
     Private AllCount, icount, lcount, eOffset, Offset, ZBoxHeight, PLRedundanz, TopMenuChoiceSel As Integer
     Private LoopNameString, sTitle As String
-    Private newRow4 As DataRow
+    Private SettingsDefaultRow As DataRow
 
     ' Steuerelemente der Parameterseite
     Private StandbyLabelFront As New Label

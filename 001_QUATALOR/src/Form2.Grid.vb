@@ -22,7 +22,7 @@ Partial Public Class Form2
     ''' of the range.
     ''' </summary>
     Private Sub DataGrid1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DataGrid1.MouseDown
-        activeCell = DataGrid1.CurrentCell.RowNumber
+        anchorRow = DataGrid1.CurrentCell.RowNumber
     End Sub
 
     Private Sub DataGrid1_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DataGrid1.MouseUp
@@ -35,8 +35,8 @@ Partial Public Class Form2
                     If dshift Or Control.ModifierKeys = Keys.Shift Then
                         ' The anchor row itself is never toggled. Anchor 3 and click on row 7
                         ' toggles rows 4 to 7, while click on row 1 toggles rows 2 down to 1.
-                        If activeCell < MyHitTest.Row Then
-                            For i = activeCell + 1 To MyHitTest.Row
+                        If anchorRow < MyHitTest.Row Then
+                            For i = anchorRow + 1 To MyHitTest.Row
                                 ' Each row in the range is inverted rather than set, so rows that
                                 ' were already ticked become unticked.
                                 DataGrid1.Item(i, MyHitTest.Column) = Not CBool(DataGrid1.Item(i, MyHitTest.Column))
@@ -52,7 +52,7 @@ Partial Public Class Form2
                         Else
                             ' When the clicked row equals the anchor, this loop runs from anchor-1
                             ' to anchor with Step -1, so nothing is toggled.
-                            For i = activeCell - 1 To MyHitTest.Row Step -1
+                            For i = anchorRow - 1 To MyHitTest.Row Step -1
                                 DataGrid1.Item(i, MyHitTest.Column) = Not CBool(DataGrid1.Item(i, MyHitTest.Column))
                                 If DataGrid1.Item(i, MyHitTest.Column) = (True) Then
                                     DataGrid1.Item(i, 6) = DataGrid1.Item(i, 2)

@@ -170,7 +170,7 @@ Partial Public Class Form2
 
     Private Sub Neunzehnzoll_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Neunzehnzoll.CheckedChanged
     End Sub
-    Private Sub Flush_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DIN.CheckedChanged
+    Private Sub DIN_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DIN.CheckedChanged
     End Sub
     Private Sub DIN_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DIN.Click
         Form1.DefInstance.SwitchDINcheck()
@@ -178,7 +178,7 @@ Partial Public Class Form2
     Private Sub Neunzehnzoll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Neunzehnzoll.Click
         Form1.DefInstance.SwitchNZZcheck()
     End Sub
-    Private Sub Redundant_Click1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Redundant.Click
+    Private Sub Redundant_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Redundant.Click
         If Redundant.CheckState = CheckState.Unchecked Then
             Form1.DefInstance.Redundanzabfrage.ShowDialog()
         Else
@@ -259,7 +259,7 @@ Partial Public Class Form2
     ''' The fault checkboxes run BC_Do first, so the current limits are in place before
     ''' FillBCMStoerung reads the fields.
     ''' </summary>
-    Private Sub BCStoerung_click(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkBattery.CheckedChanged, chkMain.CheckedChanged, chkSum.CheckedChanged
+    Private Sub BCStoerung_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkBattery.CheckedChanged, chkMain.CheckedChanged, chkSum.CheckedChanged
         BC_Do()
         Form1.DefInstance.FillBCMStoerung()
     End Sub

@@ -89,7 +89,7 @@ Partial Public Class Form2
 	''' </summary>
 	Dim drawFontKlein As New Font("Arial Bold", rsize, FontStyle.Regular)
 	Dim LSNSticheOld As Integer
-	Dim activeCell As Integer
+	Dim anchorRow As Integer
 	Dim dshift As Boolean = False
 	Dim DHoehe As Integer
 	''' <summary>

@@ -47,7 +47,7 @@ Public Class splash
         sender.image = Me.ImageList1.Images(sender.tag * 3 + 0)
     End Sub
 
-    Private Sub PictureBox1_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles P1.MouseUp, P2.MouseUp
+    Private Sub P_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles P1.MouseUp, P2.MouseUp
         ' Releasing the button shows the hover image again because the pointer is still over it.
         sender.image = Me.ImageList1.Images(sender.tag * 3 + 1)
     End Sub
