@@ -207,7 +207,23 @@ Public Class FileTests
         Dim seen = Answer(Sub() CallPrivate(f, "LoadFile", ProjectFile("legacy", Detector:="9.999.999.999")), accept:=True)
         Assert.Equal({CallPrivate(f, "TString", "F1Discont"), "Save discontinued Products as Excel File"}, seen)
         Assert.Equal(0, T(f, "tMelder").Select("MelderID = '9.999.999.999'")(0)("MelderAnzahl"))
-        ' The sheet, read back through the program's own OLE DB classes.
+        AssertSheetHoldsTheDevice(xls)
+    End Sub
+
+    <Fact>
+    Public Sub DeviceNoLongerInTheCatalogueIsExportedOnImportIntoAProjectNeverSaved()
+        Dim f = StartForm1()
+        ProductTests.Drop(f, 2, "")
+        GetPrivate(f, "MontageNet").Checked = True
+        Dim xls As String = Path.Combine(Dir, "imported.XLS")
+        File.Delete(xls)
+        Dim seen = Answer(Sub() CallPrivate(f, "ImportFile", ProjectFile("legacyimport", Detector:="9.999.999.999")), accept:=True, fileName:=xls)
+        Assert.Equal({CallPrivate(f, "TString", "F1Discont"), "Save discontinued Products as Excel File"}, seen)
+        AssertSheetHoldsTheDevice(xls)
+    End Sub
+
+    ''' <summary>The sheet Discontinued_Products in xls, read back through the program's own OLE DB classes, holds the 5 detectors 9.999.999.999.</summary>
+    Private Sub AssertSheetHoldsTheDevice(ByVal xls As String)
         Dim asm As Reflection.Assembly = GetType(QUATALOR.Form1).Assembly
         Dim conn As Object = Activator.CreateInstance(asm.GetType("System.Data.OleDb.OleDbConnection"), "Data Source=" & xls & ";Extended Properties=""Excel 8.0;HDR=YES""")
         Dim da As Object = Activator.CreateInstance(asm.GetType("System.Data.OleDb.OleDbDataAdapter"))

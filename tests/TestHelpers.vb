@@ -39,10 +39,11 @@ Public Module TestHelpers
 
     ''' <summary>
     ''' Runs act and answers every box the code shows meanwhile: a MsgBox is closed, or with accept
-    ''' its default button pressed, as is a file dialog's (its text is kept); the save-first box
-    ''' (YNB) gets the button named. Returns the texts seen.
+    ''' its default button pressed, as is a file dialog's (its text is kept, and a fileName given is
+    ''' typed into its name box first); the save-first box (YNB) gets the button named. Returns the
+    ''' texts seen.
     ''' </summary>
-    Public Function Answer(ByVal act As Action, Optional ByVal YNBButton As String = "bCancel", Optional ByVal accept As Boolean = False) As List(Of String)
+    Public Function Answer(ByVal act As Action, Optional ByVal YNBButton As String = "bCancel", Optional ByVal accept As Boolean = False, Optional ByVal fileName As String = Nothing) As List(Of String)
         Dim seen As New List(Of String)
         Dim tm As New Timer With {.Interval = 150}
         AddHandler tm.Tick, Sub()
@@ -52,6 +53,7 @@ Public Module TestHelpers
                                         If accept Then CType(o.AcceptButton, Button).PerformClick() Else o.Close()
                                     ElseIf accept AndAlso o.Modal AndAlso o.AcceptButton IsNot Nothing Then
                                         seen.Add(o.Text)
+                                        If fileName IsNot Nothing Then o.Controls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = fileName
                                         CType(o.AcceptButton, Button).PerformClick()
                                     ElseIf TypeOf o Is QUATALOR.YesNoBox AndAlso o.Visible Then
                                         seen.Add("YNB")

@@ -54,7 +54,7 @@ Partial Public Class Form1
                     SaveDialog1.RestoreDirectory = True
                     ' Replaces the extension of the project name, for example
                     ' "Plan.QUATALOR" becomes "Plan.XLS".
-                    SaveDialog1.FileName = QUATALORFilename.Remove(QUATALORFilename.Length - 9, 9) & ".XLS"
+                    If QUATALORFilename <> "" Then SaveDialog1.FileName = QUATALORFilename.Remove(QUATALORFilename.Length - 9, 9) & ".XLS"
                     SaveDialog1.Title = "Save discontinued Products as Excel File"
                     If SaveDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
                         ExFilename = SaveDialog1.FileName
